@@ -164,6 +164,47 @@ Public Class clsEncDecString
     End Function
 
     ''' <summary>
+    ''' Encrypts the file vstrInFile into vstrOutFile with the same key and IV as EncryptString128Bit.
+    ''' A file that cannot be read or written leaves no output.
+    ''' </summary>
+    Public Sub EncryptFile128Bit(ByVal vstrInFile As String, ByVal vstrOutFile As String, ByVal vstrEncryptionKey As String)
+        CryptFile(vstrInFile, vstrOutFile, vstrEncryptionKey, True)
+    End Sub
+
+    ''' <summary>
+    ''' Decrypts a file written by EncryptFile128Bit. A wrong key leaves no output file.
+    ''' </summary>
+    Public Sub DecryptFile128Bit(ByVal vstrInFile As String, ByVal vstrOutFile As String, ByVal vstrDecryptionKey As String)
+        CryptFile(vstrInFile, vstrOutFile, vstrDecryptionKey, False)
+    End Sub
+
+    Private Sub CryptFile(ByVal vstrInFile As String, ByVal vstrOutFile As String, ByVal vstrKey As String, ByVal blnEncrypt As Boolean)
+        Dim bytIV() As Byte = { _
+            &H79, &HF1, &HA, &H1, &H84, &H4A, &HB, &H27, _
+            &HFF, &H5B, &H2D, &H4E, &HE, &HD3, &H16, &H3E}
+        ' Same 32-character key as the string functions: cut to 32 or padded with "X"
+        If Len(vstrKey) >= 32 Then
+            vstrKey = Left$(vstrKey, 32)
+        Else
+            vstrKey = vstrKey & StrDup(32 - Len(vstrKey), "X")
+        End If
+        Dim bytKey() As Byte = System.Text.Encoding.ASCII.GetBytes(vstrKey.ToCharArray)
+        Try
+            Dim bytIn() As Byte = System.IO.File.ReadAllBytes(vstrInFile)
+            Using objRijndaelManaged As New RijndaelManaged
+                Dim objTransform As ICryptoTransform
+                If blnEncrypt Then
+                    objTransform = objRijndaelManaged.CreateEncryptor(bytKey, bytIV)
+                Else
+                    objTransform = objRijndaelManaged.CreateDecryptor(bytKey, bytIV)
+                End If
+                System.IO.File.WriteAllBytes(vstrOutFile, objTransform.TransformFinalBlock(bytIn, 0, bytIn.Length))
+            End Using
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' This function will take in a string presumably containing a null pointer and remove
     ''' all occurences and trailing characters from the first occurence of the null pointer and return
     ''' the string.

@@ -2,6 +2,15 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Module ModLoadResLicense
+    ' Resource ids of the outgoing-server logon window (frmLogonSmtp).
+    Public Const CAPTION_OK As Integer = 143
+    Public Const CAPTION_CANCEL As Integer = 144
+    Public Const CAPTION_LOGONSMTP As Integer = 191
+    Public Const LOGONSMTP_LOGONINFO As Integer = 153
+    Public Const LOGONSMTP_LOGONNAME As Integer = 154
+    Public Const LOGONSMTP_LOGONPASSWORD As Integer = 155
+    Public Const LOGONSMTP_SAMEACCOUNTASINCOMING As Integer = 657
+    Public Const LOGONSMTP_LOGONAS As Integer = 658
     Public ResLangfile As System.Resources.ResXResourceReader
     Public ResLicfile As System.Resources.ResXResourceReader
 

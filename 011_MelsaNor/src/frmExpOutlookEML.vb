@@ -24,8 +24,8 @@ Public Class frmExpOutlookEML
 	
 	Private Sub frmExpOutlookExp_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
-        If FileExists(My.Application.StartupPath & "\MSOutlook\ExpMSOutlook.exe") = False Then
-            MsgBox("Missing " & My.Application.StartupPath & "\MSOutlook\ExpMSOutlook.exe", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+        If FileExists(Application.StartupPath & "\MSOutlook\ExpMSOutlook.exe") = False Then
+            MsgBox("Missing " & Application.StartupPath & "\MSOutlook\ExpMSOutlook.exe", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
             ' Exit right after Close so that captions and the timer are not started when
             ' ExpMSOutlook.exe is missing.
             Me.Close()
@@ -119,7 +119,7 @@ Public Class frmExpOutlookEML
 
         ' ExpAccntPos and ExpFolder must be set before OK is clicked. The path ends in a
         ' backslash.
-        ExpEmlPath = My.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(ExpAccntPos) & "\" & ExpFolder & "\"
+        ExpEmlPath = Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(ExpAccntPos) & "\" & ExpFolder & "\"
         boolCancel = False
 
         If Trim(LoadAString(722)) <> "" Then

@@ -178,7 +178,7 @@ Public Class frmImpOutExp
                     If oMail.Attachments.Length > 0 Then
                         HasAttach = "1"
                     End If
-                    If frmMain1.UpdateMailContent("Inbox", ActiveAccntPos, oMail.From.ToString, oMail.Subject.ToString, oMail.ReceivedDate.GetDateTimeFormats("r")(0).ToString, FileLen(FilePath), filename, MailTo, "1", HasAttach, True, tmpZipCom, 0) Then
+                    If frmMain1.UpdateMailContent("Inbox", ActiveAccntPos, oMail.From.ToString, oMail.Subject.ToString, oMail.ReceivedDate.GetDateTimeFormats("r"c)(0).ToString, FileLen(FilePath), filename, MailTo, "1", HasAttach, True, tmpZipCom, 0) Then
                         ' Only messages the mailbox accepts are counted in the final report.
                         NumMailImport += 1
                     End If

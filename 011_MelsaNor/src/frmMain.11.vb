@@ -29,7 +29,7 @@ Partial Public Class frmMain
             StatusBar1.Panels(0).Text = ""
             PictureBoxZip.Visible = False
             Dim mailName As String
-            actmailpath = System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName.Item(ActiveAccntPos) & "\" & ActiveFolder & "\" & lvMessages.Items.Item(intMailNumber).SubItems(5).Text
+            actmailpath = System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(ActiveAccntPos) & "\" & ActiveFolder & "\" & lvMessages.Items.Item(intMailNumber).SubItems(5).Text
             mailName = actmailpath & ".eml"
             If Not FileExists(mailName) Then
                 tmpZipFile = actmailpath & ".zip"

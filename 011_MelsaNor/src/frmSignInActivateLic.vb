@@ -287,7 +287,7 @@ reLog:
         frm.Refresh()
         System.Windows.Forms.Application.DoEvents()
         strResult = ""
-        strResult = UrlPost(strHeader, strAction, strError)
+        strResult = UrlPost(strHeader, strAction, strError, "")
         strResult = Trim(strResult)
         Me.Enabled = True
         Me.Cursor = Cursors.Default
@@ -313,7 +313,7 @@ reLog:
                 frm.Refresh()
                 System.Windows.Forms.Application.DoEvents()
                 strResult = ""
-                strResult = UrlPost(strHeader, strAction, strError)
+                strResult = UrlPost(strHeader, strAction, strError, "")
                 strResult = Trim(strResult)
                 Me.Enabled = True
                 Me.Cursor = Cursors.Default

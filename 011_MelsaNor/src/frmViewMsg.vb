@@ -167,6 +167,11 @@ Public Class frmViewMsg
     End Sub
 
     Private Sub OpenAttachment()
+        OpenAttachment(ListViewAttach, AttachmentData, g_FileID)
+    End Sub
+
+    ''' <summary>Also opens frmMain's attachments.</summary>
+    Friend Shared Sub OpenAttachment(ByVal ListViewAttach As ListView, ByVal AttachmentData() As EAGetMail.Attachment, ByVal g_FileID As String)
         Dim AttPath As String
         Dim tmpItem As ListViewItem
         Dim AttCount As Integer
@@ -174,13 +179,13 @@ Public Class frmViewMsg
         Try
             ' Opening works only for a single selection. With several items selected it returns
             ' without a message.
-            If Me.ListViewAttach.SelectedItems.Count > 1 Then
+            If ListViewAttach.SelectedItems.Count > 1 Then
                 Exit Sub
             End If
-            If Me.ListViewAttach.SelectedItems.Count > 0 Then
+            If ListViewAttach.SelectedItems.Count > 0 Then
                 For Each tmpItem In ListViewAttach.SelectedItems
-                    AttCount = Me.AttachmentData.Length
-                    If Me.AttachmentData.Length > 0 Then
+                    AttCount = AttachmentData.Length
+                    If AttachmentData.Length > 0 Then
                         ' check folder "temp"
                         If Not ModGeneral.FolderExists(Application.StartupPath & "\TempAttachment") Then
                             Microsoft.VisualBasic.MkDir(Application.StartupPath & "\TempAttachment")
@@ -191,13 +196,13 @@ Public Class frmViewMsg
                             ' Each message gets its own folder, named "View" plus g_FileID, so
                             ' attachments from different messages do not overwrite each other.
                             ' SaveAs is called with overwrite set to True.
-                            AttPath = Application.StartupPath & "\TempAttachment\View" & Me.g_FileID
+                            AttPath = Application.StartupPath & "\TempAttachment\View" & g_FileID
                             If Not ModGeneral.FolderExists(AttPath) Then
                                 Microsoft.VisualBasic.MkDir(AttPath)
                             End If
                             MsgFlag = False
                             Try
-                                Me.AttachmentData(tmpItem.Index).SaveAs(GetAttachmentFilePath(AttPath, tmpItem.Text), True)
+                                AttachmentData(tmpItem.Index).SaveAs(GetAttachmentFilePath(AttPath, tmpItem.Text), True)
                             Catch ex As Exception
                                 MsgBox(ex.Message, MsgBoxStyle.Critical, "frmViewMsg-OpenAttachment")
                                 MsgFlag = True
@@ -214,12 +219,12 @@ Public Class frmViewMsg
                                 AttPath = ModGeneral.GetInternetTempFolder
                                 ModMail.NotZeroFootPrint = True
                                 If ModGeneral.FolderExists(AttPath) Then
-                                    AttPath = AttPath & "\MyMail" & Me.g_FileID
+                                    AttPath = AttPath & "\MyMail" & g_FileID
                                     If Not ModGeneral.FolderExists(AttPath) Then
                                         Microsoft.VisualBasic.MkDir(AttPath)
                                     End If
                                     Try
-                                        Me.AttachmentData(tmpItem.Index).SaveAs(GetAttachmentFilePath(AttPath, tmpItem.Text), True)
+                                        AttachmentData(tmpItem.Index).SaveAs(GetAttachmentFilePath(AttPath, tmpItem.Text), True)
                                     Catch ex As Exception
                                         MsgBox(ex.Message, MsgBoxStyle.Critical, "frmViewMsg-OpenAttachment")
                                     End Try
@@ -998,18 +1003,23 @@ Public Class frmViewMsg
     ''' attachments all named "a.txt" give "a.txt", "a(1).txt" and "a(2).txt".
     ''' </summary>
     Private Function GetValidHtmlFileName(ByVal FileName_In As String, ByVal AttachPos As Integer) As String
+        Return ValidHtmlFileName(Me.AttachmentData, FileName_In, AttachPos)
+    End Function
+
+    ''' <summary>Also names frmMain's attachments.</summary>
+    Friend Shared Function ValidHtmlFileName(ByVal AttachmentData() As EAGetMail.Attachment, ByVal FileName_In As String, ByVal AttachPos As Integer) As String
         Dim FileName_Out As String
         Try
             FileName_Out = Replace(FileName_In, "&", "")
             Dim FileCount As Integer = 0
             Dim i1 As Integer
-            Dim AttLen As Integer = Me.AttachmentData.Length
+            Dim AttLen As Integer = AttachmentData.Length
             If AttLen > 0 Then
                 ' When AttachPos is not below the attachment count, no earlier names are counted
                 ' and the name comes back without a suffix.
                 If AttLen > AttachPos Then
                     For i1 = 0 To AttachPos - 1
-                        If LCase(Me.AttachmentData(i1).Name) = LCase(FileName_In) Then
+                        If LCase(AttachmentData(i1).Name) = LCase(FileName_In) Then
                             FileCount = FileCount + 1
                         End If
                     Next
@@ -1039,7 +1049,7 @@ Public Class frmViewMsg
     ''' folder parts inside the name are dropped. Example: folder "C:\App\TempAttachment\View7" and
     ''' name "..\..\x.exe" give "C:\App\TempAttachment\View7\x.exe".
     ''' </summary>
-    Private Function GetAttachmentFilePath(ByVal FolderPath As String, ByVal FileName As String) As String
+    Private Shared Function GetAttachmentFilePath(ByVal FolderPath As String, ByVal FileName As String) As String
         Dim BaseFolder As String = System.IO.Path.GetFullPath(FolderPath).TrimEnd("\"c) & "\"
         Dim FilePath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(BaseFolder, System.IO.Path.GetFileName(FileName)))
         ' The trailing backslash on BaseFolder stops a sibling such as "View70" from matching
