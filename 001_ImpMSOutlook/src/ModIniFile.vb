@@ -26,7 +26,7 @@ Module ModIniFile
         If ModGeneral.FileExists(SettingPath) = False Then
             ' Uses fixed file number 1, so no other FileOpen may hold that number at this point.
             ' The defaults written here must match those filled in by the Else branch.
-            FileOpen(1, SettingPath, OpenMode.Output, OpenAccess.Write Or OpenAccess.ReadWrite)
+            FileOpen(1, SettingPath, OpenMode.Output, OpenAccess.Write)
             PrintLine(1, "[Setting]")
             PrintLine(1, "Language=0409")
             PrintLine(1, "Charset=0")

@@ -159,9 +159,9 @@ Public Class frmImpOutlook
                     End If
                     If TypeOf objItems.Item(lintItemCounter) Is Outlook.MailItem Then
                         ' A message is listed only when IsEntryIDExist does not find its ENTRYID
-                        ' in the MSMsg data file under ParentFolder and UserFolder. ParentFolder
+                        ' in the MsMsg data file under ParentFolder and UserFolder. ParentFolder
                         ' must already be set, which Timer1_Tick does before scanning.
-                        If IsEntryIDExist(objItems.Item(lintItemCounter).ENTRYID, ParentFolder & "\" & UserFolder & "\MSMsg" & g_DataFileExtension) = False Then
+                        If IsEntryIDExist(objItems.Item(lintItemCounter).ENTRYID, ParentFolder & "\" & UserFolder & "\MsMsg" & g_DataFileExtension) = False Then
                             strSenderAddress = objItems.Item(lintItemCounter).SenderEmailAddress
                             strSize = CStr(objItems.Item(lintItemCounter).Size)
                             strSubject = CStr(objItems.Item(lintItemCounter).Subject)

@@ -87,7 +87,7 @@ Public Class frmExpMSOutlook
                     GoTo SkipThis
                 Else
                     Dim ClsEncDec2 As clsEncDecString = New clsEncDecString
-                    strJunk0 = ClsEncDec2.DecryptString128Bit(strJunk2, "YOUR_EXPORT_PASSPHRASE")
+                    strJunk0 = ClsEncDec2.DecryptString128Bit(strJunk2, "3jForExport4&@Lo..")
                     System.IO.File.Delete(Application.StartupPath & ("\Da736134") & g_DataFileExtension)
                 End If
                 Dim OLApp As New Outlook.ApplicationClass
@@ -148,10 +148,10 @@ Public Class frmExpMSOutlook
                     End If
 
                     If FileExists(strTempData) Then
-                        Dim di2 As New FileInfo(strTempData)
+                        Dim di2 As New FileInfo(arrMailPath)
                         Dim strFolderName As String
-                        ' The name of the directory that holds the .eml file chooses the Outlook
-                        ' folder the item is moved to.
+                        ' The name of the directory that held the message (also for one extracted
+                        ' from a zip) chooses the Outlook folder the item is moved to.
                         strFolderName = di2.Directory.Name
 
                         objMail.Load(strTempData, True)
