@@ -119,22 +119,31 @@ namespace ConvertMailData
 
 		// Each indexed message gets the next MelsaNor number, is copied, compressed as chosen and
 		// added to the folder's index under its new number. A message whose file is gone is left out.
+		// A zip holds its message under the old number: it is unpacked aside with the passphrase and
+		// renamed; one that does not open with it is copied as it is.
 		static void ConvertFolder(string sOldFolder, string sNewFolder, string sFolder, string sNew, short nCompress)
 		{
 			if (!FileExists(sOldFolder + @"\" + sFolder + ".dat")) return;
 			Directory.CreateDirectory(sNewFolder);
+			string sTemp = sNew + @"\ConvertTemp";
 			foreach (string sLine in File.ReadAllLines(sOldFolder + @"\" + sFolder + ".dat"))
 			{
 				string[] aField = Strings.Split(Strings.Trim(sLine), "<~|!>");
 				if (aField.GetUpperBound(0) <= 6) continue;
-				string sExt = FileExists(sOldFolder + @"\" + Strings.Trim(aField[0]) + ".eml") ? ".eml" : ".zip";
-				if (!FileExists(sOldFolder + @"\" + Strings.Trim(aField[0]) + sExt)) continue;
-				string sMsgNum = GetMsgNum2(sNew);
-				File.Copy(sOldFolder + @"\" + Strings.Trim(aField[0]) + sExt, sNewFolder + @"\" + sMsgNum + sExt);
-				ModZip.CompressRun(sNewFolder + @"\" + sMsgNum, nCompress);
+				string sOldId = Strings.Trim(aField[0]), sOldFile = sOldFolder + @"\" + sOldId;
+				if (!FileExists(sOldFile + ".eml") && !FileExists(sOldFile + ".zip")) continue;
+				string sMsgNum = GetMsgNum2(sNew), sNewFile = sNewFolder + @"\" + sMsgNum;
+				if (FileExists(sOldFile + ".eml"))
+					File.Copy(sOldFile + ".eml", sNewFile + ".eml");
+				else if (ModZip.extractfileTo(sOldFile + ".zip", ModZip.g_LoginPass, sTemp) == 1 && FileExists(sTemp + @"\" + sOldId + ".eml"))
+					File.Move(sTemp + @"\" + sOldId + ".eml", sNewFile + ".eml");
+				else
+					File.Copy(sOldFile + ".zip", sNewFile + ".zip");
+				ModZip.CompressRun(sNewFile, nCompress);
 				aField[0] = sMsgNum;
 				File.AppendAllText(sNewFolder + @"\" + sFolder + g_DataFileExtension, string.Join("<~|!>", aField) + Environment.NewLine);
 			}
+			if (FolderExists(sTemp)) Directory.Delete(sTemp, true);
 		}
 
 		static void WriteText(string sFile, string sText)
