@@ -55,7 +55,8 @@ namespace ConvertMailData
 			{
 				Interaction.MsgBox(ex.Message, MsgBoxStyle.Critical, "ConvertMailData");
 			}
-			FileExecute(sMelsaNor + @"\MelsaNor.exe");
+			// Joined by Path.Combine: Mono takes the program's base folder from this path as given.
+			FileExecute(Path.Combine(sMelsaNor, "MelsaNor.exe"));
 		}
 
 		// Old store (.dat where MelsaNor has .ste): account.tmp holds the accounts as account.ini
