@@ -32,7 +32,7 @@ namespace ConvertMailData
 			return sb.ToString();
 		}
 
-		// Text that is no valid hex or no valid cipher gives "", as the VB original's swallowed error does.
+		// Text that does not decrypt gives "" (the VB original swallows that error too).
 		public string DecryptString128Bit(string vstrStringToBeDecrypted, string vstrDecryptionKey)
 		{
 			try
