@@ -48,6 +48,8 @@ Public Class frmExpMSOutlook
     ''' </summary>
     Private Sub EvntCompleted()
         On Error Resume Next
+        ' Raised on the export thread: the form is hidden, told and closed on its own thread.
+        If Me.InvokeRequired Then Me.BeginInvoke(New CompletedEventHandler(AddressOf EvntCompleted)) : Exit Sub
         Me.Hide()
         If Trim(LoadAString(103)) <> "" Then
             MsgBox(NumMailExport & " " & LoadAString(103), MsgBoxStyle.Information)
