@@ -134,7 +134,8 @@ Public Class frmRecvHeader
             ErrMsgStr = "System Error: " & ex.Message.ToString
         End Try
         If ErrMsgStr <> "" Then
-            ErrText = Trim(ErrText & vbCrLf & "==> " & ErrMsgStr)
+            If ErrText <> "" Then ErrText = ErrText & vbCrLf
+            ErrText = ErrText & "==> " & ErrMsgStr
             LogReceive("Error Str : " & ErrMsgStr)
         End If
         oClient.Close()
