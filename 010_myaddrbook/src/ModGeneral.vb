@@ -15,6 +15,8 @@ Module ModGeneral
 	Public szCharset As String
 	Public ll_HandleA As Integer
     Public szUserName As String
+    ''' <summary>The program name in 011's licence texts (frmRegisterUser); none is set here.</summary>
+    Public g_OEMProgramName As String = ""
 	Public mypass As String
 	Public boolTrial As Boolean
 	Public boolOK As Boolean
@@ -133,8 +135,16 @@ Module ModGeneral
             mySplash = Nothing
             frmProgress.Close()
 
-            mainFrmMain = New frmMain
-            mainFrmMain.Show()
+            ' A licence bound to the detected device opens the main window; otherwise the trial
+            ' reminder comes first (Continue Trial opens the main window).
+            If myLicense.CheckLicense() = 1 Then
+                boolTrial = False
+                mainFrmMain = New frmMain
+                mainFrmMain.Show()
+            Else
+                Dim frmRemind As New frmreminder
+                frmRemind.Show()
+            End If
 
             ' Application.Run without a form keeps the message loop alive until Application.Exit
             ' is called, so closing mainFrmMain alone does not end the process.

@@ -23,7 +23,7 @@ Public Class frmDuplicate
 
     '		:	Load the country combobox in setting country table
     '-------------------------------------------
-    Private Sub loadcountry()
+    Friend Shared Sub loadcountry(ByVal cbCountry As ComboBox)
         Dim intCount, X As Integer
         Dim RetStr As String
         RetStr = ModIniFile.ReadINI("Setting", "Country", 0, Application.StartupPath & "\setting.ini")
@@ -53,18 +53,13 @@ Public Class frmDuplicate
 
     '		:	Load the country array from the country file
     '-------------------------------------------
-    Private Sub loadCountryArray()
+    Friend Shared Sub loadCountryArray()
         Dim strFile As String
         Dim i As Integer = 0
         Dim objLine As System.IO.StreamReader
         Dim strLine As String
 
         strFile = Application.StartupPath & "\country" & extensionName
-
-        'search for the file.
-        If Not (ModGeneral.FileExists(strFile)) Then
-            Exit Sub
-        End If
 
         'redim array to zero.
         ReDim ArCountry(i)
@@ -137,7 +132,7 @@ Public Class frmDuplicate
         Call LoadCaption()
 
         '   : Load country combo in setting
-        Call loadcountry()
+        Call loadcountry(cbCountry)
 
         '           : load contact category in category table
         loadCategory()

@@ -159,7 +159,7 @@ Partial Public Class frmMain
             ' stops one short of it. For example, "12" & vbCrLf & "34" & vbCrLf splits into "12",
             ' "34", "" (UBound 2), so only indexes 0 and 1 are copied.
             For i = 0 To UBound(AllID) - 1
-                loadinfo2(AllID(i), strinfo, BFrm.strCatIDNew, BFrm.strCtyNameNew)
+                loadinfo2(AllID(i), GUID(), BFrm.strCatIDNew, BFrm.strCtyNameNew)
             Next
             bMsg.Close()
         Else
@@ -173,7 +173,7 @@ Partial Public Class frmMain
         ReDim Preserve ArCat_Cty(0)
         ReDim Preserve ArCat_ID(0)
         ' Shows the list for the new country and category, so the copies are visible right away.
-        LoadInfoList(BFrm.strCtyNameNew, BFrm.strCatIDNew)
+        LoadInfoList(BFrm.strCatIDNew, BFrm.strCtyNameNew)
 
         refreshNode()
     End Sub
@@ -511,7 +511,7 @@ NextOne:
     End Sub
 
 #Region "MENU"
-    Private Sub mnuContactNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuContactNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContactNew.Click
         Try
             Dim i As Integer = 0
             Dim szCategory As String
@@ -532,11 +532,11 @@ NextOne:
         Finally
         End Try
     End Sub
-    Private Sub mnuContactCatNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuContactCatNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContactCatNew.Click
         Dim Tmp2 As New frmUpdateCat
         Tmp2.Show()
     End Sub
-    Private Sub mnuContactDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuContactDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContactDelete.Click
         Try
             Dim j As Integer = 0
             Dim iSelectedCount As Integer = 0
@@ -556,11 +556,11 @@ NextOne:
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub mnuContactFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuContactFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContactFind.Click
         Dim Tmp2 As New frmfindtask
         Tmp2.Show()
     End Sub
-    Private Sub mnuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectAll.Click
         Dim i As Integer
         For i = 0 To Me.ListView1.Items.Count - 1
             ' Selecting all both checks and highlights every row.
@@ -568,7 +568,7 @@ NextOne:
         Next
         Me.ListView1.Focus()
     End Sub
-    Private Sub mnuSelectInvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSelectInvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectInvert.Click
         Dim i As Integer
         For i = 0 To Me.ListView1.Items.Count - 1
             ' Highlighting is cleared first, so after inverting, no row is highlighted, including
@@ -584,7 +584,7 @@ NextOne:
         Next
         Me.ListView1.Focus()
     End Sub
-    Private Sub mnuImportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportOE.Click
         ' Lets the menu close and repaint before the helper blocks the window. If the helper exe
         ' is missing, nothing happens.
         System.Windows.Forms.Application.DoEvents()
@@ -593,28 +593,28 @@ NextOne:
             refreshNode()
         End If
     End Sub
-    Private Sub mnuImportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportMSO.Click
         System.Windows.Forms.Application.DoEvents()
         If FileExists(Application.StartupPath & "\syncMS.exe") Then
             FileExecuteTilFinishLocal(Application.StartupPath & "\syncMS.exe")
             refreshNode()
         End If
     End Sub
-    Private Sub mnuImportYahoo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImportYahoo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportYahoo.Click
         System.Windows.Forms.Application.DoEvents()
         If FileExists(Application.StartupPath & "\syncYahoo.exe") Then
             FileExecuteTilFinishLocal(Application.StartupPath & "\syncYahoo.exe")
             refreshNode()
         End If
     End Sub
-    Private Sub mnuImportGmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImportGmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportGmail.Click
         System.Windows.Forms.Application.DoEvents()
         If FileExists(Application.StartupPath & "\syncGmail.exe") Then
             FileExecuteTilFinishLocal(Application.StartupPath & "\syncGmail.exe")
             refreshNode()
         End If
     End Sub
-    Private Sub mnuImportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuImportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportIncredi.Click
         System.Windows.Forms.Application.DoEvents()
         If FileExists(Application.StartupPath & "\syncIncredi.exe") Then
             FileExecuteTilFinishLocal(Application.StartupPath & "\syncIncredi.exe")
@@ -622,30 +622,30 @@ NextOne:
         End If
     End Sub
 
-    Private Sub mnuExportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExportOE.Click
         frmExportN.ExportOE()
     End Sub
-    Private Sub mnuExportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExportMSO.Click
         frmExportN.ExportMSO()
     End Sub
-    Private Sub mnuExportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuExportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExportIncredi.Click
         frmExportN.ExportIncredible()
     End Sub
-    Private Sub mnuCategoryMan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuCategoryMan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCategoryMan.Click
         Dim Tmp2 As New frmCategory
         Tmp2.Show()
     End Sub
-    Private Sub mnuItmNewContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItmNewContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItmNewContact.Click
         ' Passes Nothing for sender and e; the handler uses neither.
         mnuContactNew_Click(Nothing, Nothing)
     End Sub
-    Private Sub mnuItmNewCat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItmNewCat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItmNewCat.Click
         mnuContactCatNew_Click(Nothing, Nothing)
     End Sub
-    Private Sub mnuItemDupContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItemDupContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemDupContact.Click
         loadFrmDuplicate()
     End Sub
-    Private Sub mnuItemDupCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuItemDupCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemDupCategory.Click
         loadFrmDuplicateCat()
     End Sub
 #End Region

@@ -48,51 +48,51 @@ Partial Public Class frmMain
 	''' These handlers forward to the main menu handlers with Nothing for sender and e, so those
 	''' handlers must not read either argument.
 	''' </summary>
-	Private Sub cMnuDelContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cMnuDelContact_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuDelContact.Click
 		mnuContactDelete_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub cMnuDelCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cMnuDelCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuDelCategory.Click
 		delCat()
 	End Sub
 
 
-	Private Sub cMnuExportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cMnuExportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuExportOE.Click
 		mnuExportOE_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub cMnuExportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cMnuExportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuExportMSO.Click
 		mnuExportMSO_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub cMnuExportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cMnuExportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cMnuExportIncredi.Click
 		mnuExportIncredi_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub mnuItemImportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemImportOE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemImportOE.Click
 		mnuImportOE_Click(Nothing, Nothing)
 	End Sub
-	Private Sub mnuItemImportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemImportMSO_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemImportMSO.Click
 		mnuImportMSO_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub mnuItemImportYahoo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemImportYahoo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemImportYahoo.Click
 		mnuImportYahoo_Click(Nothing, Nothing)
 	End Sub
 
 
-	Private Sub mnuItemImportGmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemImportGmail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemImportGmail.Click
 		mnuImportGmail_Click(Nothing, Nothing)
 	End Sub
 
-	Private Sub mnuItemImportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemImportIncredi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemImportIncredi.Click
 		mnuImportIncredi_Click(Nothing, Nothing)
 	End Sub
 	''' <summary>
 	''' Buttons are matched by their Tag string, not by their index. "4" returns at once and "5"
 	''' matches but runs nothing.
 	''' </summary>
-	Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+	Private Sub ToolBar1_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar1.ButtonClick
 		Select Case e.Button.Tag
 			Case "0"			'new contact
 				mnuContactNew_Click(Nothing, Nothing)
@@ -107,14 +107,14 @@ Partial Public Class frmMain
 			Case "5"			'help
 		End Select
 	End Sub
-	Private Sub mnuItemRCDelCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemRCDelCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemRCDelCategory.Click
 		delCat()
 	End Sub
-	Private Sub mnuItemRCDupCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemRCDupCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemRCDupCategory.Click
 		loadFrmDuplicateCat()
 	End Sub
 
-	Private Sub mnuItemRCUpCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemRCUpCategory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemRCUpCategory.Click
 		Dim catName As String
 		' The node Tag holds the category name. findCatID turns it into the id shown in the
 		' dialog, and ShowDialog keeps the dialog modal.
@@ -132,7 +132,7 @@ Partial Public Class frmMain
 	''' before the combo that uses it. The sorter must be attached before SortListView calls
 	''' Sort.
 	''' </summary>
-	Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		' Reset each lookup array to a single element before the loaders below fill it.
 		ReDim ArCategory_Name(0)
 		ReDim ArCategory_ID(0)
@@ -141,8 +141,8 @@ Partial Public Class frmMain
 
 		LoadCaption()
 		refreshNode()
-		loadCountryArray()
-		loadcountry()
+		frmDuplicate.loadCountryArray()
+		frmDuplicate.loadcountry(cbCountry)
 
 		'Set objects for column sort:
 
@@ -159,7 +159,7 @@ Partial Public Class frmMain
 	''' Stores the chosen country as Country under Setting in setting.ini beside the executable,
 	''' then saves the window size.
 	''' </summary>
-	Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
 
 		'save settting
 		'if form is closing
@@ -189,13 +189,13 @@ Partial Public Class frmMain
 	End Sub
 
 
-	Private Sub cbCountry_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub cbCountry_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCountry.SelectedIndexChanged
 		' The list stays empty until a category node is selected again.
 		ListView1.Items.Clear() 'clear all record when change country
 		refreshNode()
 	End Sub
 
-	Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
 
 		Dim uid As String
 
@@ -208,7 +208,7 @@ Partial Public Class frmMain
 			' The cache is cleared before loadInfo3, and the edit form is shown only after the
 			' contact has loaded.
 			clearCache()
-			loadInfo3(uid)
+			frmfindtask.loadInfo3(uid)
 
 			frmEditD.Show()
 
@@ -219,7 +219,7 @@ Partial Public Class frmMain
 		End Try
 	End Sub
 
-	Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+	Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
 		Dim uc As String
 		ListView1.Items.Clear() 'clear all record of listview
 		' findCatID gives a blank id for a node that maps to no category, and then the list is
@@ -244,7 +244,7 @@ Partial Public Class frmMain
 		End If
 	End Sub
 
-	Private Sub TreeView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+	Private Sub TreeView1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TreeView1.MouseDown
 		If e.Button <> MouseButtons.Right Then Exit Sub
 
 		'Remove the old shortcut menu
@@ -264,7 +264,7 @@ Partial Public Class frmMain
 
 	End Sub
 
-	Private Sub mnuItemLRcDelContact_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemLRcDelContact_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuItemLRcDelContact.Click
 		' Needs at least one selected row. Several selected rows also pass this check.
 		If ListView1.SelectedItems.Count = 0 Then
 			MsgBox("Please select 1 contact in order to continue")
@@ -275,7 +275,7 @@ Partial Public Class frmMain
 
 	End Sub
 
-	Private Sub mnuItemLRcDupContact_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub mnuItemLRcDupContact_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuItemLRcDupContact.Click
 
 		If ListView1.SelectedItems.Count = 0 Then
 			MsgBox("Please select 1 contact in order to continue")
@@ -287,7 +287,7 @@ Partial Public Class frmMain
 	End Sub
 
 
-	Private Sub mnuItemLRcEditContact_Click(ByVal sender As Object, ByVal eventArgs As System.EventArgs)
+	Private Sub mnuItemLRcEditContact_Click(ByVal sender As Object, ByVal eventArgs As System.EventArgs) Handles mnuItemLRcEditContact.Click
 
 		Dim uid As String
 
@@ -299,7 +299,7 @@ Partial Public Class frmMain
 
 				uid = ListView1.SelectedItems.Item(0).SubItems(4).Text
 				clearCache()
-				loadInfo3(uid)
+				frmfindtask.loadInfo3(uid)
 				frmEditC.Show()
 
 
@@ -317,11 +317,11 @@ Partial Public Class frmMain
 	End Sub
 
 
-	Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
 		Me.Close()
 	End Sub
 
-	Private Sub ListView1_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+	Private Sub ListView1_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
 		' The Delete key is ignored when no row is selected.
 		If ListView1.SelectedItems.Count < 1 Then Exit Sub
 
@@ -335,7 +335,7 @@ Partial Public Class frmMain
 	End Sub
 
 
-	Private Sub TreeView1_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+	Private Sub TreeView1_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles TreeView1.KeyDown
 		Dim KeyCode As System.Windows.Forms.Keys = eventArgs.KeyCode
 
 		Select Case KeyCode
@@ -444,7 +444,7 @@ Partial Public Class frmMain
 		If Trim(LoadAString(139)) <> "" Then cMnuDelCategory.Text = LoadAString(139)
 
 	End Sub
-	Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
 		' The selected-row arrays start at 1. Index 0 stays empty and arLocation ends as the
 		' count. For example, three selected rows give arrays of length 4, with the rows at 1
 		' to 3.
@@ -476,11 +476,11 @@ Partial Public Class frmMain
 
 	End Sub
 
-	Private Sub mnuAbout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub mnuAbout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuAbout.Click
 		Dim frm As New frmAbout
 		frm.Show()
 	End Sub
-	Private Sub mnuHelpOnline_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub mnuHelpOnline_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuHelpOnline.Click
 		' On Error Resume Next lets the cursor reset below even if FileExecute fails.
 		On Error Resume Next
 
@@ -501,12 +501,12 @@ Partial Public Class frmMain
 	End Sub
 
 
-	Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub MenuItem21_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem21.Click
 		frmExportN.ExportYahoo()
 
 	End Sub
 
-	Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+	Private Sub ListView1_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles ListView1.ColumnClick
 
 		Dim iNewSortColumn As Integer
 

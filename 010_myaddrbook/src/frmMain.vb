@@ -1,6 +1,66 @@
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        lvwColumnSorter = New ListViewColumnSorter
+    End Sub
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContactCatNew As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportYahoo As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportGmail As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem21 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelpOnline As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.MenuItem
+    Friend WithEvents cMnuExportOE As System.Windows.Forms.MenuItem
+    Friend WithEvents cMnuExportMSO As System.Windows.Forms.MenuItem
+    Friend WithEvents cMnuExportIncredi As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuItemImportOE As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuItemImportMSO As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuItemImportYahoo As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuItemImportGmail As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuItemImportIncredi As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents ToolBarSeparator1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator2 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator3 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator4 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator5 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator6 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarSeparator7 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarNew As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarFind As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarDuplicate As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarDelete As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarExport As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarImport As System.Windows.Forms.ToolBarButton
+    Friend WithEvents cMnuNew As System.Windows.Forms.ContextMenu
+    Friend WithEvents cMnuDuplicate As System.Windows.Forms.ContextMenu
+    Friend WithEvents cMnuDelete As System.Windows.Forms.ContextMenu
+    Friend WithEvents cMnuExport As System.Windows.Forms.ContextMenu
+    Friend WithEvents cMnuImport As System.Windows.Forms.ContextMenu
+    Friend WithEvents cMnuListRight As System.Windows.Forms.ContextMenu
+    Friend WithEvents imgToolbar As System.Windows.Forms.ImageList
+    Friend WithEvents imgTreeview As System.Windows.Forms.ImageList
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmMain))

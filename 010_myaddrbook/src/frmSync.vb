@@ -1,5 +1,10 @@
 Public Class frmSync
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     Private Const GETLEN As Integer = 0
     Private Const GETDATA As Integer = 1
 

@@ -240,7 +240,7 @@ Err:
         Dim i As Integer
 
         ' Rows are rewritten in file order with quotes removed. Only a row whose third field
-        ' equals szCode gets the new country and category ID; if no row matches, none is added.
+        ' equals szCode gets the new country and category ID; a new contact's row is added last.
         For i = 1 To ArCat_code.GetUpperBound(0)
             If ArCat_code(i) = szCode Then
                 file_write.WriteLine(dmCountry + "," + dmCategory + "," + szCode)
@@ -248,6 +248,7 @@ Err:
                 file_write.WriteLine(ArCat(i) + "," + ArCat_id(i) + "," + ArCat_code(i))
             End If
         Next
+        If Array.IndexOf(ArCat_code, szCode) < 0 Then file_write.WriteLine(dmCountry + "," + dmCategory + "," + szCode)
         file_write.Close()
         Return True
 err:
@@ -307,6 +308,7 @@ err:
                 file_write.WriteLine(ArCtry_id(i) + "," + ArCtry_code(i))
             End If
         Next
+        If Array.IndexOf(ArCtry_code, szCode) < 0 Then file_write.WriteLine(dmCountry + "," + szCode)
         file_write.Close()
         Return True
 
@@ -364,6 +366,7 @@ err:
                 file_write.WriteLine(ArCat_code(i) & "," & ArCat_id(i))
             End If
         Next
+        If Array.IndexOf(ArCat_code, szCode) < 0 Then file_write.WriteLine(szCode & "," & dpName)
         file_write.Close()
         Return True
 err:
@@ -418,6 +421,7 @@ err:
                 file_write.WriteLine(ArCat_id(i) & "," & ArCat(i))
             End If
         Next
+        If Array.IndexOf(ArCat_id, szCode) < 0 Then file_write.WriteLine(szCode & "," & dmEmail)
         file_write.Close()
         Return True
 err:

@@ -499,7 +499,7 @@ Public Class frmfindtask
     ''' False and leaves propInfo as it was. An exception is shown in a message box and the result
     ''' is then False.
     ''' </summary>
-    Private Function loadInfo3(ByVal szId As String) As Boolean
+    Friend Shared Function loadInfo3(ByVal szId As String) As Boolean
         Dim bValue As Boolean
         Try
             bValue = False
@@ -850,7 +850,7 @@ Public Class frmfindtask
                 ' opens.
                 strConName1 = strArName(i)
 
-                Dim fMsg1 As New frmMsg
+                Dim fMsg1 As New frmMsg(strConName1)
                 fMsg1.ShowDialog()
                 Application.DoEvents()
                 ' intCase is read after the modal dialog closes. Case 1 replaces the existing
@@ -966,7 +966,7 @@ Public Class frmfindtask
     ''' opens, and fDuplicate runs only if all three are non-empty once it closes. A dialog closed
     ''' without choosing leaves them blank and skips the copy.
     ''' </summary>
-    Private Sub loadDuplicate()
+    Friend Sub loadDuplicate()
         Try
             Dim i, intCountSelected As Integer
             intCountSelected = 0

@@ -1,5 +1,10 @@
 Public Class frmstatus1
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
 
     ''' <summary>
     ''' Refresh then DoEvents draws the caption and message during Load, before the message loop
