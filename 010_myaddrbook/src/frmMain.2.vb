@@ -515,13 +515,14 @@ NextOne:
         Try
             Dim i As Integer = 0
             Dim szCategory As String
-            ' With no node selected, the new contact gets the category "Category".
+            ' With no node or the root "Category" selected, no category id is found and the form
+            ' preselects its first category.
             If TreeView1.SelectedNode Is Nothing Then
                 szCategory = Trim("Category")
             Else
                 szCategory = Trim(CStr(mainFrmMain.TreeView1.SelectedNode.Tag))
             End If
-            propInfo.szCategory = szCategory
+            propInfo.szCategory = findCatID(szCategory)
             propInfo.dwCountry = cbCountry.Text
             Dim BFrm As New frmaddtask
             BFrm.ShowDialog()
