@@ -987,7 +987,7 @@ Module ModMail
             CntDelTrash = 0
             ReDim DelTrash(CntDelTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueDel*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1046,7 +1046,7 @@ Module ModMail
             CntAddTrash = 0
             ReDim AddTrash(CntAddTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueAdd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1114,7 +1114,7 @@ Module ModMail
             CntDelTrash = 0
             ReDim DelTrash(CntDelTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueDel*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1192,7 +1192,7 @@ Module ModMail
             CntAddTrash = 0
             ReDim AddTrash(CntAddTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueAdd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1282,8 +1282,8 @@ Module ModMail
             CntDelTrash = 0
             ReDim DelTrash(CntDelTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueDel*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
-                ' A queue file is consumed only once its text, with CRLFs removed, ends in
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
+                ' A queue file is consumed only once its text, with its line breaks removed, ends in
                 ' "Done.". That is the writer's finished marker, so a half-written file is left in
                 ' Pipe for a later pass. A marker not at the very end also leaves the file unread.
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
@@ -1311,7 +1311,7 @@ Module ModMail
             CntUpdTrash = 0
             ReDim ArrCurrOrigUpd(CntUpdTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueUpd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1414,7 +1414,7 @@ Module ModMail
             CntAddTrash = 0
             ReDim AddTrash(CntAddTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueAdd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1484,7 +1484,7 @@ Module ModMail
             CntDelTrash = 0
             ReDim DelTrash(CntDelTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueDel*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1506,7 +1506,7 @@ Module ModMail
             CntUpdTrash = 0
             ReDim ArrCurrOrigUpd(CntUpdTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueUpd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)
@@ -1616,7 +1616,7 @@ Module ModMail
             CntAddTrash = 0
             ReDim AddTrash(CntAddTrash)
             For Each QueueFile In Directory.GetFiles(DirectoryPipe, "QueAdd*.ste")
-                StrLine = Replace(ReadTextFile(QueueFile), vbCrLf, "")
+                StrLine = Replace(ReadTextFile(QueueFile), Environment.NewLine, "")
                 If StrComp(Right(StrLine, 5), "Done.") = 0 Then
                     '// add to collection
                     FileRead = New StreamReader(QueueFile)

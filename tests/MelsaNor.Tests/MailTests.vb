@@ -1,0 +1,164 @@
+Imports System.Threading
+Imports MelsaNor
+
+' Receive (preview, classic, auto), compose and send, drafts and archive on server, run the way a
+' user runs them, against the loopback mail server (POP3 127.0.0.1:1110, SMTP :2525, testuser).
+' Each test logs in (trial) with an account pointing at that server, then drives the windows on the
+' main window's thread. Message boxes are closed and their text kept in Messages.
+Public Class MailTests
+    Private Const PASS As String = "passphrase1"
+    Private Const ADDR As String = "testuser@localhost"
+    Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Private Messages As New List(Of String)
+
+    ''' <summary>Writes the account (plain account.ini: the program encrypts it) and option files.</summary>
+    Private Sub Prepare(ByVal pop3Port As Integer, ByVal password As String, ParamArray options() As String)
+        If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
+        Directory.CreateDirectory(Dir & "Default")
+        File.WriteAllText(Dir & "Default\account.ini", String.Join(vbCrLf, {"[NoOfAccnt]", "NoOfAccnt=1", "[Accnt1]", "Name=Test",
+            "[TestFrom]", "Name=Test User", "Email=" & ADDR, "[TestLogon]", "Username=testuser", "Password=" & password,
+            "[TestReceive]", "Server=127.0.0.1", "Port=" & pop3Port, "LeaveMail=1", "[TestSend]", "Server=127.0.0.1", "Port=2525", "LogonPOP=1", ""}))
+        For i As Integer = 0 To options.Length - 1 Step 2      ' name, value: e.g. "DownMethod", "1"
+            File.WriteAllText(Dir & "Default\" & options(i) & ".ste", options(i + 1))
+        Next
+        Messages.Clear()
+    End Sub
+
+    ''' <summary>Empties the test mailbox and puts the given subjects in it (sent from outside the program).</summary>
+    Private Sub Mailbox(ParamArray subjects() As String)
+        Dim c As New EAGetMail.MailClient("")
+        c.Connect(New EAGetMail.MailServer("127.0.0.1", "testuser", "testpass", False, EAGetMail.ServerAuthType.AuthLogin, EAGetMail.ServerProtocol.Pop3) With {.Port = 1110})
+        For Each info In c.GetMailInfos()
+            c.Delete(info)
+        Next
+        c.Quit()
+        Dim smtp As New System.Net.Mail.SmtpClient("127.0.0.1", 2525)
+        For Each s In subjects
+            smtp.Send("sender@localhost", ADDR, s, "Body of " & s)
+        Next
+    End Sub
+
+    ''' <summary>Subjects of the messages waiting in the test mailbox, with their UIDLs.</summary>
+    Private Function ServerMail() As Dictionary(Of String, String)
+        Dim c As New EAGetMail.MailClient(""), r As New Dictionary(Of String, String)
+        c.Connect(New EAGetMail.MailServer("127.0.0.1", "testuser", "testpass", False, EAGetMail.ServerAuthType.AuthLogin, EAGetMail.ServerProtocol.Pop3) With {.Port = 1110})
+        For Each info In c.GetMailInfos()
+            Dim m As New EAGetMail.Mail("")
+            m.Load(c.GetMailHeader(info))
+            r(info.UIDL) = m.Subject
+        Next
+        c.Quit()
+        Return r
+    End Function
+
+    Private Function OpenForm(Of T As Form)() As T
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Index rows (id, from, to, date, subject ...) of a folder of the test account.</summary>
+    Private Function IndexRows(ByVal folder As String) As List(Of String())
+        Dim p As String = Dir & "Default\Test\" & folder & "\" & folder & ".ste"
+        If Not File.Exists(p) Then Return New List(Of String())
+        Return File.ReadAllLines(p).Where(Function(l) l.Trim <> "").Select(Function(l) Split(l, "<~|!>")).ToList()
+    End Function
+
+    Private Function ListSubjects() As String()
+        Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Logs in through frmLogin (trial unless licensed is set), waits for the main window, runs the
+    ''' steps in turn (a step returns True when done) and closes the main window. The loop is pumped
+    ''' here: Mono posts Application.ExitThread's quit to the first thread that made a window.
+    ''' </summary>
+    Private Sub Run(ByVal licensed As Boolean, ParamArray steps() As Func(Of Boolean))
+        Dim err As Exception = Nothing, stepNo As Integer = -1
+        Dim t As New Thread(Sub()
+                                Try
+                                    frmMain1 = Nothing
+                                    ModIniFile.CheckINI()
+                                    szLangid = ModIniFile.GetLanguage
+                                    szCharset = ModIniFile.GetCharset()
+                                    InitLicense()
+                                    InitLibraryA()
+                                    szUserName = "User"
+                                    boolTrial = Not licensed
+                                    ModOEM.LoadOEMData()
+                                    ProgramRunPath = Application.StartupPath
+                                    UserFolder = "Default"
+                                    Dim login As New frmLogin
+                                    File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(login.SECERT_KEY & PASS) & vbCrLf)
+                                    login.Show()
+                                    login.txtpass.Text = PASS
+                                    login.cmdOK.PerformClick()
+                                    Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
+                                    AddHandler closer.Tick, Sub()
+                                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                    If f.GetType.Name.Contains("MessageBox") Then
+                                                                        SyncLock Messages
+                                                                            For Each c As Control In f.Controls
+                                                                                If c.Text <> "" Then Messages.Add(c.Text)
+                                                                            Next
+                                                                        End SyncLock
+                                                                        f.Close()
+                                                                    End If
+                                                                Next
+                                                            End Sub
+                                    closer.Start()
+                                    Dim deadline As Date = Now.AddSeconds(100)
+                                    Do While Now < deadline AndAlso Not (stepNo = steps.Length AndAlso frmMain1.IsDisposed)
+                                        Application.DoEvents()
+                                        Thread.Sleep(50)
+                                        If stepNo = -1 Then
+                                            If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
+                                        ElseIf stepNo < steps.Length Then
+                                            If steps(stepNo)() Then stepNo += 1
+                                            If stepNo = steps.Length Then frmMain1.Close()
+                                        End If
+                                    Loop
+                                    closer.Stop()
+                                Catch ex As Exception
+                                    err = ex
+                                End Try
+                            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If err IsNot Nothing Then Throw New Exception("UI thread failed at step " & stepNo & ": " & err.ToString(), err)
+        Assert.True(stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
+    End Sub
+
+    ''' <summary>New mail from the toolbar: frmMail for the active account, filled in and sent (menu Send).</summary>
+    Private Function Compose(ByVal subject As String, ByVal body As String) As frmMail
+        Dim frm As New frmMail
+        frm.SelectAccntPos = ActiveAccntPos
+        frm.Show()
+        frm.txtTo.Text = ADDR
+        frm.txtSubject.Text = subject
+        frm.m_htmlDoc.body.innerHTML = body
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub Send_NewMail_ReachesTheMailbox_AndMovesFromOutboxToSentItems()
+        Prepare(1110, "testpass")
+        Mailbox()
+        Dim sent As Boolean
+        Run(False,
+            Function()
+                Compose("Hello from MelsaNor", "<b>Hi</b> there").mnuSend.PerformClick()
+                sent = frmSend1 IsNot Nothing
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing)
+        Assert.True(sent, "Send opens the send window")
+        Assert.Empty(IndexRows("Outbox"))
+        Dim row = IndexRows("Sent Items").Single()
+        Assert.Equal("Hello from MelsaNor", row(4))
+        Assert.True(File.Exists(Dir & "Default\Test\Sent Items\" & row(0) & ".eml"))
+        Assert.Equal({"Hello from MelsaNor"}, ServerMail().Values.ToArray())
+    End Sub
+End Class
