@@ -66,7 +66,7 @@ Public Class MailTests
     End Function
 
     Private Function ListSubjects() As String()
-        Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray()
+        Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray()
     End Function
 
     ''' <summary>
@@ -160,5 +160,74 @@ Public Class MailTests
         Assert.Equal("Hello from MelsaNor", row(4))
         Assert.True(File.Exists(Dir & "Default\Test\Sent Items\" & row(0) & ".eml"))
         Assert.Equal({"Hello from MelsaNor"}, ServerMail().Values.ToArray())
+    End Sub
+    <Fact>
+    Public Sub ReceiveClassic_MailSentFromTheProgram_ShowsInTheInboxList()
+        Prepare(1110, "testpass")
+        Mailbox()
+        Dim shown() As String = Nothing, opened As Boolean
+        Run(False,
+            Function()
+                Compose("Round trip", "text").mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing,
+            Function()
+                InvokeRecv(ActiveAccntPos)          ' trial: classic mode (frmReceiveAll)
+                opened = frmReceiveAll1 IsNot Nothing
+                Return True
+            End Function,
+            Function() frmReceiveAll1 Is Nothing,
+            Function()
+                shown = ListSubjects()
+                Return True
+            End Function)
+        Assert.True(opened, "receive opens the receive-all window")
+        Assert.Contains("Round trip", shown)
+        Dim row = IndexRows("Inbox").Single()
+        Assert.Equal("Round trip", row(4))
+        Assert.True(File.Exists(Dir & "Default\Test\Inbox\" & row(0) & ".eml"))
+        Dim uidl As String = ServerMail().Keys.Single()            ' left on the server, its UIDL recorded
+        Assert.Equal(uidl, File.ReadAllText(Dir & "Default\Test\Uidl.ste").Trim())
+    End Sub
+
+    ''' <summary>Preview mode is chosen in the options; a trial start always runs classic, so this runs licensed.</summary>
+    <Fact>
+    Public Sub ReceivePreview_TickedMessageIsDownloadedZippedAndDeleted_TheOtherStays()
+        Prepare(1110, "testpass", "DownMethod", "0", "CompressMethod", "1")
+        Mailbox("Keep on server")
+        Dim listed() As String = Nothing, shown() As String = Nothing
+        Run(True,
+            Function()
+                Compose("Round trip preview", "text").mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing,
+            Function()
+                InvokeRecv(ActiveAccntPos)
+                Return True
+            End Function,
+            Function()
+                If Not frmRecvHeader1.cmdOK.Enabled Then Return False
+                Dim g As DataGridView = frmRecvHeader1.DataGridView1
+                listed = g.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(frmRecvHeader1.colSubject.Index).Value)).OrderBy(Function(x) x).ToArray()
+                For Each r As DataGridViewRow In g.Rows
+                    Dim pick As Boolean = CStr(r.Cells(frmRecvHeader1.colSubject.Index).Value) = "Round trip preview"
+                    r.Cells(frmRecvHeader1.colDownload.Index).Value = pick
+                    r.Cells(frmRecvHeader1.colDelete.Index).Value = pick
+                Next
+                frmRecvHeader1.cmdOK.PerformClick()
+                Return True
+            End Function,
+            Function() frmRecvHeader1 Is Nothing AndAlso frmReceive1 Is Nothing,
+            Function()
+                shown = ListSubjects()
+                Return True
+            End Function)
+        Assert.Equal({"Keep on server", "Round trip preview"}, listed)
+        Assert.Equal({"Round trip preview"}, shown)
+        Dim row = IndexRows("Inbox").Single()
+        Assert.True(File.Exists(Dir & "Default\Test\Inbox\" & row(0) & ".zip"))
+        Assert.Equal({"Keep on server"}, ServerMail().Values.ToArray())
     End Sub
 End Class
