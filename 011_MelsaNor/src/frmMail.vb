@@ -899,7 +899,7 @@ Public Class frmMail
             If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 For i = 0 To OpenFileDialog1.FileNames.GetUpperBound(0)
                     strText = OpenFileDialog1.FileNames(i).ToString
-                    nPos = InStrRev(strText, "\")
+                    nPos = InStrRev(strText, IO.Path.DirectorySeparatorChar)
                     If nPos > 0 Then
                         strText = strText.Substring(nPos, strText.Length - nPos)
                     Else

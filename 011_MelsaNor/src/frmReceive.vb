@@ -339,6 +339,7 @@ Public Class frmReceive
         ' interrupts a connect, login or download in progress.
         AddHandler oClient.OnAuthorized, New EAGetMail.MailClient.OnAuthorizedEventHandler(AddressOf OnAuthorized)
         AddHandler oClient.OnConnected, New EAGetMail.MailClient.OnConnectedEventHandler(AddressOf OnConnected)
+        AddHandler oClient.OnQuit, New EAGetMail.MailClient.OnQuitEventHandler(AddressOf OnQuit)
         AddHandler oClient.OnIdle, New EAGetMail.MailClient.OnIdleEventHandler(AddressOf OnIdle)
         AddHandler oClient.OnSecuring, New EAGetMail.MailClient.OnSecuringEventHandler(AddressOf OnSecuring)
         AddHandler oClient.OnReceivingDataStream, New EAGetMail.MailClient.OnReceivingDataStreamEventHandler(AddressOf OnReceivingDataStream)

@@ -268,6 +268,7 @@ Public Class frmReceiveAll
     End If
     AddHandler oClient.OnAuthorized, AddressOf OnAuthorized
     AddHandler oClient.OnConnected, AddressOf OnConnected
+    AddHandler oClient.OnQuit, AddressOf OnQuit
     AddHandler oClient.OnIdle, AddressOf OnIdle
     AddHandler oClient.OnSecuring, AddressOf OnSecuring
     AddHandler oClient.OnReceivingDataStream, AddressOf OnReceivingDataStream

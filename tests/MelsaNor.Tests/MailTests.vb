@@ -10,6 +10,8 @@ Public Class MailTests
     Private Const ADDR As String = "testuser@localhost"
     Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
     Private Messages As New List(Of String)
+    ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
+    Private OnDialog As Action(Of Form)
 
     ''' <summary>Writes the account (plain account.ini: the program encrypts it) and option files.</summary>
     Private Sub Prepare(ByVal pop3Port As Integer, ByVal password As String, ParamArray options() As String)
@@ -97,11 +99,10 @@ Public Class MailTests
                                     Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
                                     AddHandler closer.Tick, Sub()
                                                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                    If OnDialog IsNot Nothing AndAlso f.Visible Then OnDialog(f)
                                                                     If f.GetType.Name.Contains("MessageBox") Then
-                                                                        SyncLock Messages
-                                                                            For Each c As Control In f.Controls
-                                                                                If c.Text <> "" Then Messages.Add(c.Text)
-                                                                            Next
+                                                                        SyncLock Messages       ' Mono's box draws its text itself
+                                                                            Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
                                                                         End SyncLock
                                                                         f.Close()
                                                                     End If
@@ -229,5 +230,219 @@ Public Class MailTests
         Dim row = IndexRows("Inbox").Single()
         Assert.True(File.Exists(Dir & "Default\Test\Inbox\" & row(0) & ".zip"))
         Assert.Equal({"Keep on server"}, ServerMail().Values.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Archive_RemovesReceivedMailFromTheServer_NotNewMail()
+        Prepare(1110, "testpass")
+        Mailbox("Old mail", "New mail")
+        Dim listed() As String = Nothing
+        Run(False,
+            Function()
+                For Each m In ServerMail().Where(Function(kv) kv.Value = "Old mail")
+                    InsertUidl(m.Key, ActiveAccntPos)          ' received before
+                Next
+                InvokeArchive(ActiveAccntPos)
+                Return True
+            End Function,
+            Function()
+                If Not frmArchiveHeader1.cmdOK.Enabled Then Return False
+                listed = frmArchiveHeader1.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(frmArchiveHeader1.colSubject.Index).Value)).ToArray()
+                frmArchiveHeader1.cmdOK.PerformClick()           ' delete starts ticked
+                Return True
+            End Function,
+            Function() frmArchiveHeader1 Is Nothing AndAlso frmReceive1 Is Nothing)
+        Assert.Equal({"Old mail"}, listed)
+        Assert.Equal({"New mail"}, ServerMail().Values.ToArray())
+        Assert.Empty(IndexRows("Inbox"))
+    End Sub
+
+    ''' <summary>Auto-receive is a licensed option (a trial start turns it off): every RecvAutoMin minutes.</summary>
+    <Fact>
+    Public Sub AutoReceive_TimerReceivesNewMail_AndIsArmedAgain()
+        Prepare(1110, "testpass", "DownMethod", "1", "DownAuto", "1", "DownAutoTime", "1")
+        Mailbox("Auto 1")
+        Dim armed As String = "", again As String = "", seen As Boolean, shown() As String = Nothing
+        Run(True,
+            Function()
+                armed = frmMain1.Timer2RecvAuto.Enabled & "," & frmMain1.Timer2RecvAuto.Interval
+                frmMain1.Timer2RecvAuto.Interval = 200            ' the minute passes
+                Return True
+            End Function,
+            Function()
+                seen = seen Or frmReceiveAll1 IsNot Nothing
+                Return seen AndAlso frmReceiveAll1 Is Nothing
+            End Function,
+            Function()
+                shown = ListSubjects()
+                again = frmMain1.Timer2RecvAuto.Enabled & "," & frmMain1.Timer2RecvAuto.Interval
+                Return True
+            End Function)
+        Assert.Equal("True,60000", armed)
+        Assert.Equal({"Auto 1"}, shown)
+        Assert.Equal("True,60000", again)
+    End Sub
+
+    <Fact>
+    Public Sub AutoReceive_StaysOffInTrial()
+        Prepare(1110, "testpass", "DownMethod", "1", "DownAuto", "1", "DownAutoTime", "1")
+        Dim armed As Boolean = True
+        Run(False, Function()
+                       armed = frmMain1.Timer2RecvAuto.Enabled
+                       Return True
+                   End Function)
+        Assert.False(armed)
+    End Sub
+
+    ''' <summary>Save to Drafts is licensed-only; a saved draft sent from its window leaves Drafts.</summary>
+    <Fact>
+    Public Sub Drafts_SavedWhenLicensed_ThenSentFromTheDraft()
+        Prepare(1110, "testpass")
+        Mailbox()
+        Dim frm As frmMail = Nothing, draft As List(Of String()) = Nothing
+        Run(True,
+            Function()
+                frm = Compose("Draft one", "later")
+                frm.mnuSave.PerformClick()
+                draft = IndexRows("Drafts")
+                frm.mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing)
+        Assert.Equal("Draft one", draft.Single()(4))
+        Assert.Empty(IndexRows("Drafts"))
+        Assert.False(File.Exists(Dir & "Default\Test\Drafts\" & draft.Single()(0) & ".eml"))
+        Assert.Equal("Draft one", IndexRows("Sent Items").Single()(4))
+        Assert.Equal({"Draft one"}, ServerMail().Values.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Drafts_RefusedInTrial()
+        Prepare(1110, "testpass")
+        Run(False, Function()
+                       Compose("No draft", "x").mnuSave.PerformClick()
+                       Return True
+                   End Function)
+        Assert.Empty(IndexRows("Drafts"))
+        Assert.Contains(Messages, Function(m) m.Contains("Trial Version does not allow you to save"))
+    End Sub
+
+    ''' <summary>To completes from the address book's email.ste; the recipients picker fills Cc from it.</summary>
+    <Fact>
+    Public Sub Compose_AddressCompletionAndRecipientPicker_UseTheAddressBook()
+        Prepare(1110, "testpass")
+        Directory.CreateDirectory(Dir & "myaddrbook")
+        File.WriteAllLines(Dir & "myaddrbook\email.ste", {"1,alice@example.com", "2," & ADDR})
+        Dim typed As String = "", cc As String = ""
+        OnDialog = Sub(f)
+                       Dim rp = TryCast(f, frmRecipient)
+                       If rp Is Nothing Then Exit Sub
+                       rp.lstAddr.SelectedItem = "alice@example.com"
+                       rp.cmdCC.PerformClick()
+                       rp.cmdOK.PerformClick()
+                   End Sub
+        Run(False, Function()
+                       Dim frm As New frmMail
+                       frm.SelectAccntPos = ActiveAccntPos
+                       frm.Show()
+                       frm.txtTo.Text = "te"
+                       frm.txtTo.SelectionStart = 2
+                       frm.txtTo.SelectedText = "s"                ' typing the third letter
+                       typed = frm.txtTo.Text
+                       frm.cmdCC.PerformClick()
+                       cc = frm.txtCc.Text
+                       frm.Close()
+                       Return True
+                   End Function)
+        Assert.Equal(ADDR, typed)
+        Assert.Equal("alice@example.com", cc)
+    End Sub
+
+    <Fact>
+    Public Sub ReceiveClassic_WrongPassword_ShowsTheServerError_AndHideCloses()
+        Prepare(1110, "wrongpass")
+        Mailbox("Stays")
+        Dim errText As String = ""
+        Run(False,
+            Function()
+                InvokeRecv(ActiveAccntPos)
+                Return True
+            End Function,
+            Function()
+                If frmReceiveAll1 Is Nothing OrElse frmReceiveAll1.TextBox1.Text = "" Then Return False
+                errText = frmReceiveAll1.TextBox1.Text
+                frmReceiveAll1.cmdHide.PerformClick()
+                Return True
+            End Function,
+            Function() frmReceiveAll1 Is Nothing)
+        Assert.StartsWith("==> Account Name = Test , Server  = 127.0.0.1 response :", errText)
+        Assert.Empty(IndexRows("Inbox"))
+        Assert.Equal({"Stays"}, ServerMail().Values.ToArray())
+    End Sub
+
+    ''' <summary>A send to a server that does not answer: the error is shown and the mail waits in the Outbox.</summary>
+    <Fact>
+    Public Sub Send_ServerNotAnswering_ShowsTheError_AndKeepsTheOutbox()
+        Prepare(1110, "testpass")
+        Dim errText As String = ""
+        Run(False,
+            Function()
+                act_SMTPPort(ActiveAccntPos) = "2599"       ' as if set so in the account settings
+                Compose("Waiting", "x").mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function()
+                If frmSend1 Is Nothing OrElse frmSend1.TextBox1.Text = "" Then Return False
+                errText = frmSend1.TextBox1.Text
+                frmSend1.cmdHide.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing)
+        Assert.StartsWith("==> Account Name = Test , Server  = 127.0.0.1 :", errText)
+        Assert.Equal("Waiting", IndexRows("Outbox").Single()(4))
+        Assert.Empty(IndexRows("Sent Items"))
+    End Sub
+
+    <Fact>
+    Public Sub ReceiveClassic_TrialStopsAfterNineMessages()
+        Prepare(1110, "testpass")
+        Mailbox(Enumerable.Range(1, 10).Select(Function(i) "Mail " & i).ToArray())
+        Run(False,
+            Function()
+                InvokeRecv(ActiveAccntPos)
+                Return True
+            End Function,
+            Function() frmReceiveAll1 Is Nothing AndAlso Messages.Count > 0)
+        Assert.Equal(9, IndexRows("Inbox").Count)
+        Assert.Equal(9, File.ReadAllLines(Dir & "Default\Test\Uidl.ste").Length)
+    End Sub
+
+    ''' <summary>Attach (the file dialog): the trial allows one file; the mail goes out with it.</summary>
+    <Fact>
+    Public Sub Attach_TrialAllowsOneFile_AndTheMailIsSentWithIt()
+        Prepare(1110, "testpass")
+        Mailbox()
+        File.WriteAllText(Dir & "note.txt", "attached text")
+        Dim names() As String = Nothing
+        OnDialog = Sub(f)
+                       If f.GetType.Name <> "DialogForm" Then Exit Sub
+                       Dim all = f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control)))
+                       all.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Dir & "note.txt"
+                       DirectCast(f.AcceptButton, Button).PerformClick()
+                   End Sub
+        Run(False,
+            Function()
+                Dim frm = Compose("With file", "see file")
+                frm.cmdAdd.PerformClick()
+                frm.cmdAdd.PerformClick()
+                names = frm.LVAttach.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                frm.mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing)
+        Assert.Equal({"note.txt"}, names)
+        Assert.Contains(Messages, Function(m) m.Contains("does not allow you to attach more than 1 file"))
+        Assert.Equal("1", IndexRows("Sent Items").Single()(6))
+        Assert.Equal({"With file"}, ServerMail().Values.ToArray())
     End Sub
 End Class
