@@ -220,7 +220,7 @@ Partial Public Class sync
         Dim propInfo1 As ModGeneral.INFOPROPERTIES
         Dim ii As Integer
         Dim item As ListViewItem
-        Dim szMail As String
+        Dim szMail As String = "" ' empty, not Nothing: Mono cannot pass Nothing to a Declare's ByVal String
         Dim szName As String
         Dim bSuccess As Boolean
         Dim nameCol, emailCol As Integer
@@ -266,7 +266,7 @@ Partial Public Class sync
         ' e-mail.
         For szIndex = 1 To UBound(ar)
             Me.Refresh()
-            clearCache()
+            propInfo1 = Nothing
             szBuf = MySplit(ar(szIndex))
             For dwIndex = 0 To UBound(szBuf)
                 If dwIndex = nameCol Then
@@ -451,7 +451,7 @@ err_:
         boolNameExists = NameFound(propInfo0.szName, id, propInfo0.szCategory, Trim(Me.cbCountry.Text))
 
         If Not boolNameExists Then
-            szInfoId = GUID()
+            szInfoId = ModGeneral.GUID()
         Else
             szInfoId = id
         End If

@@ -1,0 +1,32 @@
+' H3: the Outlook Express import lists the address book (AddrBookWab stand-in) and writes the chosen contacts.
+Public Class SyncTests
+    <Fact>
+    Public Sub ImportWritesTheCheckedContactsIntoTheAddressBook()
+        Prepare("Friends,100", "Work,200")
+        File.WriteAllText(Dir & "wab.txt", "Name,E-mail Address" & vbCrLf & "Bob Roy,bob@example.com" & vbCrLf & "Cy Ong" & vbCrLf & "Ann Lee,ann@example.com" & vbCrLf)
+        Environment.SetEnvironmentVariable("WAB_FILE", Dir & "wab.txt")
+        OnGui(Sub()
+                  Dim f As New Global.sync.sync
+                  f.Show()
+                  PumpUntil(Function() f.ListView1.Items.Count > 0)
+                  ' Sorted by name; a row with a name alone keeps no e-mail of the row before it.
+                  Assert.Equal({"Ann Lee|ann@example.com", "Bob Roy|bob@example.com", "Cy Ong|"}, f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text & "|" & i.SubItems(3).Text).ToArray())
+                  f.cbCountry.SelectedItem = "Malaysia"
+                  f.cbCategory.SelectedItem = "Work"
+                  f.ListView1.Items(0).Checked = True
+                  f.ListView1.Items(1).Checked = True
+                  f.btnAdd.PerformClick()
+                  Assert.Equal({"Cy Ong"}, f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray())
+                  f.btnOk.PerformClick()
+              End Sub)
+        Dim names = Lines("name.ste").Select(Function(s) s.Split(","c)).ToArray()
+        Assert.Equal({"Ann Lee", "Bob Roy"}, names.Select(Function(a) a(1)).OrderBy(Function(s) s).ToArray())
+        For Each a In names
+            Dim mail As String = If(a(1) = "Ann Lee", "ann", "bob") & "@example.com"
+            Assert.Contains(a(0) & "," & mail, Lines("email.ste"))
+            Assert.Contains("Malaysia,200," & a(0), Lines("cat.ste"))
+            Assert.Contains("Malaysia," & a(0), Lines("cty.ste"))
+            Assert.Contains("mail=" & mail, Lines("data\" & a(0) & ".b64"))
+        Next
+    End Sub
+End Class
