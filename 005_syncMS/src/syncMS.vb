@@ -464,7 +464,6 @@ L0:
         Dim strCatID, szc, temp, tmp, tmpf As String
         gp = Split(strFolderName, vbCrLf)
 
-        ReDim Preserve gp(UBound(gp) + 1)
         Dim I As Integer
         For I = 0 To UBound(gp) - 1
             temp = gp(I)
@@ -474,7 +473,7 @@ L0:
             ' catExists has closed its reader before this append opens the same file.
             If strCatID = False Then
                 Dim objWriter As New System.IO.StreamWriter(tmp, True)
-                objWriter.WriteLine(Trim(temp) & "," & GUID())
+                objWriter.WriteLine(Trim(temp) & "," & ModGeneral.GUID())
                 objWriter.Close()
             End If
         Next
@@ -761,7 +760,7 @@ L0:
 
 
         If isInfoName = False Then
-            strInfo1 = GUID()
+            strInfo1 = ModGeneral.GUID()
         Else
 
             strInfo1 = szId
