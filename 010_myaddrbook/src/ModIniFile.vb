@@ -195,6 +195,16 @@ Module ModIniFile
             ft.Close()
         End If
 
+        If Not FileExists(Application.StartupPath & "\email" & extensionName) Then
+            ft = New StreamWriter(Application.StartupPath & "\email" & extensionName, True)
+            ft.Close()
+        End If
+
+        If Not FileExists(Application.StartupPath & "\email" & extensionName) Then
+            ft = New StreamWriter(Application.StartupPath & "\email" & extensionName, True)
+            ft.Close()
+        End If
+
         ' common folder for portable myaddrbook (data folder)
         If Not FolderExists(Application.StartupPath & "\data") Then
             Directory.CreateDirectory(Application.StartupPath & "\data\")

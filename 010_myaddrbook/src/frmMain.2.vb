@@ -40,7 +40,7 @@ Partial Public Class frmMain
             MsgBox("Please select one category to duplicate.", MsgBoxStyle.Exclamation, "Warning")
             refreshNode()
             Exit Sub
-        ElseIf Mid(TreeView1.SelectedNode.Text, Len(TreeView1.SelectedNode.Text), 1) <> ")" Then
+        ElseIf TreeView1.SelectedNode.Text = CStr(TreeView1.SelectedNode.Tag) Then
             MsgBox("There is no contact in category named: " & TreeView1.SelectedNode.Text & vbCrLf & "Please select another category to duplicate.")
             Exit Sub
         End If

@@ -70,8 +70,8 @@ Partial Public Class frmUpdateCat2
         stTR = Nothing
 
 
-        ' Append mode keeps anything already in the temp file ahead of these lines.
-        stTWratch = New System.IO.StreamWriter(stTempFile, True)
+        System.IO.Directory.CreateDirectory(Application.StartupPath & "\temp")
+        stTWratch = New System.IO.StreamWriter(stTempFile, False)
         'Update The CatID selected by user
         For iIndex2 = 1 To stCategoryID.GetUpperBound(0)
             ' Every line with a matching id gets the new name. Other lines are rewritten without

@@ -5,6 +5,7 @@ Imports System.IO
 Public Class frmedittask
     Inherits System.Windows.Forms.Form
     Dim propOriginal As INFOPROPERTIES1
+    Dim bShown As Boolean
 
 #Region " Windows Form Designer generated code "
 
@@ -139,7 +140,7 @@ Public Class frmedittask
         End If
         ' The contact file goes to temp under the contact ID; copyTempFile later moves it to
         ' data\<id>.b64.
-        temp_file = New StreamWriter(file, True)
+        temp_file = New StreamWriter(file, False)
         temp_file.WriteLine("[Setting]")
         temp_file.WriteLine("infoid=" & szCode)
         temp_file.WriteLine("infoname=" & FilterString(txtName.Text))
@@ -235,7 +236,7 @@ Err:
         End While
         reader.Close()
         reader = Nothing
-        file_write = New StreamWriter(opath, True)
+        file_write = New StreamWriter(opath, False)
 
         Dim i As Integer
 
@@ -299,7 +300,7 @@ err:
         reader.Close()
         reader = Nothing
 
-        file_write = New StreamWriter(opath, True)
+        file_write = New StreamWriter(opath, False)
 
         For i = 1 To ArCtry_code.GetUpperBound(0)
             If ArCtry_code(i) = szCode Then
@@ -353,7 +354,7 @@ err:
         reader.Close()
         reader = Nothing
 
-        file_write = New StreamWriter(opath, True)
+        file_write = New StreamWriter(opath, False)
 
         Dim i As Integer
         For i = 1 To ArCat_code.GetUpperBound(0)
@@ -411,7 +412,7 @@ err:
         reader = Nothing
 
 
-        file_write = New StreamWriter(opath, True)
+        file_write = New StreamWriter(opath, False)
 
         Dim i As Integer
         For i = 1 To ArCat_id.GetUpperBound(0)
@@ -474,11 +475,14 @@ err:
 
 
     ''' <summary>
-    ''' Activated fires again each time the form regains focus, so these lines reload propInfo over
-    ''' whatever is in the fields. It runs after Load has filled both lists; with DropDownList,
+    ''' Activated fires again each time the form regains focus (and not at all where no window
+    ''' manager gives focus, hence Shown too); the fields are filled from propInfo on the first only,
+    ''' so the user's edits stay. It runs after Load has filled both lists; with DropDownList,
     ''' setting Text only selects an item already present.
     ''' </summary>
-    Private Sub frmedittask_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmedittask_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
+        If bShown Then Exit Sub
+        bShown = True
 
         txtName.Text = propInfo.szName
 

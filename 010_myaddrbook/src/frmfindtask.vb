@@ -59,7 +59,7 @@ Public Class frmfindtask
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         ' Requires a node to be selected in the main tree. The index is captured before
         ' refreshNode runs.
-        lastSelect = mainFrmMain.TreeView1.SelectedNode.Index
+        If mainFrmMain.TreeView1.SelectedNode IsNot Nothing Then lastSelect = mainFrmMain.TreeView1.SelectedNode.Index
         mainFrmMain.refreshNode()
         Me.Close()
     End Sub
@@ -911,8 +911,8 @@ Public Class frmfindtask
     End Sub
     ''' <summary>
     ''' For each selected contact, looks for a different contact (different ID) with the same name,
-    ''' ignoring case, that is already in category strCategoryID with the same country as the
-    ''' selected contact's own country. Such contacts go into the parallel lists strNewNameRow,
+    ''' ignoring case, that is already in category strCategoryID and in the target country
+    ''' Find_strCountry. Such contacts go into the parallel lists strNewNameRow,
     ''' strNewIDRow and strOldIDRow; all others go into strSameIDRow. Every list ends with vbCrLf.
     ''' </summary>
     Private Function NameFoundExists(ByVal strTName As String, ByVal strTCat As String, _
@@ -938,7 +938,7 @@ Public Class frmfindtask
                         For i = 0 To UBound(ArCat_ID)
                             If TrimQuotes(ArCat_ID(i)) = strFoundID Then
                                 If TrimQuotes(ArCat_Cat(i)) = strCategoryID Then
-                                    If TrimQuotes(ArCat_Cty(i)) = TrimQuotes(strCty(j)) Then
+                                    If TrimQuotes(ArCat_Cty(i)) = Find_strCountry Then
                                         strNewNameRow = strNewNameRow & strN(j) & vbCrLf
                                         strNewIDRow = strNewIDRow & strID(j) & vbCrLf
                                         strOldIDRow = strOldIDRow & TrimQuotes(ArCat_ID(i)) & vbCrLf

@@ -4,37 +4,14 @@ Imports System.Threading
 ' index and data files the test writes; the steps run on the program's thread by a timer. Message
 ' boxes are closed and their text kept in Messages.
 Public Class StartTests
-    Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly Messages As New List(Of String)
-
-    ''' <summary>Fresh data files: contacts given as "id,name,country,catID".</summary>
-    Private Sub Prepare(ParamArray contacts() As String)
-        For Each f In {"setting.ini", "category.ste", "cat.ste", "cty.ste", "name.ste", "email.ste", "country.ste", "FormSize.ste"}
-            File.Delete(Dir & f)
-        Next
-        If Directory.Exists(Dir & "data") Then Directory.Delete(Dir & "data", True)
-        Directory.CreateDirectory(Dir & "data")
-        For Each c In contacts
-            Dim a() As String = c.Split(","c)
-            File.AppendAllText(Dir & "cat.ste", a(2) & "," & a(3) & "," & a(0) & vbCrLf)
-            File.AppendAllText(Dir & "name.ste", a(0) & "," & a(1) & vbCrLf)
-            File.WriteAllText(Dir & "data\" & a(0) & ".b64", "[Setting]" & vbCrLf & "infoid=" & a(0) & vbCrLf & "infoname=" & a(1) & vbCrLf &
-                "country=" & a(2) & vbCrLf & "category=" & a(3) & vbCrLf & "mail=" & a(0) & "@example.org" & vbCrLf)
-        Next
-    End Sub
-
-    Private Function OpenForm(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
-    End Function
-
     ''' <summary>
-    ''' Runs ModGeneral.Main on an STA thread, which must be the first to touch the program's forms:
-    ''' Mono posts the quit of Application.Exit to the thread that first used WinForms and the steps in turn on it (a step returns True when
+    ''' Runs ModGeneral.Main on the tests' GUI thread (Gui.vb), the one that touches the program's forms:
+    ''' Mono posts the quit of Application.Exit to the thread that first used WinForms; and the steps in turn on it (a step returns True when
     ''' done); returns once Main has returned, or fails after a minute.
     ''' </summary>
     Private Sub Run(ParamArray steps() As Func(Of Boolean))
         Dim err As Exception = Nothing, stepNo As Integer = 0
-        Dim t As New Thread(Sub()
+        Dim ended As Boolean = RunOnThread(Sub()
                                 Dim tm As New System.Windows.Forms.Timer With {.Interval = 250}
                                 AddHandler tm.Tick, Sub()
                                                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -57,10 +34,8 @@ Public Class StartTests
                                 AddHandler Application.Idle, starter        ' once the message loop runs
                                 ModGeneral.Main()
                                 tm.Stop()
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        Assert.True(t.Join(60000), "the program did not end; step " & stepNo)
+                            End Sub, 60000)
+        Assert.True(ended, "the program did not end; step " & stepNo)
         If err IsNot Nothing Then Throw New Exception(err.ToString())
         Assert.Equal(steps.Length, stepNo)
     End Sub
