@@ -186,12 +186,13 @@ Partial Public Class frmMain
     End Sub
     ''' <summary>
     ''' Blocks the UI thread until the helper exits, so the caller's refreshNode sees what the
-    ''' helper wrote. Any error is skipped under On Error Resume Next.
+    ''' helper wrote. Any error is skipped under On Error Resume Next. The path goes with the
+    ''' platform's separator (Mono takes the helper's base folder from it).
     ''' </summary>
     Private Sub FileExecuteTilFinishLocal(ByVal FilePath As String)
         On Error Resume Next
         Dim objProcess As Process = Nothing
-        objProcess = Process.Start(FilePath)
+        objProcess = Process.Start(Replace(FilePath, "\", System.IO.Path.DirectorySeparatorChar))
         objProcess.WaitForExit()
         If Not objProcess Is Nothing Then
             objProcess.Close()
