@@ -42,6 +42,7 @@ Partial Public Class frmMain
             Exit Sub
         ElseIf TreeView1.SelectedNode.Text = CStr(TreeView1.SelectedNode.Tag) Then
             MsgBox("There is no contact in category named: " & TreeView1.SelectedNode.Text & vbCrLf & "Please select another category to duplicate.")
+            refreshNode()
             Exit Sub
         End If
         Dim m_strCat As String = CStr(TreeView1.SelectedNode.Tag)
