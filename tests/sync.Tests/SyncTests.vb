@@ -29,4 +29,30 @@ Public Class SyncTests
             Assert.Contains("mail=" & mail, Lines("data\" & a(0) & ".b64"))
         Next
     End Sub
+
+    <Fact>
+    Public Sub ImportOfAKnownNameInItsCategoryUpdatesThatContact()
+        Prepare("Friends,100", "Work,200")
+        File.WriteAllText(Dir & "name.ste", "7,Ann Lee" & vbCrLf)
+        File.WriteAllText(Dir & "email.ste", "7,old@example.com" & vbCrLf)
+        File.WriteAllText(Dir & "cat.ste", "Malaysia,200,7" & vbCrLf)
+        File.WriteAllText(Dir & "cty.ste", "Malaysia,7" & vbCrLf)
+        File.WriteAllText(Dir & "data\7.b64", "[Setting]" & vbCrLf & "infoid=7" & vbCrLf & "infoname=Ann Lee" & vbCrLf & "mail=old@example.com" & vbCrLf)
+        File.WriteAllText(Dir & "wab.txt", "Name,E-mail Address" & vbCrLf & "Ann Lee,ann@example.com" & vbCrLf)
+        Environment.SetEnvironmentVariable("WAB_FILE", Dir & "wab.txt")
+        OnGui(Sub()
+                  Dim f As New Global.sync.sync
+                  f.Show()
+                  PumpUntil(Function() f.ListView1.Items.Count > 0)
+                  f.cbCountry.SelectedItem = "Malaysia"
+                  f.cbCategory.SelectedItem = "Work"
+                  f.ListView1.Items(0).Checked = True
+                  f.btnAdd.PerformClick()
+                  f.btnOk.PerformClick()
+              End Sub)
+        Assert.Equal({"7,Ann Lee"}, Lines("name.ste"))
+        Assert.Equal({"7,ann@example.com"}, Lines("email.ste"))
+        Assert.Equal({"Malaysia,200,7"}, Lines("cat.ste"))
+        Assert.Contains("mail=ann@example.com", Lines("data\7.b64"))
+    End Sub
 End Class
