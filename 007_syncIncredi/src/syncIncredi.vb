@@ -89,7 +89,6 @@ Public Class syncIncredi
         Dim iCity As Integer
         Dim iCity2 As String
         Dim iState As String
-        Dim propInfo As INFOPROPERTIES
         Dim szAddress1 As String
         Dim szAddress2 As String
         Dim szPostCode As String
@@ -143,7 +142,7 @@ Public Class syncIncredi
                         propInfo.szName = arInfo(x)
                     End If
 
-                    If x = iFaxNo Then
+                    If x = iEmail Then
                         propInfo.szMail = arInfo(x)
                     End If
 
@@ -159,26 +158,26 @@ Public Class syncIncredi
                         propInfo.szMobile = arInfo(x)
                     End If
 
-                    If x = iCompany Then
+                    If x = iFaxNo Then
                         propInfo.szFaxNo = arInfo(x)
                     End If
 
-                    If x = iTelHome Then
+                    If x = iCompany Then
                         propInfo.szCompany = arInfo(x)
                     End If
 
-                    If x = iTelHome2 Then
+                    If x = iJobtitle Then
                         propInfo.szDesignation = arInfo(x)
                     End If
 
-                    If x = iEmail Then
+                    If x = iPostcode Then
                         szPostCode = arInfo(x)
                         If szPostCode <> "" Then
                             szPostCode = szPostCode
                         End If
                     End If
 
-                    If x = iNotes Then
+                    If x = iCity Then
                         szCity = arInfo(x)
                         If szCity <> "" Then
                             szCity = szCity
@@ -214,10 +213,10 @@ Public Class syncIncredi
                     ' Main St" and the others empty, it ends as "Springfield,1 Main St.".
                     propInfo.szAddr = Trim(szPostCode & szCity & szCity2 & szAddress1 & szState)
 
-                    If x = iJobtitle Then
+                    If x = iNotes Then
                         propInfo.szNotes = modGeneral.FilterString(arInfo(x))
                         If Trim(arInfo(x)) <> "" Then
-                            propInfo.szNotes = Trim(arInfo(x)) & "."
+                            propInfo.szNotes = Trim(propInfo.szNotes) & "."
                         End If
                     End If
 

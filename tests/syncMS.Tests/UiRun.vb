@@ -1,8 +1,11 @@
 Imports System.Threading
 
 ' Runs a program's form on its own STA thread: start shows it (or runs its Main), then each step runs
-' in turn until it answers True. A timer on that thread closes every message box and keeps its texts.
+' in turn until it answers True. A timer on that thread closes every message box and keeps its texts,
+' and hands every open file dialog to OnDialog.
 Module UiRun
+    Public OnDialog As Action(Of Form)
+
     Public Function Run(ByVal start As Action, ParamArray steps() As Func(Of Boolean)) As List(Of String)
         Dim messages As New List(Of String), err As Exception = Nothing, stepNo As Integer = 0
         Dim t As New Thread(Sub()
@@ -12,6 +15,8 @@ Module UiRun
                                                             If f.GetType.Name.Contains("MessageBox") Then
                                                                 messages.AddRange(f.GetType.GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f))).Where(Function(s) s <> ""))
                                                                 f.Close()
+                                                            ElseIf f.GetType.Name = "DialogForm" AndAlso OnDialog IsNot Nothing Then
+                                                                OnDialog(f)
                                                             End If
                                                         Next
                                                     End Sub
