@@ -19,6 +19,12 @@ Public Class Form1
 
     Private ProgressVal As Integer
 
+    ' The old book's cat.dat, name.dat and category.dat entries and the country table, from index 1.
+    Dim oldArCat_Cty(), oldArCat_CatID(), oldarCat_infoID() As String
+    Dim oldArName_Name(), oldArName_ID() As String
+    Dim oldArCategory_Name(), oldArCategory_ID() As String
+    Dim ArCountry_Name(), ArCountry_ID() As String
+
     ''' <summary>
     ''' Windows Forms needs the UI thread in single-threaded apartment mode.
     ''' </summary>
@@ -412,8 +418,8 @@ exitFunc:
     End Function
 
     ''' <summary>
-    ''' The country table sits beside the program, with the name in the first field and the ID in
-    ''' the second.
+    ''' The country table sits beside the program, one name a line as WriteCountryFile writes it; a
+    ''' country's ID is its line number from 1.
     ''' </summary>
     Public Function loadCountryArray()
         Dim strArFile As String
@@ -433,15 +439,14 @@ exitFunc:
         sReader = New IO.StreamReader(strArFile)
         Do While sReader.Peek <> -1
             tempStr = sReader.ReadLine
-            textArray = Split(tempStr, ",")
-            If textArray.GetUpperBound(0) > 0 Then
+            If Trim(tempStr) <> "" Then
                 ArTempLength = ArTempLength + 1
 
                 ReDim Preserve ArCountry_Name(ArTempLength)
                 ReDim Preserve ArCountry_ID(ArTempLength)
 
-                ArCountry_Name(ArTempLength) = TrimQuotes(textArray(0))
-                ArCountry_ID(ArTempLength) = TrimQuotes(textArray(1))
+                ArCountry_Name(ArTempLength) = Trim(tempStr)
+                ArCountry_ID(ArTempLength) = CStr(ArTempLength)
             End If
         Loop
         sReader.Close()
