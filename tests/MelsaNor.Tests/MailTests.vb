@@ -445,4 +445,22 @@ Public Class MailTests
         Assert.Equal("1", IndexRows("Sent Items").Single()(6))
         Assert.Equal({"With file"}, ServerMail().Values.ToArray())
     End Sub
+
+    ''' <summary>The account's filter rule (subject contains "project" goes to Work) picks the folder.</summary>
+    <Fact>
+    Public Sub ReceiveClassic_FilterRulePutsMailInItsFolder()
+        Prepare(1110, "testpass")
+        Directory.CreateDirectory(Dir & "Default\Test")
+        File.WriteAllText(Dir & "Default\Test\Folder.ste", "Work" & vbCrLf)
+        File.WriteAllText(Dir & "Default\Test\MsgFilterDetail.ste", "1<~|!>1<~|!>0<~|!>Work<~|!>project" & vbCrLf)
+        Mailbox("The project plan", "Lunch")
+        Run(False,
+            Function()
+                InvokeRecv(ActiveAccntPos)
+                Return True
+            End Function,
+            Function() frmReceiveAll1 Is Nothing)
+        Assert.Equal({"The project plan"}, IndexRows("Work").Select(Function(r) r(4)).ToArray())
+        Assert.Equal({"Lunch"}, IndexRows("Inbox").Select(Function(r) r(4)).ToArray())
+    End Sub
 End Class
