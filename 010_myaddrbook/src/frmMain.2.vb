@@ -524,6 +524,7 @@ NextOne:
             Else
                 szCategory = Trim(CStr(mainFrmMain.TreeView1.SelectedNode.Tag))
             End If
+            clearCache()                                ' no fields left from the last contact loaded
             propInfo.szCategory = findCatID(szCategory)
             propInfo.dwCountry = cbCountry.Text
             Dim BFrm As New frmaddtask

@@ -3,6 +3,7 @@ Public Class ContactTests
     <Fact>
     Public Sub NewEditAndDeleteContactsKeepDataAndIndexFilesInStep()
         Prepare("21,Ann Lee,Malaysia,000002", "22,Bob Tan,Malaysia,000002")
+        File.Delete(Dir & "email.ste")                                   ' as before a first start
         Dim newId As String = Nothing
         ' Contact > New on "My Family": Save with no name is refused, then the contact is saved.
         OnGui(Sub()
@@ -44,7 +45,7 @@ Public Class ContactTests
                   Assert.Equal({"Bob Tan|bob@example.org"}, Listed())          ' the category it was saved into
                   Assert.Equal({"My Family (2)", "My Business (1)"}, Tree().Skip(1).Take(2).ToArray())
               End Sub)
-        Assert.Equal({"21,21@example.org", "22,bob@example.org", newId & ",eve@example.org"}, Lines("email.ste"))
+        Assert.Equal({newId & ",eve@example.org", "22,bob@example.org"}, Lines("email.ste"))
         Assert.Contains("Malaysia,000003,22", Lines("cat.ste"))
         Assert.Contains("mail=bob@example.org", Lines("data\22.b64"))
 

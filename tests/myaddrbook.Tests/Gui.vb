@@ -24,11 +24,15 @@ Public Module Gui
         Return t
     End Function
 
-    ''' <summary>Runs a on the GUI thread; False when it has not ended within ms.</summary>
+    ''' <summary>
+    ''' Runs a on the GUI thread; False when it has not ended within ms. A quit left by an earlier
+    ''' Application.Exit is taken off the queue first, or it would end the next modal dialog at once.
+    ''' </summary>
     Public Function RunOnThread(a As Action, ms As Integer) As Boolean
         Dim done As New ManualResetEventSlim()
         Work.Add(Sub()
                      Try
+                         Application.DoEvents()
                          a()
                      Finally
                          done.Set()
@@ -40,9 +44,8 @@ Public Module Gui
     ''' <summary>Runs body on the GUI thread with the dialog timer; fails after a minute.</summary>
     Public Sub OnGui(body As Action, ParamArray answers() As Func(Of Form, Boolean))
         Dim err As Exception = Nothing
-        Dim done As New ManualResetEventSlim()
         Dim pending As New List(Of Func(Of Form, Boolean))(answers)
-        Work.Add(Sub()
+        Dim ended As Boolean = RunOnThread(Sub()
                      Dim busy As Boolean, seen As New HashSet(Of Form)
                      Dim tmBox As New System.Windows.Forms.Timer With {.Interval = 100}
                      AddHandler tmBox.Tick, Sub()
@@ -79,9 +82,8 @@ Public Module Gui
                      End Try
                      tm.Dispose()
                      tmBox.Dispose()
-                     done.Set()
-                 End Sub)
-        Assert.True(done.Wait(60000), "the GUI steps did not end")
+                 End Sub, 60000)
+        Assert.True(ended, "the GUI steps did not end")
         If err IsNot Nothing Then Throw New Exception(err.ToString())
         Assert.Empty(pending)
     End Sub
