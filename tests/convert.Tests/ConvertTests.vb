@@ -21,8 +21,8 @@ Public Class ConvertTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete("/:/Program", True)
-        Directory.Delete("/:/MelsaNorProgram", True)
+        Directory.Delete(OldBook, True)
+        Directory.Delete(NewBook, True)
     End Sub
 
     <Fact>

@@ -74,4 +74,36 @@ Public Class ImportTests
             Assert.Contains(kv, rec)
         Next
     End Sub
+
+    ''' <summary>A7: myaddrbook's Synchronize > Import > Incredible runs syncIncredi.exe, waits, then shows the new contacts.</summary>
+    <Fact>
+    Public Sub ImportFromTheAddressBookRunsSyncIncrediAndShowsTheNewContacts()
+        File.WriteAllLines(Csv, {Line(3, "Name"), Line(3, "Ann Lee", 9, "ann@example.org"), Line(3, "Bob Tan", 9, "bob@example.org")})
+        Dim tree() As String = Nothing
+        Dim gui = Threading.Tasks.Task.Run(Sub() UiRun.Run(Sub()
+                                                               CheckINI()
+                                                               mainFrmMain = New frmMain
+                                                               mainFrmMain.Show()
+                                                               mainFrmMain.mnuImportIncredi.PerformClick()
+                                                               tree = mainFrmMain.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                                               mainFrmMain.Close()
+                                                           End Sub))
+        ' The user names the file, picks the first category (sorted), selects all rows, adds them, presses Ok
+        ' and closes the message.
+        FindWindow("Open")
+        XDo("mousemove 640 512")
+        XDo("type --delay 20 " & Csv)
+        Keys("Return")
+        Dim cat As String = FindWindow("Category")
+        Click(cat, 2.0, 0.5)
+        Click(cat, 2.0, 1.33)
+        Click(FindWindow("Select All Items"), 0.1, 0.5)
+        Click(FindWindow("Add Item"), 0.5, 0.5)
+        Click(FindWindow("Ok"), 0.5, 0.5)
+        XDo("mousemove 640 512")
+        Keys("Return")
+        Assert.True(gui.Wait(30000), "the import did not end")
+        Assert.Equal({"My Friend(s)", "My Family (2)"}, tree)
+        Assert.Equal(2, File.ReadAllLines(Dir & "name.ste").Length)
+    End Sub
 End Class

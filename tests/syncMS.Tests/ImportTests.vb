@@ -96,4 +96,29 @@ Public Class ImportTests
         Assert.Contains("company=Acme", rec)
         Assert.Empty(Directory.GetFiles(Dir & "temp"))
     End Sub
+
+    ''' <summary>A7: myaddrbook's Synchronize > Import > MS Outlook runs syncMS.exe, waits, then shows the new category.</summary>
+    <Fact>
+    Public Sub ImportFromTheAddressBookRunsSyncMSAndShowsTheNewContacts()
+        AddContact("Contacts", "b.vcf", "FN:Bob Tan", "EMAIL:bob@example.org")
+        Dim tree() As String = Nothing
+        Dim gui = Threading.Tasks.Task.Run(Sub() UiRun.Run(Sub()
+                                                               CheckINI()
+                                                               mainFrmMain = New frmMain
+                                                               mainFrmMain.Show()
+                                                               mainFrmMain.mnuImportMSO.PerformClick()
+                                                               tree = mainFrmMain.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                                               mainFrmMain.Close()
+                                                           End Sub))
+        ' The user selects all rows, adds them, presses Ok and closes the message.
+        Dim w As String = FindWindow("Import Microsoft Outlook Address")
+        Click(w, 0.027, 0.462)
+        Click(w, 0.873, 0.462)
+        Click(w, 0.782, 0.957)
+        XDo("mousemove 640 512")
+        Keys("Return")
+        Assert.True(gui.Wait(30000), "the import did not end")
+        Assert.Equal({"Contacts (2)"}, tree)
+        Assert.Equal(2, File.ReadAllLines(Dir & "name.ste").Length)
+    End Sub
 End Class
