@@ -1,0 +1,176 @@
+Imports MelsaNor
+
+' Passphrase, accounts, account test, options, language, skin, help and licence dialogs (M2-M4,
+' M20-M22), run from the login or the main window on the shared UI thread. A timer takes one
+' step a tick; a step opens a modal window with Click (posted), so the next steps run inside it.
+' Message boxes are answered (Answer: OK/Yes when True) and their text kept in Messages.
+Public Class SettingsTests
+    Private Const PASS As String = "passphrase1"
+    Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Private Messages As New List(Of String)
+    Private Answer As Boolean
+
+    Private Shared Sub Click(ByVal c As Control)
+        c.BeginInvoke(New Action(AddressOf DirectCast(c, Button).PerformClick))
+    End Sub
+
+    Private Shared Sub Click(ByVal m As MenuItem)
+        frmMain1.BeginInvoke(New Action(AddressOf m.PerformClick))
+    End Sub
+
+    Private Shared Function Open(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Function Key(ByVal p As String) As String
+        Return New frmLogin().SECERT_KEY & p
+    End Function
+
+    ''' <summary>A fresh Default folder holding one account (plain account.ini: the login encrypts it).</summary>
+    Private Sub Prepare(ByVal ParamArray accts() As String)
+        If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
+        Directory.CreateDirectory(Dir & "Default")
+        Dim ini As New List(Of String) From {"[NoOfAccnt]", "NoOfAccnt=" & accts.Length}
+        For i As Integer = 0 To accts.Length - 1
+            Dim a As String = accts(i)
+            ini.AddRange({"[Accnt" & i + 1 & "]", "Name=" & a, "[" & a & "From]", "Name=Test User", "Email=testuser@localhost",
+                "[" & a & "Logon]", "Username=testuser", "Password=testpass", "[" & a & "Receive]", "Server=127.0.0.1", "Port=1110",
+                "LeaveMail=1", "[" & a & "Send]", "Server=127.0.0.1", "Port=2525", "LogonPOP=1"})
+        Next
+        File.WriteAllLines(Dir & "Default\account.ini", ini)
+        File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(Key(PASS)) & vbCrLf)
+        Messages.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' On the UI thread: Sub Main's trial steps, then start (default: log in to the main window),
+    ''' then each step on a timer tick until it answers True; closes what stays open (max 120 s).
+    ''' </summary>
+    Private Sub Run(ByVal start As Action, ParamArray steps() As Func(Of Boolean))
+        Dim stepNo As Integer = 0
+        Dim ok As Boolean = UiThread.Run(
+            Sub()
+                frmMain1 = Nothing
+                ModIniFile.CheckINI()
+                szLangid = ModIniFile.GetLanguage
+                szCharset = ModIniFile.GetCharset()
+                InitLicense()
+                InitLibraryA()
+                szUserName = "User"
+                boolTrial = True
+                ModOEM.LoadOEMData()
+                ProgramRunPath = Application.StartupPath
+                UserFolder = "Default"
+                If start Is Nothing Then
+                    Dim login As New frmLogin
+                    login.Show()
+                    login.txtpass.Text = PASS
+                    login.cmdOK.PerformClick()
+                    stepNo = -1
+                Else
+                    start()
+                End If
+                Dim tm As New System.Windows.Forms.Timer With {.Interval = 250}
+                AddHandler tm.Tick, Sub()
+                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                            If f.GetType.Name.Contains("MessageBox") Then
+                                                Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK" OrElse x.Text.Replace("&", "") = "Yes")
+                                                If Answer AndAlso b IsNot Nothing Then b.PerformClick() Else f.Close()
+                                            End If
+                                        Next
+                                        If stepNo = -1 Then
+                                            If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
+                                        ElseIf stepNo < steps.Length Then
+                                            If steps(stepNo)() Then stepNo += 1
+                                        End If
+                                    End Sub
+                tm.Start()
+                Dim deadline As Date = Now.AddSeconds(120)
+                Do While Now < deadline AndAlso stepNo < steps.Length
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                Loop
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
+                    If Not f.IsDisposed AndAlso f IsNot frmMain1 Then f.Close()
+                Next
+                If frmMain1 IsNot Nothing Then frmMain1.Close()
+                Do While Now < deadline.AddSeconds(10) AndAlso frmMain1 IsNot Nothing AndAlso Not frmMain1.IsDisposed
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                Loop
+                tm.Stop()
+                Application.DoEvents()
+            End Sub, 150000)
+        Assert.True(ok AndAlso stepNo = steps.Length, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
+    End Sub
+
+    Private Function Decrypt(ByVal stp As String, ByVal keyText As String) As String
+        Dim outFile As String = stp & ".chk"
+        If File.Exists(outFile) Then File.Delete(outFile)
+        Call New clsEncDecString().DecryptFile128Bit(stp, outFile, keyText)
+        If Not File.Exists(outFile) Then Return ""
+        Dim s As String = File.ReadAllText(outFile)
+        File.Delete(outFile)
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub Passphrase_Change_ReencryptsAccountLogonAndMail_AndReset_DeletesUserData()
+        Prepare("Test")
+        Dim c As New clsEncDecString, ini As String = File.ReadAllText(Dir & "Default\account.ini")
+        c.EncryptFile128Bit(Dir & "Default\account.ini", Dir & "Default\account.stp", Key(PASS))
+        File.Delete(Dir & "Default\account.ini")
+        Directory.CreateDirectory(Dir & "Default\Test\Inbox")
+        File.WriteAllText(Dir & "Default\Test\logonsmtp.ini", "[LogonSMTP]" & vbCrLf & "AccountName=other" & vbCrLf)
+        c.EncryptFile128Bit(Dir & "Default\Test\logonsmtp.ini", Dir & "Default\Test\logonsmtp.stp", Key(PASS))
+        File.Delete(Dir & "Default\Test\logonsmtp.ini")
+        File.WriteAllText(Dir & "Default\Test\Inbox\m1.eml", "Subject: kept" & vbCrLf & vbCrLf & "body")
+        Assert.True(zipfile(Dir & "Default\Test\Inbox\m1.eml", PASS))
+        File.Delete(Dir & "Default\Test\Inbox\m1.eml")
+        Dim login As frmLogin = Nothing, afterChange As String = "", resetOk As Boolean
+        Dim acct As String = "", logon As String = "", zipOld As Integer, zipNew As Integer
+        Run(Sub()
+                login = New frmLogin
+                login.Show()
+            End Sub,
+            Function()
+                login.Command1.PerformClick()          ' "change passphrase"
+                login.txtPass2.Text = "wrongpass9" : login.txtPass3.Text = "newphrase2" : login.txtPass4.Text = "newphrase2"
+                Click(login.cmdApply2)
+                Return True
+            End Function,
+            Function()
+                If Messages.Count = 0 Then Return False
+                login.txtPass2.Text = PASS
+                Click(login.cmdApply2)
+                Return True
+            End Function,
+            Function() Messages.Count > 1 AndAlso login.Panel1.Visible,
+            Function()
+                afterChange = File.ReadAllText(Dir & "bp.ste").Trim()
+                acct = Decrypt(Dir & "Default\account.stp", Key("newphrase2"))
+                logon = Decrypt(Dir & "Default\Test\logonsmtp.stp", Key("newphrase2"))
+                zipOld = extractfile(Dir & "Default\Test\Inbox\m1.zip", PASS)
+                zipNew = extractfile(Dir & "Default\Test\Inbox\m1.zip", "newphrase2")
+                login.Command1.PerformClick()          ' a new passphrase clears the user data
+                login.tabControl1.SelectedIndex = 1
+                login.txtpass0.Text = "thirdpass3" : login.txtpass1.Text = "thirdpass3"
+                Answer = True
+                Click(login.cmdApply)
+                Return True
+            End Function,
+            Function()
+                resetOk = Not Directory.Exists(Dir & "Default")
+                Return resetOk OrElse Messages.Count > 3
+            End Function)
+        Answer = False
+        Assert.Equal(DigestStrToHexStr(Key("newphrase2")), afterChange)
+        Assert.Equal(ini, acct)
+        Assert.Contains("AccountName=other", logon)
+        Assert.NotEqual(1, zipOld)
+        Assert.Equal(1, zipNew)
+        Assert.True(resetOk, String.Join(" | ", Messages))
+        Assert.Equal(DigestStrToHexStr(Key("thirdpass3")), File.ReadAllText(Dir & "bp.ste").Trim())
+    End Sub
+End Class
