@@ -73,12 +73,12 @@ Public Class MailTests
 
     ''' <summary>
     ''' Logs in through frmLogin (trial unless licensed is set), waits for the main window, runs the
-    ''' steps in turn (a step returns True when done) and closes the main window. The loop is pumped
-    ''' here: Mono posts Application.ExitThread's quit to the first thread that made a window.
+    ''' steps in turn (a step returns True when done) and closes the main window, on the tests' UI
+    ''' thread. The loop is pumped here, so it does not wait for Application.ExitThread's quit.
     ''' </summary>
     Private Sub Run(ByVal licensed As Boolean, ParamArray steps() As Func(Of Boolean))
         Dim err As Exception = Nothing, stepNo As Integer = -1
-        Dim t As New Thread(Sub()
+        Dim ran As Boolean = UiThread.Run(Sub()
                                 Try
                                     frmMain1 = Nothing
                                     ModIniFile.CheckINI()
@@ -124,12 +124,9 @@ Public Class MailTests
                                 Catch ex As Exception
                                     err = ex
                                 End Try
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
+                            End Sub, 110000)
         If err IsNot Nothing Then Throw New Exception("UI thread failed at step " & stepNo & ": " & err.ToString(), err)
-        Assert.True(stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
+        Assert.True(ran AndAlso stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
     End Sub
 
     ''' <summary>New mail from the toolbar: frmMail for the active account, filled in and sent (menu Send).</summary>
@@ -462,5 +459,37 @@ Public Class MailTests
             Function() frmReceiveAll1 Is Nothing)
         Assert.Equal({"The project plan"}, IndexRows("Work").Select(Function(r) r(4)).ToArray())
         Assert.Equal({"Lunch"}, IndexRows("Inbox").Select(Function(r) r(4)).ToArray())
+    End Sub
+
+    ''' <summary>A POP3 server that accepts and never answers: Stop ends the wait, the error shows, Hide closes.</summary>
+    <Fact>
+    Public Sub ReceiveClassic_ServerNotAnswering_StopEndsIt_AndHideCloses()
+        Dim mute As New System.Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        mute.Start()
+        Prepare(CType(mute.LocalEndpoint, Net.IPEndPoint).Port, "testpass")
+        Dim errText As String = "", started As Date
+        Try
+            Run(False,
+                Function()
+                    InvokeRecv(ActiveAccntPos)
+                    started = Now
+                    Return True
+                End Function,
+                Function()
+                    If Now < started.AddSeconds(2) Then Return False
+                    frmReceiveAll1.cmdStop.PerformClick()
+                    Return True
+                End Function,
+                Function()
+                    If frmReceiveAll1.TextBox1.Text = "" Then Return False
+                    errText = frmReceiveAll1.TextBox1.Text
+                    frmReceiveAll1.cmdHide.PerformClick()
+                    Return True
+                End Function,
+                Function() frmReceiveAll1 Is Nothing)
+        Finally
+            mute.Stop()
+        End Try
+        Assert.Contains("cancel", errText)
     End Sub
 End Class
