@@ -18,12 +18,12 @@ Partial Public Class frmFindMsg
         If Me.lvMessages.SelectedItems.Count = 1 Then
             Dim oItem As ListViewItem
             For Each oItem In Me.lvMessages.SelectedItems
-                If oItem.SubItems(12).Text = FolderName(2) Then
+                If oItem.SubItems(12).Text = FolderName(1) Then
                     Call ReplyMail("outbox", Trim(oItem.SubItems(12).Text), Trim(oItem.SubItems(5).Text), Trim(oItem.SubItems(3).Text))
                     ' Drafts and outbox open in the compose window. Continue For also skips the
                     ' read-marking below, so their bold state is left unchanged.
                     Continue For
-                ElseIf oItem.SubItems(12).Text = FolderName(5) Then
+                ElseIf oItem.SubItems(12).Text = FolderName(4) Then
                     Call ReplyMail("drafts", Trim(oItem.SubItems(12).Text), Trim(oItem.SubItems(5).Text), Trim(oItem.SubItems(3).Text))
                     Continue For
                 Else

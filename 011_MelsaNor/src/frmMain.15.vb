@@ -66,7 +66,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' The all-accounts entry passes -1 in place of an account number.
     ''' </summary>
-    Private Sub CtmnuArchiveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CtmnuArchiveAll.Click
+    Private Sub CtmnuArchiveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CtmnuArchiveAll.Click, mnuArchive.Click
         InvokeArchive(-1, False)
     End Sub
     Private Sub CtmnuArcAccnt1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CtmnuArcAccnt1.Click

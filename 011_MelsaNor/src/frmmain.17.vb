@@ -498,7 +498,7 @@ Partial Public Class frmMain
         End If
     End Function
 
-    Private Sub mnuDeleteMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteMail.Click
+    Private Sub mnuDeleteMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteMail.Click, CMenuItemDeleteMail.Click
         DeleteMail()
     End Sub
 
@@ -511,7 +511,7 @@ Partial Public Class frmMain
         EmptyTrash(ContextMenuNodeTag)
     End Sub
 
-    Private Sub CMenuItemAttachOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMenuItemAttachOpen.Click
+    Private Sub CMenuItemAttachOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMenuItemAttachOpen.Click, ListViewAttach.DoubleClick
         OpenAttachment()
     End Sub
 
@@ -602,7 +602,7 @@ Partial Public Class frmMain
         SaveAsAttachment()
     End Sub
 
-    Private Sub mnuNewFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewFolder.Click
+    Private Sub mnuNewFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewFolder.Click, CMenuItemNewFolder.Click
         Dim frm As New frmFolderName
         frm.ActionType = 1
         frm.ShowDialog()
