@@ -287,9 +287,9 @@ Partial Public Class frmMain
         If sel IsNot Nothing AndAlso TreeView1.SelectedNode IsNot sel Then TreeView1.SelectedNode = sel
     End Sub
 
-    ''' <summary>Starts the automatic receive timer when a receive interval is set.</summary>
+    ''' <summary>Starts the automatic receive timer when automatic direct download is on with an interval (never in trial).</summary>
     Public Sub RunRecvAuto()
-        If RecvAutoMin > 0 Then
+        If RecvAutoFlag AndAlso RecvClassicFlag AndAlso RecvAutoMin > 0 Then
             RecvAutoTime = RecvAutoMin * 60000
             Timer2RecvAuto.Interval = CInt(RecvAutoTime)
             Timer2RecvAuto.Enabled = True
@@ -302,7 +302,6 @@ Partial Public Class frmMain
     ''' <summary>frmReceiveAll starts the timer again when it closes; a bypassed run is tried again.</summary>
     Private Sub Timer2RecvAuto_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2RecvAuto.Tick
         Timer2RecvAuto.Enabled = False
-        RecvAutoFlag = True
         If RecvAuto(-1) = 2 Then Timer2RecvAuto.Enabled = True
     End Sub
 

@@ -37,12 +37,12 @@ Public Class StartTests
     Private Function RunLoop(ByVal setup As Action, ByVal stepper As Func(Of Boolean)) As Boolean
         Return UiThread.Run(
             Sub()
-                Dim started As Boolean
+                Dim started, finished As Boolean
                 ' Two timers: a timer does not tick again while its own Tick runs (a modal box).
                 Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
                 AddHandler closer.Tick, Sub()
                                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                If f.GetType.Name.Contains("MessageBox") OrElse TypeOf f Is frmManageAccount Then f.Close()
+                                                If Not f.InvokeRequired AndAlso (f.GetType.Name.Contains("MessageBox") OrElse TypeOf f Is frmManageAccount) Then f.Close()
                                             Next
                                         End Sub
                 Dim tm As New System.Windows.Forms.Timer With {.Interval = 300}
@@ -51,11 +51,13 @@ Public Class StartTests
                                             started = True
                                             setup()
                                         ElseIf stepper() Then
-                                            tm.Stop() : closer.Stop()
+                                            tm.Stop() : closer.Stop() : finished = True
                                         End If
                                     End Sub
                 closer.Start() : tm.Start()
-                Application.Run()
+                Do   ' a quit that a loop on another thread left in this queue must not end the run early
+                    Application.Run()
+                Loop Until finished
             End Sub, 60000)
     End Function
 
@@ -90,7 +92,7 @@ Public Class StartTests
                     End If
                     Return False
                 End If
-                If frmMain1 Is Nothing OrElse Application.OpenForms.Count > 1 OrElse frmMain1.TreeView1.Nodes.Count = 0 Then settled = False : Return False
+                If frmMain1 Is Nothing OrElse frmManageAccount1 IsNot Nothing OrElse frmMain1.TreeView1.Nodes.Count = 0 Then settled = False : Return False
                 If Not settled Then settled = True : Return False
                 Dim acc As TreeNode = frmMain1.TreeView1.Nodes(0)
                 tree = acc.Text & ":" & String.Join(",", acc.Nodes.Cast(Of TreeNode).Select(Function(n) CStr(n.Tag)))
