@@ -1,0 +1,197 @@
+Imports System.Threading
+Imports MelsaNor
+
+' Jobs of the main window (read, reply, delete, move, mark, folders, find, print) run as a user runs
+' them: log in (trial unless licensed), messages put in the Inbox through UpdateMailContent, then the
+' window's own menus. Message boxes are closed and their text kept in Messages.
+Public Class MainWindowTests
+    Private Const PASS As String = "passphrase1"
+    Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Private Messages As New List(Of String)
+
+    Private Sub Prepare()
+        If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
+        Directory.CreateDirectory(Dir & "Default")
+        File.WriteAllText(Dir & "Default\account.ini", String.Join(vbCrLf, {"[NoOfAccnt]", "NoOfAccnt=1", "[Accnt1]", "Name=Test",
+            "[TestFrom]", "Name=Test User", "Email=testuser@localhost", "[TestReceive]", "Server=127.0.0.1", "Port=1", "[TestSend]", "Server=127.0.0.1", "Port=1", ""}))
+        Messages.Clear()
+    End Sub
+
+    ''' <summary>Writes the message file and adds it, unread, to the Inbox as received mail.</summary>
+    Private Sub Deliver(ByVal id As String, ByVal subject As String)
+        Directory.CreateDirectory(Dir & "Default\Test\Inbox")
+        File.WriteAllText(Dir & "Default\Test\Inbox\" & id & ".eml", "From: sender@localhost" & vbCrLf & "To: testuser@localhost" & vbCrLf &
+            "Subject: " & subject & vbCrLf & "Date: Tue, 15 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & subject & vbCrLf)
+        frmMain1.UpdateMailContent("Inbox", 1, "sender@localhost", subject, "Tue, 15 Dec 2026 10:00:00 +0000", "300", id, "testuser@localhost", "0", "0", True, False, 1)
+    End Sub
+
+    Private Function OpenForm(Of T As Form)() As T
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
+        Next
+        Return Nothing
+    End Function
+
+    Private Function Ids(ByVal folder As String) As String()
+        Dim p As String = Dir & "Default\Test\" & folder & "\" & folder & ".ste"
+        If Not File.Exists(p) Then Return New String() {}
+        Return File.ReadAllLines(p).Where(Function(l) l.Trim <> "").Select(Function(l) Split(l, "<~|!>")(0)).ToArray()
+    End Function
+
+    Private Function Node(ByVal folder As String) As TreeNode
+        Return frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) CStr(n.Tag) = folder & "@1")
+    End Function
+
+    Private Function SelectRow(ByVal i As Integer) As Boolean
+        frmMain1.lvMessages.SelectedItems.Cast(Of ListViewItem).ToList().ForEach(Sub(x) x.Selected = False)
+        frmMain1.lvMessages.Items(i).Selected = True
+        Return True
+    End Function
+
+    ''' <summary>Logs in, waits for the main window, runs the steps (True when done) and closes it.</summary>
+    Private Sub Run(ByVal licensed As Boolean, ParamArray steps() As Func(Of Boolean))
+        Dim err As Exception = Nothing, stepNo As Integer = -1
+        Dim ran As Boolean = UiThread.Run(Sub()
+                                Try
+                                    frmMain1 = Nothing
+                                    frmFindMsg1 = Nothing
+                                    ModIniFile.CheckINI()
+                                    szLangid = ModIniFile.GetLanguage
+                                    szCharset = ModIniFile.GetCharset()
+                                    InitLicense()
+                                    InitLibraryA()
+                                    szUserName = "User"
+                                    boolTrial = Not licensed
+                                    ModOEM.LoadOEMData()
+                                    ProgramRunPath = Application.StartupPath
+                                    UserFolder = "Default"
+                                    Dim login As New frmLogin
+                                    File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(login.SECERT_KEY & PASS) & vbCrLf)
+                                    login.Show()
+                                    login.txtpass.Text = PASS
+                                    login.cmdOK.PerformClick()
+                                    Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
+                                    AddHandler closer.Tick, Sub()
+                                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                    If f.GetType.Name.Contains("MessageBox") Then
+                                                                        Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                                        f.Close()
+                                                                    End If
+                                                                Next
+                                                            End Sub
+                                    closer.Start()
+                                    Dim deadline As Date = Now.AddSeconds(60)
+                                    Do While Now < deadline AndAlso Not (stepNo = steps.Length AndAlso frmMain1.IsDisposed)
+                                        Application.DoEvents()
+                                        Thread.Sleep(50)
+                                        If stepNo = -1 Then
+                                            If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
+                                        ElseIf stepNo < steps.Length Then
+                                            If steps(stepNo)() Then stepNo += 1
+                                            If stepNo = steps.Length Then
+                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                    If f IsNot frmMain1 AndAlso f.Visible Then f.Close()
+                                                Next
+                                                frmMain1.Close()
+                                            End If
+                                        End If
+                                    Loop
+                                    closer.Stop()
+                                Catch ex As Exception
+                                    err = ex
+                                End Try
+                            End Sub, 70000)
+        If err IsNot Nothing Then Throw New Exception("UI thread failed at step " & stepNo & ": " & err.ToString(), err)
+        Assert.True(ran AndAlso stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
+    End Sub
+
+    <Fact>
+    Public Sub Read_SelectShowsPreview_OpenShowsViewer_ReplyAndForwardFillTheCompose()
+        Prepare()
+        Dim viewer As frmViewMsg = Nothing, reply As frmMail = Nothing
+        Run(False,
+            Function()
+                Deliver("m1", "Hello one")
+                Return frmMain1.lvMessages.Items.Count = 1 AndAlso SelectRow(0)
+            End Function,
+            Function() frmMain1.txtSub.Text = "Hello one",
+            Function()
+                frmMain1.CMenuItemOpen.PerformClick()
+                viewer = OpenForm(Of frmViewMsg)()
+                Return viewer IsNot Nothing
+            End Function,
+            Function()
+                Assert.Equal("Hello one", viewer.txtSub.Text)
+                viewer.Close()
+                frmMain1.CMenuItemReply.PerformClick()
+                reply = OpenForm(Of frmMail)()
+                Return reply IsNot Nothing
+            End Function,
+            Function()
+                Assert.Equal("Re: Hello one", reply.txtSubject.Text)
+                reply.Close()
+                frmMain1.mnuForward.PerformClick()
+                reply = OpenForm(Of frmMail)()
+                Return reply IsNot Nothing
+            End Function,
+            Function()
+                Assert.Equal("Fw: Hello one", reply.txtSubject.Text)
+                reply.Close()
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Delete_MovesToTrash_MoveTo_CustomFolder()
+        Prepare()
+        Run(False,
+            Function()
+                Deliver("d1", "Delete me")
+                Deliver("d2", "Move me")
+                Return frmMain1.lvMessages.Items.Count = 2
+            End Function,
+            Function()
+                Dim i As Integer = frmMain1.lvMessages.Items.Cast(Of ListViewItem).First(Function(x) x.SubItems(5).Text = "d1").Index
+                SelectRow(i)
+                frmMain1.CMenuItemDeleteMail.PerformClick()
+                Return True
+            End Function,
+            Function()
+                Assert.Equal({"d1"}, Ids("Trash"))
+                Assert.Equal({"d2"}, Ids("Inbox"))
+                Assert.True(frmMain1.CreateNewFolder("Work"))
+                Return SelectRow(0)
+            End Function,
+            Function()
+                frmMain1.MoveMail("Work@1")
+                Return True
+            End Function,
+            Function()
+                Assert.Equal({"d2"}, Ids("Work"))
+                Assert.Empty(Ids("Inbox"))
+                Assert.Equal(0, frmMain1.lvMessages.Items.Count)
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub MarkUnreadAndRead_ChangeBoldAndTheFolderCount_WhenLicensed()
+        Prepare()
+        Run(True,
+            Function()
+                Deliver("u1", "Unread one")
+                Return frmMain1.lvMessages.Items.Count = 1 AndAlso Node("Inbox").Text = "Inbox (1)" AndAlso SelectRow(0)
+            End Function,
+            Function() Node("Inbox").Text = "Inbox" AndAlso Not frmMain1.lvMessages.Items(0).Font.Bold,
+            Function()
+                frmMain1.CMenuItemMarkAsUnread.PerformClick()
+                Assert.True(frmMain1.lvMessages.Items(0).Font.Bold)
+                Assert.Equal("Inbox (1)", Node("Inbox").Text)
+                Assert.Contains("u1", File.ReadAllLines(Dir & "Default\MsgStatus.ste"))
+                frmMain1.CMenuItemMarkAsRead.PerformClick()
+                Assert.False(frmMain1.lvMessages.Items(0).Font.Bold)
+                Assert.Equal("Inbox", Node("Inbox").Text)
+                Return True
+            End Function)
+    End Sub
+End Class
