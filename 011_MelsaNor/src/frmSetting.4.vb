@@ -473,8 +473,8 @@ Partial Public Class frmSetting
 						' The signature text is read from "<UserFolder>\<name>\<name>Sig" plus
 						' g_DataFileExtension. If that file is absent, the array element is left
 						' unset.
-						If FileExists(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & Result & "\" & Result & "Sig" & g_DataFileExtension) Then
-							strAccntFileStream = New StreamReader(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & Result & "\" & Result & "Sig" & g_DataFileExtension)
+						If FileExists(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & Result & "\Sig" & g_DataFileExtension) Then
+							strAccntFileStream = New StreamReader(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & Result & "\Sig" & g_DataFileExtension)
 							act_Signatures(tmpNewNoOfAccnt) = strAccntFileStream.ReadToEnd
 							strAccntFileStream.Close()
 						End If

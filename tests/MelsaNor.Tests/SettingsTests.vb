@@ -83,17 +83,18 @@ Public Class SettingsTests
                                             If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
                                         ElseIf stepNo < steps.Length Then
                                             If steps(stepNo)() Then stepNo += 1
+                                        Else                ' done: close the windows left open (modal ones first)
+                                            For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
+                                                If f IsNot frmMain1 Then f.Close() : Exit For
+                                            Next
                                         End If
                                     End Sub
                 tm.Start()
                 Dim deadline As Date = Now.AddSeconds(120)
-                Do While Now < deadline AndAlso stepNo < steps.Length
+                Do While Now < deadline AndAlso (stepNo < steps.Length OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot frmMain1))
                     Application.DoEvents()
                     Threading.Thread.Sleep(20)
                 Loop
-                For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
-                    If Not f.IsDisposed AndAlso f IsNot frmMain1 Then f.Close()
-                Next
                 If frmMain1 IsNot Nothing Then frmMain1.Close()
                 Do While Now < deadline.AddSeconds(10) AndAlso frmMain1 IsNot Nothing AndAlso Not frmMain1.IsDisposed
                     Application.DoEvents()
@@ -172,5 +173,59 @@ Public Class SettingsTests
         Assert.Equal(1, zipNew)
         Assert.True(resetOk, String.Join(" | ", Messages))
         Assert.Equal(DigestStrToHexStr(Key("thirdpass3")), File.ReadAllText(Dir & "bp.ste").Trim())
+    End Sub
+    <Fact>
+    Public Sub Accounts_NewFromManageAccounts_IsStoredAndShown_OthersKeepTheirSignature_RemoveDeletesIt()
+        Prepare("Test")
+        Directory.CreateDirectory(Dir & "Default\Test")
+        File.WriteAllText(Dir & "Default\Test\Sig.ste", "Sig of Test")
+        Dim man As frmManageAccount = Nothing, stored As String = "", names As String = "", sig As String = "", tree As String = ""
+        Dim popDefault As String = "", removed As Boolean
+        Run(Nothing,
+            Function()
+                Click(frmMain1.mnuAccountSetting)
+                Return True
+            End Function,
+            Function()
+                man = Open(Of frmManageAccount)()
+                If man Is Nothing Then Return False
+                Click(man.cmdNew)
+                Return True
+            End Function,
+            Function()
+                Dim s As frmSetting = Open(Of frmSetting)()
+                If s Is Nothing Then Return False
+                s.cmdPopDefault.PerformClick()
+                popDefault = s.txtPOP3Port.Text
+                s.txtAccntName.Text = "Second" : s.txtFromName.Text = "Second User" : s.txtFromAddress.Text = "testuser@localhost"
+                s.txtUserName.Text = "testuser" : s.txtPassword.Text = "testpass"
+                s.txtPop3Server.Text = "127.0.0.1" : s.txtPOP3Port.Text = "1110" : s.txtSMTPServer.Text = "127.0.0.1" : s.txtSMTPPort.Text = "2525"
+                Click(s.cmdOK)
+                Return True
+            End Function,
+            Function()
+                If Open(Of frmSetting)() IsNot Nothing Then Return False
+                stored = Decrypt(Dir & "Default\account.stp", g_Password)
+                names = String.Join(",", act_AccntName.Skip(1))
+                sig = act_Signatures(Array.IndexOf(act_AccntName, "Test"))
+                tree = String.Join(",", frmMain1.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                man.ListView1.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Second").Selected = True
+                Answer = True
+                Click(man.cmdRemove)
+                Return True
+            End Function,
+            Function()
+                removed = Not Directory.Exists(Dir & "Default\Second") AndAlso Not act_AccntName.Contains("Second")
+                Return removed
+            End Function)
+        Answer = False
+        Assert.Equal("110", popDefault)
+        Assert.Contains("Server=127.0.0.1", stored)
+        Assert.Contains("Name=Second", stored)
+        Assert.Equal("Test,Second", names)
+        Assert.Equal("Sig of Test", sig)
+        Assert.Contains("Second", tree)
+        Assert.True(removed)
+        Assert.DoesNotContain("Second", Decrypt(Dir & "Default\account.stp", g_Password))
     End Sub
 End Class
