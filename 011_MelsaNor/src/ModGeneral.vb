@@ -340,7 +340,7 @@ L1:
             Dim proc1 As New System.Diagnostics.Process
 
             ' Specify file.
-            proc1.StartInfo.FileName = FileName
+            proc1.StartInfo.FileName = FileName.Replace("\"c, IO.Path.DirectorySeparatorChar)
             proc1.StartInfo.WindowStyle = ProcessWindowStyle.Normal
 
             If Trim(para) <> "" Then

@@ -139,6 +139,8 @@ Public Class frmExpOutlookEML
     End Sub
 
     Private Sub EvntCompleted()
+        ' Raised on the import/export thread: the form is hidden, told and closed on its own thread.
+        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf EvntCompleted)) : Exit Sub
         On Error Resume Next
         Me.Hide()
         If Trim(LoadAString(723)) <> "" Then

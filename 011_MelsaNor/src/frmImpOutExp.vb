@@ -106,6 +106,8 @@ Public Class frmImpOutExp
         Timer2.Enabled = False
     End Sub
     Private Sub EvntCompleted()
+        ' Raised on the import/export thread: the form is hidden, told and closed on its own thread.
+        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf EvntCompleted)) : Exit Sub
         On Error Resume Next
         Me.Hide()
         Dim MainMesg As String

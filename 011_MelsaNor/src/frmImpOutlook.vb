@@ -49,6 +49,8 @@ Public Class frmImpOutlook
     End Sub
 
     Private Sub EvntCompleted()
+        ' Raised on the import/export thread: the form is hidden, told and closed on its own thread.
+        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf EvntCompleted)) : Exit Sub
         Dim szTmpLoad As String
 
         ' Raised from the import thread. CancelCall is set before Close so the Closing handler
@@ -364,7 +366,7 @@ FinishIT:
     Private Sub FileExecuteTilFinishLocal(ByVal FilePath As String)
         On Error Resume Next
 
-        myProcess = System.Diagnostics.Process.Start(FilePath)
+        myProcess = System.Diagnostics.Process.Start(FilePath.Replace("\"c, IO.Path.DirectorySeparatorChar))
         myProcess.WaitForExit()
         If Not myProcess Is Nothing Then
             myProcess.Close()

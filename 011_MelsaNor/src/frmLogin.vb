@@ -402,7 +402,7 @@ Public Class frmLogin
                     Dim rs As New System.IO.StreamReader(System.Windows.Forms.Application.StartupPath & "\Convert\Cont736134" & g_DataFileExtension)
                     Dim strContinue As String = Trim(rs.ReadLine)
                     rs.Close()
-                    System.IO.File.Delete(System.Windows.Forms.Application.StartupPath & "\Da736134" & g_DataFileExtension)
+                    System.IO.File.Delete(System.Windows.Forms.Application.StartupPath & "\Convert\Da736134" & g_DataFileExtension)
 
                     Dim clsCrypto As New clsEncDecString
                     If clsCrypto.DecryptString128Bit(strContinue, "CONVERT_KEY_PLACEHOLDER") = "continue" Then
