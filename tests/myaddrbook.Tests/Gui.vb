@@ -2,7 +2,8 @@ Imports System.Collections.Concurrent
 Imports System.Threading
 
 ' All GUI steps of the tests run on one STA thread: Mono posts the quit of Application.Exit to the
-' thread that first used WinForms. A step gets a timer that closes message boxes (caption: text kept in
+' thread that first used WinForms (the program's modules make forms when first touched, so the tests
+' touch them on this thread only). A step gets a timer that closes message boxes (caption: text kept in
 ' Messages, answered with MsgAnswer) and hands every other form that opens meanwhile to the first
 ' waiting answer that takes it (an answer returns True once it has done its part).
 Public Module Gui
@@ -66,9 +67,9 @@ Public Module Gui
                                                      Catch ex As Exception
                                                          If err Is Nothing Then err = ex
                                                          taken = True
-                                                         f.Close()
                                                      End Try
                                                      busy = False
+                                                     If taken AndAlso f.Modal AndAlso f.Visible Then f.Close()   ' left open: a failed step
                                                      If taken Then pending.Remove(a) : Exit For
                                                  Next
                                              Next
@@ -83,7 +84,7 @@ Public Module Gui
                      tm.Dispose()
                      tmBox.Dispose()
                  End Sub, 60000)
-        Assert.True(ended, "the GUI steps did not end")
+        Assert.True(ended, "the GUI steps did not end; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & If(f.Visible, "", "(hidden)"))))
         If err IsNot Nothing Then Throw New Exception(err.ToString())
         Assert.Empty(pending)
     End Sub

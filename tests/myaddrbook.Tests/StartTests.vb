@@ -32,6 +32,7 @@ Public Class StartTests
                                                                   tm.Start()
                                                               End Sub
                                 AddHandler Application.Idle, starter        ' once the message loop runs
+                                mainFrmMain = Nothing               ' left by another test
                                 ModGeneral.Main()
                                 tm.Stop()
                             End Sub, 60000)
@@ -43,7 +44,6 @@ Public Class StartTests
     <Fact>
     Public Sub StartsBehindTrialReminderShowsCategoriesCountryAndContactsAndEndsOnClose()
         Prepare("21,Ann Lee,Malaysia,000002", "22,Bob Tan,Malaysia,000002", "23,Cy Ong,Singapore,000002", "24,Di Woo,Malaysia,000004")
-        mainFrmMain = Nothing                                   ' left by another test
         Dim tree As New List(Of String), listed As New List(Of String)
         Run(Function()
                 Dim remind As frmreminder = OpenForm(Of frmreminder)()
