@@ -39,9 +39,9 @@ Namespace Global.Microsoft.Office.Interop.Outlook
             Return Session
         End Function
 
-        ''' <summary>A new, unsaved item; Save puts a mail item in the Drafts folder.</summary>
+        ''' <summary>A new, unsaved item; Save puts a mail item in the Drafts folder, a contact in Contacts.</summary>
         Public Function CreateItem(ByVal itemType As OlItemType) As Object
-            If itemType <> OlItemType.olMailItem Then Throw New NotSupportedException("Only mail items can be created.")
+            If itemType = OlItemType.olContactItem Then Return New ContactItem()
             Return New MailItem()
         End Function
     End Class
