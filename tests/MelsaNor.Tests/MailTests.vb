@@ -120,6 +120,7 @@ Public Class MailTests
                                             If stepNo = steps.Length Then frmMain1.Close()
                                         End If
                                     Loop
+                                    Application.DoEvents()      ' takes up the quit that the main window's close posted
                                     closer.Stop()
                                 Catch ex As Exception
                                     err = ex
