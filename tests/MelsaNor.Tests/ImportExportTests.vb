@@ -82,7 +82,8 @@ Public Class ImportExportTests
                                     Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
                                     AddHandler closer.Tick, AddressOf AnswerDialogs
                                     closer.Start()
-                                    ui = Application.OpenForms(0)
+                                    Dim poster As New Form
+                                    If poster.Handle <> IntPtr.Zero Then ui = poster
                                     Application.Run()
                                 Catch ex As Exception
                                     err = ex
@@ -188,5 +189,64 @@ Public Class ImportExportTests
         Assert.StartsWith("2 Email message(s) have been successfully exported", Messages(1))
         Assert.Equal(File.ReadAllText(src & "/a.eml"), File.ReadAllText(dst & "/Report v12.eml"))
         Assert.Equal(File.ReadAllText(src & "/b.eml"), File.ReadAllText(dst & "/Second.eml"))
+    End Sub
+    <Fact>
+    Public Sub M23_AddressBook_AddContact_AndCompletionFromEmailSte()
+        Clean()
+        StandIn("myaddrbook/myaddrbook.exe")
+        StandIn("myaddrbook/AddContact.exe")
+        File.WriteAllText(Dir & "myaddrbook/email.ste", "1,bob@example.com" & vbCrLf & "2,carol@example.com" & vbCrLf)
+        Dim completed As String = ""
+        RunSteps(AddressOf StartMain,
+                 Sub()
+                     frmMain1.mnuAddrBook.PerformClick()
+                     ' A double click on an address of the preview's To line, then Add to Address Book.
+                     frmMain1.txtTo.Text = "Bob <bob@example.com>; carol@example.com"
+                     frmMain1.txtTo.SelectionStart = 3
+                     GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMain1.txtTo, {EventArgs.Empty})
+                     frmMain1.CMenuAddAddr.PerformClick()
+                     ' Typing "ca" into a new mail's To completes it from the address book's email.ste.
+                     Dim m As New frmMail
+                     m.Show()
+                     m.txtTo.Focus()
+                     m.txtTo.SelectedText = "ca"
+                     completed = m.txtTo.Text
+                     Messages.Add("done")
+                 End Sub)
+        Dim limit As DateTime = DateTime.Now.AddSeconds(10)
+        While Started().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length < 2 AndAlso DateTime.Now < limit
+            Thread.Sleep(200)
+        End While
+        Assert.Contains(Dir & "myaddrbook/myaddrbook.exe|" & vbLf, Started())
+        Assert.Contains(Dir & "myaddrbook/AddContact.exe|bob@example.com" & vbLf, Started())
+        Assert.Equal("carol@example.com", completed)
+    End Sub
+
+    <Fact>
+    Public Sub M24_Login_WithOldMailToConvert_HandsThePassphraseToConvertMailData()
+        Clean()
+        StandIn("Convert/ConvertMailData.exe")
+        File.WriteAllText(Dir & "Convert/Cont736134.ste", New clsEncDecString().EncryptString128Bit("continue", CONVERT_KEY) & vbCrLf)
+        File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(New frmLogin().SECERT_KEY & PASS) & vbCrLf)
+        Dim login As frmLogin = Nothing
+        RunSteps(Sub()
+                     StartLikeMain()
+                     login = New frmLogin
+                     login.Show()
+                 End Sub,
+                 Sub()
+                     login.txtpass.Text = PASS
+                     login.cmdOK.PerformClick()
+                 End Sub)
+        File.Delete(Dir & "bp.ste")
+        Dim limit As DateTime = DateTime.Now.AddSeconds(10)
+        While Started() = "" AndAlso DateTime.Now < limit
+            Thread.Sleep(200)
+        End While
+        ' Accounts exist and Cont736134 says "continue": the passphrase goes encrypted to the
+        ' converter, which is started, and MelsaNor ends without its main window.
+        Assert.Equal(Dir & "Convert/ConvertMailData.exe|" & vbLf, Started())
+        Assert.Equal(PASS, New clsEncDecString().DecryptString128Bit(File.ReadAllLines(Dir & "Convert/Da736134.ste")(0), CONVERT_KEY))
+        Assert.Null(frmMain1)
     End Sub
 End Class
