@@ -8,6 +8,8 @@ Public Class MainWindowTests
     Private Const PASS As String = "passphrase1"
     Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
     Private Messages As New List(Of String)
+    ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
+    Private OnDialog As Action(Of Form)
 
     Private Sub Prepare()
         If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
@@ -15,6 +17,7 @@ Public Class MainWindowTests
         File.WriteAllText(Dir & "Default\account.ini", String.Join(vbCrLf, {"[NoOfAccnt]", "NoOfAccnt=1", "[Accnt1]", "Name=Test",
             "[TestFrom]", "Name=Test User", "Email=testuser@localhost", "[TestReceive]", "Server=127.0.0.1", "Port=1", "[TestSend]", "Server=127.0.0.1", "Port=1", ""}))
         Messages.Clear()
+        OnDialog = Nothing
     End Sub
 
     ''' <summary>Writes the message file and adds it, unread, to the Inbox as received mail.</summary>
@@ -73,6 +76,8 @@ Public Class MainWindowTests
                                     Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
                                     AddHandler closer.Tick, Sub()
                                                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                    If OnDialog IsNot Nothing AndAlso f.Visible Then OnDialog(f)
+                                                                    If f.IsDisposed Then Continue For
                                                                     If f.GetType.Name.Contains("MessageBox") Then
                                                                         Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
                                                                         f.Close()
@@ -137,6 +142,9 @@ Public Class MainWindowTests
             Function()
                 Assert.Equal("Fw: Hello one", reply.txtSubject.Text)
                 reply.Close()
+                frmMain1.CMenuItemPrint.PerformClick()
+                Dim prn As frmPrint = Application.OpenForms.OfType(Of frmPrint)().Single()
+                Assert.Equal("Hello one", prn.strSub_select)
                 Return True
             End Function)
     End Sub
@@ -192,6 +200,61 @@ Public Class MainWindowTests
                 Assert.False(frmMain1.lvMessages.Items(0).Font.Bold)
                 Assert.Equal("Inbox", Node("Inbox").Text)
                 Return True
+            End Function)
+    End Sub
+    ''' <summary>Types name into the folder-name dialog and presses OK; answers Yes to a question.</summary>
+    Private Sub Answer(ByVal name As String)
+        OnDialog = Sub(f)
+                       If TypeOf f Is frmFolderName Then
+                           DirectCast(f, frmFolderName).txtFolderName.Text = name
+                           DirectCast(f, frmFolderName).cmdOK.PerformClick()
+                       ElseIf f.GetType.Name.Contains("MessageBox") Then
+                           Dim yes = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                           If yes IsNot Nothing Then yes.PerformClick()
+                       End If
+                   End Sub
+    End Sub
+
+    <Fact>
+    Public Sub NewFolder_FromTheFolderMenu_IsAddedToTreeDiskAndFolderList()
+        Prepare()
+        Run(False,
+            Function()
+                Answer("Work")
+                frmMain1.CMenuItemNewFolder.PerformClick()
+                Return Node("Work") IsNot Nothing
+            End Function,
+            Function()
+                Assert.True(Directory.Exists(Dir & "Default\Test\Work"))
+                Assert.Contains("Work", File.ReadAllLines(Dir & "Default\Test\Folder.ste"))
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Find_BySubject_ListsTheMessage_AndOpensIt()
+        Prepare()
+        Dim find As frmFindMsg = Nothing
+        Run(False,
+            Function()
+                Deliver("f1", "Quarterly report")
+                Deliver("f2", "Lunch")
+                frmMain1.mnuFindMsg.PerformClick()
+                find = frmFindMsg1
+                Return find IsNot Nothing AndAlso find.Visible
+            End Function,
+            Function()
+                find.txtSubject.Text = "report"
+                find.cmdFind.PerformClick()
+                Return True
+            End Function,
+            Function() find.cmdFind.Enabled AndAlso find.lvMessages.Items.Count > 0,
+            Function()
+                Assert.Equal({"f1"}, find.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text).ToArray())
+                find.lvMessages.Items(0).Selected = True
+                find.CMenuItemOpen.PerformClick()
+                Dim v As frmViewMsg = OpenForm(Of frmViewMsg)()
+                Return v IsNot Nothing AndAlso v.txtSub.Text = "Quarterly report"
             End Function)
     End Sub
 End Class
