@@ -192,7 +192,7 @@ Public Class frmViewMsg
                         End If
                         ' The ListView item index is used directly as the AttachmentData index, so
                         ' the list order must match the array order.
-                        If tmpItem.Index <= AttCount Then
+                        If tmpItem.Index < AttCount Then
                             ' Each message gets its own folder, named "View" plus g_FileID, so
                             ' attachments from different messages do not overwrite each other.
                             ' SaveAs is called with overwrite set to True.
@@ -316,7 +316,7 @@ Public Class frmViewMsg
                     Dim AttCount As Integer
                     AttCount = Me.AttachmentData.Length
                     If Me.AttachmentData.Length > 0 Then
-                        If tmpItem.Index <= AttCount Then
+                        If tmpItem.Index < AttCount Then
                             Try
                                 Dim DestFile As String = GetAttachmentFilePath(DestFolderName, tmpItem.Text)
                                 If ModGeneral.FileExists(DestFile) Then
