@@ -84,8 +84,6 @@ Public Class frmChoseMoveFolder
         ' A tag without "@" splits into one element, so the node is not a valid target and OK
         ' stays disabled.
         If sFolderName.GetUpperBound(0) > 0 Then
-            ' Set active account position to move a folder when accpt click button.
-            ActiveAccntPos = sFolderName(1)
             ' Not allow to move to "FolderName(1)=Draft" and "FolderName(4)=Junk" folder
             If sFolderName(0) = FolderName(1) Or sFolderName(0) = FolderName(4) Then
                 cmdOK.Enabled = False
