@@ -98,7 +98,7 @@ DoLogInAgain:
 
         dwRet = True
 
-        If szStatus.Length > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
+        If Len(szStatus) > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
             dwRet = True
         End If
 
@@ -364,7 +364,7 @@ DoLogInAgain:
         Me.Cursor = Cursors.Default
 
         dwRet = True
-        If szStatus.Length > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
+        If Len(szStatus) > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
             dwRet = True
         End If
 
@@ -411,7 +411,7 @@ DoLogInAgain:
                     End If
                 End If
 
-                If szStatus.Length > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
+                If Len(szStatus) > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
                     dwRet = True
                 End If
 
@@ -444,7 +444,7 @@ DoLogInAgain:
                                 dwRet = True
                             End If
                         End If
-                        If szStatus.Length > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
+                        If Len(szStatus) > 0 AndAlso szStatus.Substring(0, 1) = "2" Then ' <--> szStatus = "200"
                             dwRet = True
                         End If
 

@@ -257,7 +257,7 @@ L2:
 				Me.Cursor = System.Windows.Forms.Cursors.Default
 				bresult = True
 
-				If sheader.Length > 0 Then
+				If Len(sheader) > 0 Then
 					If sheader.Substring(0, 1) = "2" Then
 						bresult = True
 					End If
@@ -288,7 +288,7 @@ L2:
 								bresult = True
 							End If
 						End If
-						If sheader.Length > 0 Then
+						If Len(sheader) > 0 Then
 							If sheader.Substring(0, 1) = "2" Then
 								bresult = True
 							End If

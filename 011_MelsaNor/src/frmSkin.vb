@@ -1,5 +1,5 @@
 ''' <summary>
-''' Dialog that stores the chosen skin file, or no skin, in Setting.ini under [Skin] SkinFile.
+''' Dialog that stores the chosen skin file, or no skin, in setting.ini under [Skin] SkinFile.
 ''' </summary>
 Public Class frmSkin
 
@@ -19,7 +19,7 @@ Public Class frmSkin
 
         ' The stored value is relative to the startup folder and already includes the "Skins\"
         ' prefix that cmdOK_Click writes.
-        strSkinfilename = ReadINI("Skin", "SkinFile", "", Application.StartupPath & "\Setting.ini")
+        strSkinfilename = ReadINI("Skin", "SkinFile", "", Application.StartupPath & "\setting.ini")
 
         bSkinSet = False
 
@@ -80,7 +80,7 @@ Public Class frmSkin
                 strSkinFullFilename = ComboBox1.Text
             End If
 
-            WriteINI("Skin", "SkinFile", "Skins\" & strSkinFullFilename, Application.StartupPath & "\Setting.ini")
+            WriteINI("Skin", "SkinFile", "Skins\" & strSkinFullFilename, Application.StartupPath & "\setting.ini")
 
             MsgBox(LoadLicString(593), MsgBoxStyle.Information)
             Me.Close()

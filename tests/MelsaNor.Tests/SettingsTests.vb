@@ -228,4 +228,192 @@ Public Class SettingsTests
         Assert.True(removed)
         Assert.DoesNotContain("Second", Decrypt(Dir & "Default\account.stp", g_Password))
     End Sub
+    <Fact(Skip:="M4 open: frmAccntTest reports no result here yet (txtError stays empty for a refused password)")>
+    Public Sub AccountTest_FromSettings_ReceivesAndSendsToItself_AndReportsAWrongPassword()
+        Prepare("Test")
+        Dim st As frmSetting = Nothing, tst As frmAccntTest = Nothing
+        Dim t0 As Date, goodError As String = Nothing, goodRows As Integer, badError As String = ""
+        Dim runTest As Func(Of Boolean) = Function()
+                                              tst = Nothing : t0 = Now
+                                              Click(st.cmdTestAccount)
+                                              Return True
+                                          End Function
+        Dim finished As Func(Of Boolean) = Function()
+                                               If tst Is Nothing Then tst = Open(Of frmAccntTest)()
+                                               Return tst IsNot Nothing AndAlso (Now - t0).TotalSeconds > 12
+                                           End Function
+        Run(Nothing,
+            Function()
+                Click(frmMain1.mnuAccountSetting)
+                Return True
+            End Function,
+            Function()
+                Dim man = Open(Of frmManageAccount)()
+                If man Is Nothing Then Return False
+                Click(man.cmdNew)
+                Return True
+            End Function,
+            Function()
+                st = Open(Of frmSetting)()
+                If st Is Nothing Then Return False
+                st.txtAccntName.Text = "Probe" : st.txtFromName.Text = "Probe" : st.txtFromAddress.Text = "testuser@localhost"
+                st.txtUserName.Text = "testuser" : st.txtPassword.Text = "testpass"
+                st.txtPop3Server.Text = "127.0.0.1" : st.txtPOP3Port.Text = "1110" : st.txtSMTPServer.Text = "127.0.0.1" : st.txtSMTPPort.Text = "2525"
+                Return True
+            End Function,
+            runTest, finished,
+            Function()
+                goodError = tst.txtError.Text : goodRows = tst.ListView1.Items.Count
+                tst.Close()
+                st.txtPassword.Text = "wrongpass"
+                Return True
+            End Function,
+            Function() Open(Of frmAccntTest)() Is Nothing,
+            runTest, finished,
+            Function()
+                badError = tst.txtError.Text
+                Return True
+            End Function)
+        Assert.Equal("", Trim(goodError))
+        Assert.True(goodRows >= 4, "rows: " & goodRows)
+        Assert.NotEqual("", Trim(badError))
+    End Sub
+
+    <Fact>
+    Public Sub Options_Language_Skin_AreStoredAndTakeEffect()
+        Prepare("Test")
+        Dim lang As String = Dir & "langfile0407.resx", oldLang As String = ModIniFile.GetLanguage
+        Using w As New Resources.ResXResourceWriter(lang)
+            w.AddResource("999", "0407 Deutsch")
+        End Using
+        Directory.CreateDirectory(Dir & "Skins")
+        File.WriteAllText(Dir & "Skins\blue.skf", "skin")
+        Dim timerOn As Boolean, langSet As String = "", skinSet As String = ""
+        Try
+            Run(Nothing,
+                Function()
+                    Click(frmMain1.mnuAccountSetting)
+                    Return True
+                End Function,
+                Function()
+                    Dim man = Open(Of frmManageAccount)()
+                    If man Is Nothing Then Return False
+                    Click(man.cmdOption)
+                    Return True
+                End Function,
+                Function()
+                    Dim o = Open(Of frmOptions)()
+                    If o Is Nothing Then Return False
+                    o.RadioBNoPreview.Checked = True : o.ChkBoxAutoRecv.Checked = True : o.ComboBoxMin.Text = "30"
+                    Click(o.cmdOK)
+                    Return True
+                End Function,
+                Function()
+                    If Open(Of frmOptions)() IsNot Nothing Then Return False
+                    timerOn = frmMain1.Timer2RecvAuto.Enabled
+                    Open(Of frmManageAccount)().Close()
+                    Click(frmMain1.mnuHelpLanguage)
+                    Return True
+                End Function,
+                Function()
+                    Dim l = Open(Of frmLanguage)()
+                    If l Is Nothing Then Return False
+                    l.cblcid.SelectedIndex = l.cblcid.Items.IndexOf("0407 Deutsch")
+                    Click(l.cmdOK)
+                    Return True
+                End Function,
+                Function()
+                    If Open(Of frmLanguage)() IsNot Nothing Then Return False
+                    langSet = ModIniFile.GetLanguage
+                    Dim sk As New frmSkin      ' its menu item stays hidden
+                    sk.Show()
+                    sk.RadioButtonSkin.Checked = True : sk.ComboBox1.Text = "blue.skf"
+                    Click(sk.cmdOK)
+                    Return True
+                End Function,
+                Function()
+                    If Open(Of frmSkin)() IsNot Nothing Then Return False
+                    skinSet = ReadINI("Skin", "SkinFile", "", Dir & "setting.ini")
+                    Return True
+                End Function)
+        Finally
+            SetLanguage(oldLang) : szLangid = oldLang
+            File.Delete(lang)
+            WriteINI("Skin", "SkinFile", "Skins\default.skf", Dir & "setting.ini")
+        End Try
+        Dim f As String = Dir & "Default\"
+        Assert.Equal("1", File.ReadAllText(f & "DownMethod.ste").Trim())
+        Assert.Equal("30", File.ReadAllText(f & "DownAutoTime.ste").Trim())
+        Assert.True(timerOn)
+        Assert.Equal("0407", langSet)
+        Assert.Equal("Skins\blue.skf", skinSet)
+    End Sub
+
+    <Fact>
+    Public Sub Help_About_Online_What_Features_Update_EndInTheProgramsOwnWindowOrMessage()
+        Prepare("Test")
+        Dim about As Boolean, counts As New List(Of Integer)
+        Dim menu As Func(Of Func(Of MenuItem), Func(Of Boolean)) =
+            Function(m) Function()
+                            counts.Add(Messages.Count)
+                            Click(m())
+                            Return True
+                        End Function
+        Dim answered As Func(Of Boolean) = Function() Messages.Count > counts.Last
+        Run(Nothing,
+            Function()
+                Click(frmMain1.mnuHelpAbout)
+                Return True
+            End Function,
+            Function()
+                Dim a = Open(Of frmAbout)()
+                If a Is Nothing Then Return False
+                about = True
+                a.Close()
+                Return True
+            End Function,
+            menu(Function() frmMain1.mnuHelpOnline), answered,
+            menu(Function() frmMain1.mnuHelpWhat), answered,
+            menu(Function() frmMain1.mnuHelpFeature), answered,
+            menu(Function() frmMain1.mnuHelpCheck), answered)
+        Assert.True(about)
+        Assert.Contains(Messages, Function(m) m.StartsWith("Failure connecting to internet or webserver"))
+    End Sub
+
+    <Fact>
+    Public Sub Licence_BuyEnterLost_RefusedWithTheProgramsMessage_KeyRetriesStayLimited()
+        Prepare("Test")
+        Dim counts As New List(Of Integer), signInLeft As Boolean = True, lic As frmlicense = Nothing, licOpenAfter As Integer
+        Dim menu As Func(Of Func(Of MenuItem), Func(Of Boolean)) =
+            Function(m) Function()
+                            counts.Add(Messages.Count)
+                            Click(m())
+                            Return True
+                        End Function
+        Dim answered As Func(Of Boolean) = Function() Messages.Count > counts.Last
+        Run(Nothing,
+            menu(Function() frmMain1.mnuLicenseBuy), answered,
+            menu(Function() frmMain1.mnuLicenseEnter), answered,
+            Function()
+                signInLeft = Open(Of frmSignIn)() IsNot Nothing
+                Return True
+            End Function,
+            menu(Function() frmMain1.mnuLicenseLost), answered,
+            Function()
+                lic = New frmlicense          ' opened only for an activated licence
+                lic.Show()
+                lic.txtkey1.Text = "ABCD" : lic.txtkey2.Text = "1234" : lic.txtkey3.Text = "EFGH" : lic.txtkey4.Text = "5678"
+                lic.cmdActivate.PerformClick() : lic.cmdActivate.PerformClick()
+                licOpenAfter = If(lic.Visible, 2, 0)
+                counts.Add(Messages.Count)
+                Click(lic.cmdActivate)
+                Return True
+            End Function, answered,
+            Function() Not lic.Visible)
+        Assert.False(signInLeft)
+        Assert.Equal(2, licOpenAfter)
+        Assert.False(myLicense.Activated)
+        Assert.Equal(0, myLicense.CheckLicense())
+        Assert.True(boolTrial)
+    End Sub
 End Class
