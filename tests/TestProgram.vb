@@ -5,6 +5,10 @@ Imports Xunit.Runners
 Module Program
     Function Main(args As String()) As Integer
         Dim passed, failed, skipped As Integer
+#If UI_THREAD Then
+        ' ModGeneral makes forms when first touched, which starts Windows Forms on that thread: make it the UI thread.
+        UiThread.Run(Sub() MelsaNor.ModGeneral.frmMain1 = Nothing, 30000)
+#End If
         Dim gate As New Object()
         Dim done As New ManualResetEvent(False)
         Using runner = AssemblyRunner.WithoutAppDomain(GetType(Program).Assembly.Location)

@@ -7,7 +7,6 @@ Imports MelsaNor
 ' main window's thread. Message boxes are closed and their text kept in Messages.
 Public Class MailTests
     Private Const PASS As String = "passphrase1"
-    Private Const ADDR As String = "testuser@localhost"
     Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
     Private Messages As New List(Of String)
     ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
@@ -25,33 +24,6 @@ Public Class MailTests
         Next
         Messages.Clear()
     End Sub
-
-    ''' <summary>Empties the test mailbox and puts the given subjects in it (sent from outside the program).</summary>
-    Private Sub Mailbox(ParamArray subjects() As String)
-        Dim c As New EAGetMail.MailClient("")
-        c.Connect(New EAGetMail.MailServer("127.0.0.1", "testuser", "testpass", False, EAGetMail.ServerAuthType.AuthLogin, EAGetMail.ServerProtocol.Pop3) With {.Port = 1110})
-        For Each info In c.GetMailInfos()
-            c.Delete(info)
-        Next
-        c.Quit()
-        Dim smtp As New System.Net.Mail.SmtpClient("127.0.0.1", 2525)
-        For Each s In subjects
-            smtp.Send("sender@localhost", ADDR, s, "Body of " & s)
-        Next
-    End Sub
-
-    ''' <summary>Subjects of the messages waiting in the test mailbox, with their UIDLs.</summary>
-    Private Function ServerMail() As Dictionary(Of String, String)
-        Dim c As New EAGetMail.MailClient(""), r As New Dictionary(Of String, String)
-        c.Connect(New EAGetMail.MailServer("127.0.0.1", "testuser", "testpass", False, EAGetMail.ServerAuthType.AuthLogin, EAGetMail.ServerProtocol.Pop3) With {.Port = 1110})
-        For Each info In c.GetMailInfos()
-            Dim m As New EAGetMail.Mail("")
-            m.Load(c.GetMailHeader(info))
-            r(info.UIDL) = m.Subject
-        Next
-        c.Quit()
-        Return r
-    End Function
 
     Private Function OpenForm(Of T As Form)() As T
         For Each f As Form In Application.OpenForms

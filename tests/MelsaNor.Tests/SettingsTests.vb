@@ -228,9 +228,11 @@ Public Class SettingsTests
         Assert.True(removed)
         Assert.DoesNotContain("Second", Decrypt(Dir & "Default\account.stp", g_Password))
     End Sub
-    <Fact(Skip:="M4 open: frmAccntTest reports no result here yet (txtError stays empty for a refused password)")>
+    ''' <summary>The test ends when the program sets the button from Cancel to its closing caption (a refused logon takes a few seconds).</summary>
+    <Fact>
     Public Sub AccountTest_FromSettings_ReceivesAndSendsToItself_AndReportsAWrongPassword()
         Prepare("Test")
+        Mailbox()
         Dim st As frmSetting = Nothing, tst As frmAccntTest = Nothing
         Dim t0 As Date, goodError As String = Nothing, goodRows As Integer, badError As String = ""
         Dim runTest As Func(Of Boolean) = Function()
@@ -240,7 +242,7 @@ Public Class SettingsTests
                                           End Function
         Dim finished As Func(Of Boolean) = Function()
                                                If tst Is Nothing Then tst = Open(Of frmAccntTest)()
-                                               Return tst IsNot Nothing AndAlso (Now - t0).TotalSeconds > 12
+                                               Return tst IsNot Nothing AndAlso (tst.cmdOK.Text <> "&Cancel" OrElse (Now - t0).TotalSeconds > 40)
                                            End Function
         Run(Nothing,
             Function()
@@ -275,8 +277,9 @@ Public Class SettingsTests
                 Return True
             End Function)
         Assert.Equal("", Trim(goodError))
-        Assert.True(goodRows >= 4, "rows: " & goodRows)
-        Assert.NotEqual("", Trim(badError))
+        Assert.Equal(5, goodRows)
+        Assert.EndsWith("testing account email message.", ServerMail().Values.Single())
+        Assert.Contains("Authentication failed", badError)
     End Sub
 
     <Fact>
