@@ -190,6 +190,89 @@ Public Class ImportExportTests
         Assert.Equal(File.ReadAllText(src & "/a.eml"), File.ReadAllText(dst & "/Report v12.eml"))
         Assert.Equal(File.ReadAllText(src & "/b.eml"), File.ReadAllText(dst & "/Second.eml"))
     End Sub
+    ''' <summary>
+    ''' Clicks, from another thread, a control of a helper program's window on the display: Mono names each
+    ''' control's X window by its text, so xdotool finds it by name (waiting up to 30 s for it to show).
+    ''' </summary>
+    Private Shared Sub XClick(ByVal sText As String, Optional ByVal iWait As Integer = 0)
+        Dim limit As DateTime = DateTime.Now.AddSeconds(30), w As String = ""
+        While w = "" AndAlso DateTime.Now < limit
+            Thread.Sleep(300)
+            Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & sText & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            w = p.StandardOutput.ReadToEnd().Trim()
+            p.WaitForExit()
+        End While
+        If w = "" Then Exit Sub
+        Thread.Sleep(iWait)
+        Process.Start("xdotool", "mousemove --window " & w.Split(ChrW(10)).Last() & " 4 4 click 1").WaitForExit()
+    End Sub
+
+    <Fact>
+    Public Sub M19_ImportMSOutlook_ThenAgain_ThenExportMSOutlook()
+        Clean()
+        ' The Outlook stand-in's store (Session.vb): store folder, mail folders, an item per .eml file named by its ENTRYID.
+        Dim store As String = NewFolder(Dir & "olstore"), store2 As String = NewFolder(Dir & "olstore2")
+        Environment.SetEnvironmentVariable("OUTLOOK_STORE", store)
+        For Each sStore In {store, store2}
+            Directory.CreateDirectory(sStore & "/Personal Folders/Inbox")
+            Directory.CreateDirectory(sStore & "/Personal Folders/Sent Items")
+        Next
+        File.WriteAllText(store & "/Personal Folders/Inbox/m1.eml", Eml("From Outlook", "bob@example.com"))
+        File.WriteAllText(store & "/Personal Folders/Sent Items/m2.eml", Eml("Sent from Outlook", "carol@example.com"))
+        RunSteps(AddressOf StartMain,
+                 Sub()
+                     ' ImpMSOutlook.exe lists the store's items: the user ticks them all and clicks OK.
+                     Dim t As New Thread(Sub()
+                                             XClick("Import all mail messages from Microsoft Outlook", 1500)
+                                             XClick("&OK", 500)
+                                         End Sub)
+                     t.Start()
+                     frmMain1.mnuImportMSOutlook.PerformClick()
+                 End Sub,
+                 Sub()
+                     ' A second import: every ENTRYID is in MsMsg.ste, so ImpMSOutlook.exe has nothing to list.
+                     Dim t As New Thread(Sub() XClick("OK", 500))
+                     t.Start()
+                     frmMain1.mnuImportMSOutlook.PerformClick()
+                     Messages.Add("second import closed")
+                 End Sub,
+                 Sub()
+                     ' Export of the Sent Items folder's messages, all ticked, into another store.
+                     Environment.SetEnvironmentVariable("OUTLOOK_STORE", store2)
+                     frmMain1.TreeView1.SelectedNode = frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Sent Items@1")
+                     OnForm = Function(f)
+                                  Dim x = TryCast(f, frmExpOutlook)
+                                  If x Is Nothing OrElse x.ListView1.Items.Count < 1 Then Return False
+                                  x.CheckBox1.Checked = True
+                                  ClickLater(x, x.cmdOK)
+                                  Return True
+                              End Function
+                     frmMain1.mnuExportMSOutlook.PerformClick()
+                     Messages.Add("export started")
+                 End Sub)
+        Assert.StartsWith("2 Email message(s) have been successfully imported from Microsoft Outlook", Messages(0))
+        Assert.Equal("second import closed", Messages(1))
+        ' Each message in the account's folder of the same name, once, zipped; the ENTRYIDs recorded.
+        Dim inbox = Index("Inbox"), sent = Index("Sent Items")
+        Assert.Equal(1, inbox.Length)
+        Assert.Contains("<~|!>From Outlook<~|!>", inbox(0))
+        Assert.True(File.Exists(User() & "Home/Inbox/" & Split(inbox(0), "<~|!>")(0) & ".zip"))
+        Assert.Equal(1, sent.Length)
+        Assert.Contains("<~|!>Sent from Outlook<~|!>", sent(0))
+        Assert.Equal({"m1deml", "m2deml"}, File.ReadAllLines(User() & "MsMsg.ste"))
+        ' ExpMSOutlook.exe, given the ticked message (zipped) and the passphrase, files it in the folder of that name.
+        XClick("OK")
+        Dim items As String() = {}
+        Dim limit As DateTime = DateTime.Now.AddSeconds(20)
+        While items.Length = 0 AndAlso DateTime.Now < limit
+            Thread.Sleep(300)
+            items = Directory.GetFiles(store2 & "/Personal Folders/Sent Items", "*.eml")
+        End While
+        Assert.Equal(1, items.Length)
+        Assert.Contains("Subject: Sent from Outlook", File.ReadAllText(items(0)))
+        Assert.Empty(Directory.GetFiles(store2 & "/Personal Folders/Inbox"))
+    End Sub
+
     <Fact>
     Public Sub M23_AddressBook_AddContact_AndCompletionFromEmailSte()
         Clean()
