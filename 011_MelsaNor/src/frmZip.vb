@@ -45,7 +45,7 @@ Public Class frmZip
         On Error Resume Next
 
         RunCompressFun()
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
 
     End Sub
 

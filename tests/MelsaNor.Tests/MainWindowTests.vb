@@ -257,4 +257,174 @@ Public Class MainWindowTests
                 Return v IsNot Nothing AndAlso v.txtSub.Text = "Quarterly report"
             End Function)
     End Sub
+
+    ''' <summary>
+    ''' A right click on the folder's node shows the folder menu, which holds this thread in its own
+    ''' loop; once it is up it is closed through that loop, as a user moves on to an item. Then item
+    ''' is clicked when the menu left it enabled. Answers its Enabled.
+    ''' </summary>
+    Private Function FolderMenu(ByVal folder As String, ByVal item As MenuItem) As Boolean
+        Dim n As TreeNode = Node(folder), shown As Boolean
+        Dim wndField = GetType(Menu).GetField("Wnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim away As New Thread(Sub()
+                                   For i As Integer = 1 To 50
+                                       Thread.Sleep(100)
+                                       Dim wnd = TryCast(wndField.GetValue(frmMain1.ContextMenuFolder), Control)
+                                       If wnd IsNot Nothing AndAlso wnd.Visible Then
+                                           shown = True
+                                           frmMain1.BeginInvoke(New MethodInvoker(AddressOf wnd.Hide))
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub) With {.IsBackground = True}
+        away.Start()
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMain1.TreeView1,
+            {New MouseEventArgs(MouseButtons.Right, 1, n.Bounds.X + 2, n.Bounds.Y + 2, 0)})
+        away.Join()
+        Assert.True(shown, "the folder menu shows")
+        If item.Enabled Then item.PerformClick()
+        Return item.Enabled
+    End Function
+
+    <Fact>
+    Public Sub Trash_DeleteFromTrash_ThenEmptyTrashFromTheFolderMenu()
+        Prepare()
+        Run(False,
+            Function()
+                Answer("")
+                Deliver("t1", "One") : Deliver("t2", "Two") : Deliver("t3", "Three")
+                If frmMain1.lvMessages.Items.Count < 3 Then Return False
+                For Each i As ListViewItem In frmMain1.lvMessages.Items
+                    i.Selected = True
+                Next
+                frmMain1.CMenuItemDeleteMail.PerformClick()
+                frmMain1.TreeView1.SelectedNode = Node("Trash")
+                Return True
+            End Function,
+            Function() frmMain1.lvMessages.Items.Count = 3,
+            Function()
+                SelectRow(frmMain1.lvMessages.Items.Cast(Of ListViewItem).First(Function(x) x.SubItems(5).Text = "t1").Index)
+                frmMain1.CMenuItemDeleteMail.PerformClick()
+                Assert.Equal({"t2", "t3"}, Ids("Trash").OrderBy(Function(x) x).ToArray())
+                Assert.False(File.Exists(Dir & "Default\Test\Trash\t1.eml"))
+                Assert.False(FolderMenu("Inbox", frmMain1.CMenuItemEmptyTrash))
+                Assert.True(FolderMenu("Trash", frmMain1.CMenuItemEmptyTrash))
+                Return True
+            End Function,
+            Function()
+                Assert.Empty(Ids("Trash"))
+                Assert.Empty(Directory.GetFiles(Dir & "Default\Test\Trash", "*.eml"))
+                Assert.Equal(0, frmMain1.lvMessages.Items.Count)
+                Return True
+            End Function)
+    End Sub
+
+    <Fact>
+    Public Sub Folder_RenameAndDelete_FromTheFolderMenu_OnlyForCustomFolders()
+        Prepare()
+        Run(False,
+            Function()
+                Assert.True(frmMain1.CreateNewFolder("Work"))
+                Deliver("w1", "Plan")
+                SelectRow(0)
+                frmMain1.MoveMail("Work@1")
+                Assert.False(FolderMenu("Inbox", frmMain1.CMenuItemRenameFolder))
+                Assert.False(FolderMenu("Inbox", frmMain1.CMenuItemDelFolder))
+                Answer("Projects")
+                Assert.True(FolderMenu("Work", frmMain1.CMenuItemRenameFolder))
+                Return True
+            End Function,
+            Function()
+                Assert.Null(Node("Work"))
+                Assert.NotNull(Node("Projects"))
+                Assert.Equal({"w1"}, Ids("Projects"))
+                Assert.Contains("Projects", File.ReadAllLines(Dir & "Default\Test\Folder.ste"))
+                Assert.True(FolderMenu("Projects", frmMain1.CMenuItemDelFolder))
+                Return True
+            End Function,
+            Function()
+                Assert.Null(Node("Projects"))
+                Assert.False(Directory.Exists(Dir & "Default\Test\Projects"))
+                Assert.DoesNotContain("Projects", File.ReadAllLines(Dir & "Default\Test\Folder.ste"))
+                Return True
+            End Function)
+    End Sub
+
+    ''' <summary>A rule made in Message Filter (subject contains "project", move to Work) is saved, reloaded and picks the folder.</summary>
+    <Fact>
+    Public Sub MessageFilter_RuleMadeInTheDialog_PicksTheFolder()
+        Prepare()
+        Dim stage As Integer
+        Dim link = Sub(l As LinkLabel) l.BeginInvoke(New Action(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {New LinkLabelLinkClickedEventArgs(l.Links(0))})))
+        Run(False,
+            Function()
+                Assert.True(frmMain1.CreateNewFolder("Work"))
+                OnDialog = Sub(f)
+                               Dim main = TryCast(f, frmMsgFilterMain), flt = TryCast(f, frmMsgFilter)
+                               If main IsNot Nothing AndAlso stage = 0 AndAlso main.Panel1.Controls.Count > 0 Then
+                                   stage = 1 : link(main.Panel1.Controls.OfType(Of LinkLabel).Single(Function(l) l.Text = "Test"))
+                               ElseIf flt IsNot Nothing AndAlso stage = 1 AndAlso flt.Panel1.Controls.Count = 9 Then
+                                   stage = 2
+                                   flt.Panel1.Controls("cbFromAdr1").Text = "Subject"
+                                   flt.Panel1.Controls("txtFromAd1").Text = "project"
+                                   link(DirectCast(flt.Panel1.Controls("lnkLblMov1"), LinkLabel))
+                               ElseIf flt IsNot Nothing AndAlso stage = 2 AndAlso flt.TreeView1.Nodes.Count > 0 Then
+                                   stage = 3
+                                   flt.TreeView1.SelectedNode = flt.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Work")
+                                   flt.cmdOK2.PerformClick()
+                                   flt.cmdOK.PerformClick()
+                               ElseIf main IsNot Nothing AndAlso stage = 3 Then
+                                   stage = 4 : main.cmdClose.PerformClick()
+                               End If
+                           End Sub
+                frmMain1.MenuItemMsgFilter.PerformClick()
+                Return True
+            End Function)
+        Assert.Equal(4, stage)
+        Assert.Equal({"1<~|!>1<~|!>0<~|!>Work<~|!>project"}, File.ReadAllLines(Dir & "Default\Test\MsgFilterDetail.ste"))
+        Assert.Equal("Work", MsgFilterRun(1, "Bob", "bob@example.com", "The Project plan"))
+        Assert.Equal("Inbox", MsgFilterRun(1, "Bob", "bob@example.com", "Lunch"))
+    End Sub
+
+    ''' <summary>Options > Encryption with "apply to all": frmZip zips every stored message, and "no compression" unzips them.</summary>
+    <Fact>
+    Public Sub Compression_AppliedToAllMessages_FromTheOptions()
+        Prepare()
+        Dim choice, stage As Integer
+        OnDialog = Sub(f)
+                       Dim man = TryCast(f, frmManageAccount), o = TryCast(f, frmOptions)
+                       If man IsNot Nothing AndAlso stage = 0 Then
+                           stage = 1 : man.BeginInvoke(New Action(AddressOf man.cmdOption.PerformClick))
+                       ElseIf o IsNot Nothing AndAlso stage = 1 Then
+                           stage = 2
+                           o.TabControl1.SelectedIndex = 1
+                           If choice = 1 Then o.RadioButton1.Checked = True Else o.RadioButton3.Checked = True
+                           o.BeginInvoke(New Action(Sub()
+                                                        o.CheckBoxApplyAll.Checked = True      ' asks Yes / No first
+                                                        o.cmdOK.PerformClick()
+                                                    End Sub))
+                       ElseIf f.GetType.Name.Contains("MessageBox") Then
+                           f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                       ElseIf man IsNot Nothing AndAlso stage = 2 AndAlso Not Application.OpenForms.OfType(Of frmOptions)().Any(Function(x) x.Visible) Then
+                           stage = 3 : man.Close()
+                       End If
+                   End Sub
+        Dim files = Function() Directory.GetFiles(Dir & "Default\Test\Inbox").Select(Function(x) Path.GetFileName(x)).Where(Function(x) x.StartsWith("c")).OrderBy(Function(x) x).ToArray()
+        Dim zipped() As String = Nothing, unzipped() As String = Nothing
+        Run(False,
+            Function()
+                Deliver("c1", "First") : Deliver("c2", "Second")
+                choice = 1 : stage = 0
+                frmMain1.mnuAccountSetting.PerformClick()
+                zipped = files()
+                choice = 3 : stage = 0
+                frmMain1.mnuAccountSetting.PerformClick()
+                unzipped = files()
+                Return True
+            End Function)
+        Assert.Equal({"c1.zip", "c2.zip"}, zipped)
+        Assert.Equal({"c1.eml", "c2.eml"}, unzipped)
+        Assert.Contains("Body of Second", File.ReadAllText(Dir & "Default\Test\Inbox\c2.eml"))
+        Assert.Equal("3,1", File.ReadAllText(Dir & "Default\CompressMethod.ste").Trim())
+    End Sub
 End Class
