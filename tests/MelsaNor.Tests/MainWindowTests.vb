@@ -427,4 +427,35 @@ Public Class MainWindowTests
         Assert.Contains("Body of Second", File.ReadAllText(Dir & "Default\Test\Inbox\c2.eml"))
         Assert.Equal("3,1", File.ReadAllText(Dir & "Default\CompressMethod.ste").Trim())
     End Sub
+
+    ''' <summary>A received message's attachment is listed under the preview and Save As writes it where the save dialog says.</summary>
+    <Fact>
+    Public Sub Read_AttachmentIsListed_AndSaveAsWritesIt()
+        Prepare()
+        Dim target As String = Dir & "saved-note.txt", listed() As String = Nothing
+        If File.Exists(target) Then File.Delete(target)
+        OnDialog = Sub(f)
+                       If f.GetType.Name <> "DialogForm" Then Exit Sub
+                       Dim all = f.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control)))
+                       all.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = target
+                       DirectCast(f.AcceptButton, Button).PerformClick()
+                   End Sub
+        Run(False,
+            Function()
+                Deliver("a1", "With file")
+                File.WriteAllText(Dir & "Default\Test\Inbox\a1.eml", String.Join(vbCrLf, {"From: sender@localhost", "To: testuser@localhost", "Subject: With file",
+                    "MIME-Version: 1.0", "Content-Type: multipart/mixed; boundary=""b1""", "", "--b1", "Content-Type: text/plain", "", "See the note.", "--b1",
+                    "Content-Type: text/plain; name=""note.txt""", "Content-Disposition: attachment; filename=""note.txt""", "", "attached text", "--b1--", ""}))
+                Return frmMain1.lvMessages.Items.Count = 1 AndAlso SelectRow(0)
+            End Function,
+            Function() frmMain1.ListViewAttach.Items.Count > 0,
+            Function()
+                listed = frmMain1.ListViewAttach.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                frmMain1.ListViewAttach.Items(0).Selected = True
+                frmMain1.CMenuItemAttachSaveAs.PerformClick()
+                Return True
+            End Function)
+        Assert.Equal({"note.txt"}, listed)
+        Assert.Equal("attached text", File.ReadAllText(target).Trim())
+    End Sub
 End Class
