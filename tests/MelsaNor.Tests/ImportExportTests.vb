@@ -328,8 +328,10 @@ Public Class ImportExportTests
         End While
         ' Accounts exist and Cont736134 says "continue": the passphrase goes encrypted to the
         ' converter, which is started, and MelsaNor ends without its main window.
+        Dim handed As String = File.ReadAllLines(Dir & "Convert/Da736134.ste")(0)
+        Directory.Delete(Dir & "Convert", True)      ' a later login must not convert again
         Assert.Equal(Dir & "Convert/ConvertMailData.exe|" & vbLf, Started())
-        Assert.Equal(PASS, New clsEncDecString().DecryptString128Bit(File.ReadAllLines(Dir & "Convert/Da736134.ste")(0), CONVERT_KEY))
+        Assert.Equal(PASS, New clsEncDecString().DecryptString128Bit(handed, CONVERT_KEY))
         Assert.Null(frmMain1)
     End Sub
 End Class
