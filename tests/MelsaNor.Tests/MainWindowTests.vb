@@ -171,7 +171,13 @@ Public Class MainWindowTests
                 Return SelectRow(0)
             End Function,
             Function()
-                frmMain1.MoveMail("Work@1")
+                OnDialog = Sub(f)
+                               Dim chose = TryCast(f, frmChoseMoveFolder)
+                               If chose Is Nothing Then Exit Sub
+                               chose.TreeView1.SelectedNode = chose.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Work@1")
+                               chose.cmdOK.PerformClick()
+                           End Sub
+                frmMain1.CMenuItemMoveTo.PerformClick()
                 Return True
             End Function,
             Function()
