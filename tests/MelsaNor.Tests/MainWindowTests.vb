@@ -464,4 +464,27 @@ Public Class MainWindowTests
         Assert.Equal({"note.txt"}, listed)
         Assert.Equal("attached text", File.ReadAllText(target).Trim())
     End Sub
+
+    ''' <summary>A message dragged with the mouse (xdotool) from the list onto a folder of the tree moves there.</summary>
+    <Fact>
+    Public Sub Move_DragMessageOntoAFolder()
+        Prepare()
+        Run(False,
+            Function()
+                Assert.True(frmMain1.CreateNewFolder("Work"))
+                Deliver("g1", "Drag me")
+                Return frmMain1.lvMessages.Items.Count = 1
+            End Function,
+            Function()
+                Dim r As Drawing.Rectangle = frmMain1.lvMessages.Items(0).Bounds, n As Drawing.Rectangle = Node("Work").Bounds
+                Dim a As Drawing.Point = frmMain1.lvMessages.PointToScreen(New Drawing.Point(r.X + 40, r.Y + r.Height \ 2))
+                Dim b As Drawing.Point = frmMain1.TreeView1.PointToScreen(New Drawing.Point(n.X + 10, n.Y + n.Height \ 2))
+                Process.Start("xdotool", String.Format("mousemove {0} {1} mousedown 1 sleep 0.5 mousemove {2} {3} sleep 0.5 mousemove {4} {5} sleep 0.5 mousemove {6} {5} sleep 0.5 mouseup 1",
+                                                       a.X, a.Y, a.X + 15, a.Y + 3, b.X, b.Y, b.X + 2))
+                Return True
+            End Function,
+            Function() Ids("Work").Length = 1)
+        Assert.Equal({"g1"}, Ids("Work"))
+        Assert.Empty(Ids("Inbox"))
+    End Sub
 End Class
