@@ -47,7 +47,7 @@ Public Class SettingsTests
     ''' then each step on a timer tick until it answers True; closes what stays open (max 120 s).
     ''' </summary>
     Private Sub Run(ByVal start As Action, ParamArray steps() As Func(Of Boolean))
-        Dim stepNo As Integer = 0
+        Dim stepNo As Integer = 0, err As Exception = Nothing
         Dim ok As Boolean = UiThread.Run(
             Sub()
                 frmMain1 = Nothing
@@ -70,26 +70,34 @@ Public Class SettingsTests
                 Else
                     start()
                 End If
+                ' Two timers: a timer does not tick again while its own Tick runs (a box a step opens).
+                Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
+                AddHandler closer.Tick, Sub()
+                                            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                If f.GetType.Name.Contains("MessageBox") AndAlso f.Visible Then
+                                                    Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                    Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK" OrElse x.Text.Replace("&", "") = "Yes")
+                                                    If Answer AndAlso b IsNot Nothing Then b.PerformClick() Else f.Close()
+                                                End If
+                                            Next
+                                        End Sub
                 Dim tm As New System.Windows.Forms.Timer With {.Interval = 250}
                 AddHandler tm.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                            If f.GetType.Name.Contains("MessageBox") Then
-                                                Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-                                                Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK" OrElse x.Text.Replace("&", "") = "Yes")
-                                                If Answer AndAlso b IsNot Nothing Then b.PerformClick() Else f.Close()
-                                            End If
-                                        Next
                                         If stepNo = -1 Then
                                             If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
                                         ElseIf stepNo < steps.Length Then
-                                            If steps(stepNo)() Then stepNo += 1
+                                            Try         ' under Mono an exception from a tick opens a modal error window
+                                                If steps(stepNo)() Then stepNo += 1
+                                            Catch ex As Exception
+                                                err = ex : stepNo = steps.Length
+                                            End Try
                                         Else                ' done: close the windows left open (modal ones first)
                                             For Each f As Form In Application.OpenForms.Cast(Of Form).Reverse().ToList()
                                                 If f IsNot frmMain1 Then f.Close() : Exit For
                                             Next
                                         End If
                                     End Sub
-                tm.Start()
+                closer.Start() : tm.Start()
                 Dim deadline As Date = Now.AddSeconds(120)
                 Do While Now < deadline AndAlso (stepNo < steps.Length OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot frmMain1))
                     Application.DoEvents()
@@ -100,9 +108,10 @@ Public Class SettingsTests
                     Application.DoEvents()
                     Threading.Thread.Sleep(20)
                 Loop
-                tm.Stop()
+                tm.Stop() : closer.Stop()
                 Application.DoEvents()
             End Sub, 150000)
+        If err IsNot Nothing Then Throw New Exception("a step failed: " & err.ToString(), err)
         Assert.True(ok AndAlso stepNo = steps.Length, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
     End Sub
 
