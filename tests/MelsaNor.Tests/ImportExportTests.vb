@@ -25,16 +25,7 @@ Public Class ImportExportTests
 
     ''' <summary>Sub Main's steps up to the licence check; then login's passphrase.</summary>
     Private Sub StartLikeMain()
-        ModIniFile.CheckINI()
-        szLangid = ModIniFile.GetLanguage
-        szCharset = ModIniFile.GetCharset()
-        InitLicense()
-        InitLibraryA()
-        szUserName = "User"
-        boolTrial = True
-        ModOEM.LoadOEMData()
-        ProgramRunPath = Application.StartupPath
-        UserFolder = "Default"
+        ProgramStart.StartLikeMain(False)
         g_LoginPass = PASS
         g_Password = "k" & PASS
     End Sub

@@ -53,16 +53,7 @@ Public Class MailTests
         Dim ran As Boolean = UiThread.Run(Sub()
                                 Try
                                     frmMain1 = Nothing
-                                    ModIniFile.CheckINI()
-                                    szLangid = ModIniFile.GetLanguage
-                                    szCharset = ModIniFile.GetCharset()
-                                    InitLicense()
-                                    InitLibraryA()
-                                    szUserName = "User"
-                                    boolTrial = Not licensed
-                                    ModOEM.LoadOEMData()
-                                    ProgramRunPath = Application.StartupPath
-                                    UserFolder = "Default"
+                                    ProgramStart.StartLikeMain(licensed)
                                     Dim login As New frmLogin
                                     File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(login.SECERT_KEY & PASS) & vbCrLf)
                                     login.Show()

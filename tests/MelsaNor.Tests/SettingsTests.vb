@@ -51,16 +51,7 @@ Public Class SettingsTests
         Dim ok As Boolean = UiThread.Run(
             Sub()
                 frmMain1 = Nothing
-                ModIniFile.CheckINI()
-                szLangid = ModIniFile.GetLanguage
-                szCharset = ModIniFile.GetCharset()
-                InitLicense()
-                InitLibraryA()
-                szUserName = "User"
-                boolTrial = True
-                ModOEM.LoadOEMData()
-                ProgramRunPath = Application.StartupPath
-                UserFolder = "Default"
+                ProgramStart.StartLikeMain(False)
                 If start Is Nothing Then
                     Dim login As New frmLogin
                     login.Show()

@@ -11,18 +11,9 @@ Public Class StartTests
         Return Dir & "bp.ste"
     End Function
 
-    ''' <summary>Sub Main's steps up to the licence check (without the single-instance mutex and End).</summary>
+    ''' <summary>The program's start up to the licence check, with the user folder made as Sub Main makes it.</summary>
     Private Sub StartLikeMain()
-        ModIniFile.CheckINI()
-        szLangid = ModIniFile.GetLanguage
-        szCharset = ModIniFile.GetCharset()
-        InitLicense()
-        InitLibraryA()
-        szUserName = "User"
-        boolTrial = True
-        ModOEM.LoadOEMData()
-        ProgramRunPath = Application.StartupPath
-        UserFolder = "Default"
+        ProgramStart.StartLikeMain(False)
         If Not FolderExists(Application.StartupPath & "\" & UserFolder) Then MkDir(Application.StartupPath & "\" & UserFolder)
     End Sub
 
