@@ -63,7 +63,8 @@ Public Class ImportExportTests
 
     ''' <summary>
     ''' Runs setup on a UI thread with a message loop whose timer answers dialogs; each step is posted to
-    ''' that loop once the step before has shown its message box (max 60 s each); then the loop ends.
+    ''' that loop once the step before has shown its message box (max 180 s each, as a slow machine
+    ''' takes long to start a helper exe); then the loop ends.
     ''' </summary>
     Private Sub RunSteps(ByVal setup As Action, ByVal ParamArray steps As Action())
         Dim err As Exception = Nothing, ui As Form = Nothing
@@ -83,12 +84,13 @@ Public Class ImportExportTests
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         For i As Integer = 0 To steps.Length
-            Dim limit As DateTime = DateTime.Now.AddSeconds(60)
+            Dim limit As DateTime = DateTime.Now.AddSeconds(180)
             While t.IsAlive AndAlso DateTime.Now < limit AndAlso (ui Is Nothing OrElse Messages.Count < i OrElse
                     (frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.Nodes.Count = 0))
                 Thread.Sleep(200)
             End While
             If Not t.IsAlive Then Exit For
+            If DateTime.Now >= limit Then Console.WriteLine("step " & i & " timed out; messages: " & String.Join(" | ", Messages))
             ui.BeginInvoke(If(i < steps.Length, steps(i), New Action(AddressOf Application.ExitThread)))
         Next
         If Not t.Join(20000) Then t.Abort()
@@ -183,10 +185,10 @@ Public Class ImportExportTests
     End Sub
     ''' <summary>
     ''' Clicks, from another thread, a control of a helper program's window on the display: Mono names each
-    ''' control's X window by its text, so xdotool finds it by name (waiting up to 30 s for it to show).
+    ''' control's X window by its text, so xdotool finds it by name (waiting up to 120 s for it to show).
     ''' </summary>
     Private Shared Sub XClick(ByVal sText As String, Optional ByVal iWait As Integer = 0)
-        Dim limit As DateTime = DateTime.Now.AddSeconds(30), w As String = ""
+        Dim limit As DateTime = DateTime.Now.AddSeconds(120), w As String = ""
         While w = "" AndAlso DateTime.Now < limit
             Thread.Sleep(300)
             Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & sText & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -254,7 +256,7 @@ Public Class ImportExportTests
         ' ExpMSOutlook.exe, given the ticked message (zipped) and the passphrase, files it in the folder of that name.
         XClick("OK")
         Dim items As String() = {}
-        Dim limit As DateTime = DateTime.Now.AddSeconds(20)
+        Dim limit As DateTime = DateTime.Now.AddSeconds(90)
         While items.Length = 0 AndAlso DateTime.Now < limit
             Thread.Sleep(300)
             items = Directory.GetFiles(store2 & "/Personal Folders/Sent Items", "*.eml")
@@ -287,7 +289,7 @@ Public Class ImportExportTests
                      completed = m.txtTo.Text
                      Messages.Add("done")
                  End Sub)
-        Dim limit As DateTime = DateTime.Now.AddSeconds(10)
+        Dim limit As DateTime = DateTime.Now.AddSeconds(60)
         While Started().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length < 2 AndAlso DateTime.Now < limit
             Thread.Sleep(200)
         End While
@@ -311,9 +313,10 @@ Public Class ImportExportTests
                  Sub()
                      login.txtpass.Text = PASS
                      login.cmdOK.PerformClick()
+                     Messages.Add("login ended")   ' no message box: the loop need not wait for one
                  End Sub)
         File.Delete(Dir & "bp.ste")
-        Dim limit As DateTime = DateTime.Now.AddSeconds(10)
+        Dim limit As DateTime = DateTime.Now.AddSeconds(60)
         While Started() = "" AndAlso DateTime.Now < limit
             Thread.Sleep(200)
         End While
