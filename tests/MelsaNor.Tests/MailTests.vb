@@ -8,9 +8,6 @@ Imports MelsaNor
 Public Class MailTests
     Private Const PASS As String = "passphrase1"
     Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
-    Private Messages As New List(Of String)
-    ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
-    Private OnDialog As Action(Of Form)
 
     ''' <summary>Writes the account (plain account.ini: the program encrypts it) and option files.</summary>
     Private Sub Prepare(ByVal pop3Port As Integer, ByVal password As String, ParamArray options() As String)
@@ -25,13 +22,6 @@ Public Class MailTests
         Messages.Clear()
     End Sub
 
-    Private Function OpenForm(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Index rows (id, from, to, date, subject ...) of a folder of the test account.</summary>
     Private Function IndexRows(ByVal folder As String) As List(Of String())
         Dim p As String = Dir & "Default\Test\" & folder & "\" & folder & ".ste"
@@ -42,56 +32,6 @@ Public Class MailTests
     Private Function ListSubjects() As String()
         Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray()
     End Function
-
-    ''' <summary>
-    ''' Logs in through frmLogin (trial unless licensed is set), waits for the main window, runs the
-    ''' steps in turn (a step returns True when done) and closes the main window, on the tests' UI
-    ''' thread. The loop is pumped here, so it does not wait for Application.ExitThread's quit.
-    ''' </summary>
-    Private Sub Run(ByVal licensed As Boolean, ParamArray steps() As Func(Of Boolean))
-        Dim err As Exception = Nothing, stepNo As Integer = -1
-        Dim ran As Boolean = UiThread.Run(Sub()
-                                Try
-                                    frmMain1 = Nothing
-                                    ProgramStart.StartLikeMain(licensed)
-                                    Dim login As New frmLogin
-                                    File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(login.SECERT_KEY & PASS) & vbCrLf)
-                                    login.Show()
-                                    login.txtpass.Text = PASS
-                                    login.cmdOK.PerformClick()
-                                    Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
-                                    AddHandler closer.Tick, Sub()
-                                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                                    If OnDialog IsNot Nothing AndAlso f.Visible Then OnDialog(f)
-                                                                    If f.GetType.Name.Contains("MessageBox") Then
-                                                                        SyncLock Messages       ' Mono's box draws its text itself
-                                                                            Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-                                                                        End SyncLock
-                                                                        f.Close()
-                                                                    End If
-                                                                Next
-                                                            End Sub
-                                    closer.Start()
-                                    Dim deadline As Date = Now.AddSeconds(100)
-                                    Do While Now < deadline AndAlso Not (stepNo = steps.Length AndAlso frmMain1.IsDisposed)
-                                        Application.DoEvents()
-                                        Thread.Sleep(50)
-                                        If stepNo = -1 Then
-                                            If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
-                                        ElseIf stepNo < steps.Length Then
-                                            If steps(stepNo)() Then stepNo += 1
-                                            If stepNo = steps.Length Then frmMain1.Close()
-                                        End If
-                                    Loop
-                                    Application.DoEvents()      ' takes up the quit that the main window's close posted
-                                    closer.Stop()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                            End Sub, 110000)
-        If err IsNot Nothing Then Throw New Exception("UI thread failed at step " & stepNo & ": " & err.ToString(), err)
-        Assert.True(ran AndAlso stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
-    End Sub
 
     ''' <summary>New mail from the toolbar: frmMail for the active account, filled in and sent (menu Send).</summary>
     Private Function Compose(ByVal subject As String, ByVal body As String) As frmMail
@@ -109,7 +49,7 @@ Public Class MailTests
         Prepare(1110, "testpass")
         Mailbox()
         Dim sent As Boolean
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 Compose("Hello from MelsaNor", "<b>Hi</b> there").mnuSend.PerformClick()
                 sent = frmSend1 IsNot Nothing
@@ -128,7 +68,7 @@ Public Class MailTests
         Prepare(1110, "testpass")
         Mailbox()
         Dim shown() As String = Nothing, opened As Boolean
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 Compose("Round trip", "text").mnuSend.PerformClick()
                 Return True
@@ -159,7 +99,7 @@ Public Class MailTests
         Prepare(1110, "testpass", "DownMethod", "0", "CompressMethod", "1")
         Mailbox("Keep on server")
         Dim listed() As String = Nothing, shown() As String = Nothing
-        Run(True,
+        RunLoggedIn(True, PASS, 100,
             Function()
                 Compose("Round trip preview", "text").mnuSend.PerformClick()
                 Return True
@@ -198,7 +138,7 @@ Public Class MailTests
         Prepare(1110, "testpass")
         Mailbox("Old mail", "New mail")
         Dim listed() As String = Nothing
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 For Each m In ServerMail().Where(Function(kv) kv.Value = "Old mail")
                     InsertUidl(m.Key, ActiveAccntPos)          ' received before
@@ -224,7 +164,7 @@ Public Class MailTests
         Prepare(1110, "testpass", "DownMethod", "1", "DownAuto", "1", "DownAutoTime", "1")
         Mailbox("Auto 1")
         Dim armed As String = "", again As String = "", seen As Boolean, shown() As String = Nothing
-        Run(True,
+        RunLoggedIn(True, PASS, 100,
             Function()
                 armed = frmMain1.Timer2RecvAuto.Enabled & "," & frmMain1.Timer2RecvAuto.Interval
                 frmMain1.Timer2RecvAuto.Interval = 200            ' the minute passes
@@ -248,7 +188,7 @@ Public Class MailTests
     Public Sub AutoReceive_StaysOffInTrial()
         Prepare(1110, "testpass", "DownMethod", "1", "DownAuto", "1", "DownAutoTime", "1")
         Dim armed As Boolean = True
-        Run(False, Function()
+        RunLoggedIn(False, PASS, 100, Function()
                        armed = frmMain1.Timer2RecvAuto.Enabled
                        Return True
                    End Function)
@@ -261,7 +201,7 @@ Public Class MailTests
         Prepare(1110, "testpass")
         Mailbox()
         Dim frm As frmMail = Nothing, draft As List(Of String()) = Nothing
-        Run(True,
+        RunLoggedIn(True, PASS, 100,
             Function()
                 frm = Compose("Draft one", "later")
                 frm.mnuSave.PerformClick()
@@ -280,7 +220,7 @@ Public Class MailTests
     <Fact>
     Public Sub Drafts_RefusedInTrial()
         Prepare(1110, "testpass")
-        Run(False, Function()
+        RunLoggedIn(False, PASS, 100, Function()
                        Compose("No draft", "x").mnuSave.PerformClick()
                        Return True
                    End Function)
@@ -302,7 +242,7 @@ Public Class MailTests
                        rp.cmdCC.PerformClick()
                        rp.cmdOK.PerformClick()
                    End Sub
-        Run(False, Function()
+        RunLoggedIn(False, PASS, 100, Function()
                        Dim frm As New frmMail
                        frm.SelectAccntPos = ActiveAccntPos
                        frm.Show()
@@ -324,7 +264,7 @@ Public Class MailTests
         Prepare(1110, "wrongpass")
         Mailbox("Stays")
         Dim errText As String = ""
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 InvokeRecv(ActiveAccntPos)
                 Return True
@@ -346,7 +286,7 @@ Public Class MailTests
     Public Sub Send_ServerNotAnswering_ShowsTheError_AndKeepsTheOutbox()
         Prepare(1110, "testpass")
         Dim errText As String = ""
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 act_SMTPPort(ActiveAccntPos) = "2599"       ' as if set so in the account settings
                 Compose("Waiting", "x").mnuSend.PerformClick()
@@ -368,7 +308,7 @@ Public Class MailTests
     Public Sub ReceiveClassic_TrialStopsAfterNineMessages()
         Prepare(1110, "testpass")
         Mailbox(Enumerable.Range(1, 10).Select(Function(i) "Mail " & i).ToArray())
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 InvokeRecv(ActiveAccntPos)
                 Return True
@@ -391,7 +331,7 @@ Public Class MailTests
                        all.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Dir & "note.txt"
                        DirectCast(f.AcceptButton, Button).PerformClick()
                    End Sub
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 Dim frm = Compose("With file", "see file")
                 frm.cmdAdd.PerformClick()
@@ -415,7 +355,7 @@ Public Class MailTests
         File.WriteAllText(Dir & "Default\Test\Folder.ste", "Work" & vbCrLf)
         File.WriteAllText(Dir & "Default\Test\MsgFilterDetail.ste", "1<~|!>1<~|!>0<~|!>Work<~|!>project" & vbCrLf)
         Mailbox("The project plan", "Lunch")
-        Run(False,
+        RunLoggedIn(False, PASS, 100,
             Function()
                 InvokeRecv(ActiveAccntPos)
                 Return True
@@ -433,7 +373,7 @@ Public Class MailTests
         Prepare(CType(mute.LocalEndpoint, Net.IPEndPoint).Port, "testpass")
         Dim errText As String = "", started As Date
         Try
-            Run(False,
+            RunLoggedIn(False, PASS, 100,
                 Function()
                     InvokeRecv(ActiveAccntPos)
                     started = Now

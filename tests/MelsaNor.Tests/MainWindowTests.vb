@@ -7,9 +7,6 @@ Imports MelsaNor
 Public Class MainWindowTests
     Private Const PASS As String = "passphrase1"
     Private ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory
-    Private Messages As New List(Of String)
-    ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
-    Private OnDialog As Action(Of Form)
 
     Private Sub Prepare()
         If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
@@ -28,13 +25,6 @@ Public Class MainWindowTests
         frmMain1.UpdateMailContent("Inbox", 1, "sender@localhost", subject, "Tue, 15 Dec 2026 10:00:00 +0000", "300", id, "testuser@localhost", "0", "0", True, False, 1)
     End Sub
 
-    Private Function OpenForm(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
-        Next
-        Return Nothing
-    End Function
-
     Private Function Ids(ByVal folder As String) As String()
         Dim p As String = Dir & "Default\Test\" & folder & "\" & folder & ".ste"
         If Not File.Exists(p) Then Return New String() {}
@@ -51,61 +41,11 @@ Public Class MainWindowTests
         Return True
     End Function
 
-    ''' <summary>Logs in, waits for the main window, runs the steps (True when done) and closes it.</summary>
-    Private Sub Run(ByVal licensed As Boolean, ParamArray steps() As Func(Of Boolean))
-        Dim err As Exception = Nothing, stepNo As Integer = -1
-        Dim ran As Boolean = UiThread.Run(Sub()
-                                Try
-                                    frmMain1 = Nothing
-                                    frmFindMsg1 = Nothing
-                                    ProgramStart.StartLikeMain(licensed)
-                                    Dim login As New frmLogin
-                                    File.WriteAllText(Dir & "bp.ste", DigestStrToHexStr(login.SECERT_KEY & PASS) & vbCrLf)
-                                    login.Show()
-                                    login.txtpass.Text = PASS
-                                    login.cmdOK.PerformClick()
-                                    Dim closer As New System.Windows.Forms.Timer With {.Interval = 200}
-                                    AddHandler closer.Tick, Sub()
-                                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                                    If OnDialog IsNot Nothing AndAlso f.Visible Then OnDialog(f)
-                                                                    If f.IsDisposed Then Continue For
-                                                                    If f.GetType.Name.Contains("MessageBox") Then
-                                                                        Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-                                                                        f.Close()
-                                                                    End If
-                                                                Next
-                                                            End Sub
-                                    closer.Start()
-                                    Dim deadline As Date = Now.AddSeconds(60)
-                                    Do While Now < deadline AndAlso Not (stepNo = steps.Length AndAlso frmMain1.IsDisposed)
-                                        Application.DoEvents()
-                                        Thread.Sleep(50)
-                                        If stepNo = -1 Then
-                                            If frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.SelectedNode IsNot Nothing Then stepNo = 0
-                                        ElseIf stepNo < steps.Length Then
-                                            If steps(stepNo)() Then stepNo += 1
-                                            If stepNo = steps.Length Then
-                                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                    If f IsNot frmMain1 AndAlso f.Visible Then f.Close()
-                                                Next
-                                                frmMain1.Close()
-                                            End If
-                                        End If
-                                    Loop
-                                    closer.Stop()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                            End Sub, 70000)
-        If err IsNot Nothing Then Throw New Exception("UI thread failed at step " & stepNo & ": " & err.ToString(), err)
-        Assert.True(ran AndAlso stepNo = steps.Length AndAlso frmMain1.IsDisposed, "run stopped at step " & stepNo & " of " & steps.Length & "; messages: " & String.Join(" | ", Messages))
-    End Sub
-
     <Fact>
     Public Sub Read_SelectShowsPreview_OpenShowsViewer_ReplyAndForwardFillTheCompose()
         Prepare()
         Dim viewer As frmViewMsg = Nothing, reply As frmMail = Nothing
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("m1", "Hello one")
                 Return frmMain1.lvMessages.Items.Count = 1 AndAlso SelectRow(0)
@@ -143,7 +83,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Delete_MovesToTrash_MoveTo_CustomFolder()
         Prepare()
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("d1", "Delete me")
                 Deliver("d2", "Move me")
@@ -182,7 +122,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MarkUnreadAndRead_ChangeBoldAndTheFolderCount_WhenLicensed()
         Prepare()
-        Run(True,
+        RunLoggedIn(True, PASS, 60,
             Function()
                 Deliver("u1", "Unread one")
                 Return frmMain1.lvMessages.Items.Count = 1 AndAlso Node("Inbox").Text = "Inbox (1)" AndAlso SelectRow(0)
@@ -215,7 +155,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub NewFolder_FromTheFolderMenu_IsAddedToTreeDiskAndFolderList()
         Prepare()
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Answer("Work")
                 frmMain1.CMenuItemNewFolder.PerformClick()
@@ -232,7 +172,7 @@ Public Class MainWindowTests
     Public Sub Find_BySubject_ListsTheMessage_AndOpensIt()
         Prepare()
         Dim find As frmFindMsg = Nothing
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("f1", "Quarterly report")
                 Deliver("f2", "Lunch")
@@ -286,7 +226,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Trash_DeleteFromTrash_ThenEmptyTrashFromTheFolderMenu()
         Prepare()
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Answer("")
                 Deliver("t1", "One") : Deliver("t2", "Two") : Deliver("t3", "Three")
@@ -319,7 +259,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Folder_RenameAndDelete_FromTheFolderMenu_OnlyForCustomFolders()
         Prepare()
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Assert.True(frmMain1.CreateNewFolder("Work"))
                 Deliver("w1", "Plan")
@@ -353,7 +293,7 @@ Public Class MainWindowTests
         Prepare()
         Dim stage As Integer
         Dim link = Sub(l As LinkLabel) l.BeginInvoke(New Action(Sub() GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l, {New LinkLabelLinkClickedEventArgs(l.Links(0))})))
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Assert.True(frmMain1.CreateNewFolder("Work"))
                 OnDialog = Sub(f)
@@ -408,7 +348,7 @@ Public Class MainWindowTests
                    End Sub
         Dim files = Function() Directory.GetFiles(Dir & "Default\Test\Inbox").Select(Function(x) Path.GetFileName(x)).Where(Function(x) x.StartsWith("c")).OrderBy(Function(x) x).ToArray()
         Dim zipped() As String = Nothing, unzipped() As String = Nothing
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("c1", "First") : Deliver("c2", "Second")
                 choice = 1 : stage = 0
@@ -437,7 +377,7 @@ Public Class MainWindowTests
                        all.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = target
                        DirectCast(f.AcceptButton, Button).PerformClick()
                    End Sub
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("a1", "With file")
                 File.WriteAllText(Dir & "Default\Test\Inbox\a1.eml", String.Join(vbCrLf, {"From: sender@localhost", "To: testuser@localhost", "Subject: With file",
@@ -460,7 +400,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Move_DragMessageOntoAFolder()
         Prepare()
-        Run(False,
+        RunLoggedIn(False, PASS, 60,
             Function()
                 Assert.True(frmMain1.CreateNewFolder("Work"))
                 Deliver("g1", "Drag me")

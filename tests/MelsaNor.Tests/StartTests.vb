@@ -17,13 +17,6 @@ Public Class StartTests
         If Not FolderExists(Application.StartupPath & "\" & UserFolder) Then MkDir(Application.StartupPath & "\" & UserFolder)
     End Sub
 
-    Private Function OpenForm(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Runs a message loop whose timer runs setup, then stepper until it answers True; True when the loop ended (max 60 s).</summary>
     Private Function RunLoop(ByVal setup As Action, ByVal stepper As Func(Of Boolean)) As Boolean
         Return UiThread.Run(
