@@ -177,7 +177,9 @@ Public Class frmExpOutlookEML
             If i > ProgressBar1.Maximum Then
                 i = 1
             End If
-            ProgressBar1.Value = i
+            ' Set on the form's own thread: under Mono a control changed from this worker thread
+            ' can crash the program.
+            ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Value = i))
 
             ' StateImageIndex 0 is the only ticked state. LVAdd starts rows at 1 and the
             ' select-all box clears them to -1, so neither of those rows is exported.

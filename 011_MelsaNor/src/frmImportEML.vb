@@ -95,7 +95,9 @@ Public Class frmImportEML
             If index > ProgressBar1.Maximum Then
                 index = 1
             End If
-            ProgressBar1.Value = index
+            ' Set on the form's own thread: under Mono a control changed from this worker thread
+            ' can crash the program.
+            ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Value = index))
             If FileExists(file) Then
                 Dim tMsgnum As String
                 ' One new number names both the inbox copy and its mailbox record.
