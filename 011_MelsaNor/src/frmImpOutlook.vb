@@ -122,7 +122,9 @@ Public Class frmImpOutlook
                         If r > ProgressBar1.Maximum Then
                             r = 1
                         End If
-                        ProgressBar1.Value = r
+                        ' Set on the form's own thread: under Mono a control changed from this worker thread
+                        ' can crash the program.
+                        ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Value = r))
 
                         If boolCancel Then
                             sr.Close()
