@@ -37,6 +37,8 @@ Module Program
             End While
         End Using
         Console.WriteLine($"{passed} passed, {failed} failed, {skipped} skipped")
-        Return If(failed = 0 AndAlso passed > 0, 0, 1)
+        ' A thread that a failed test left running (a UI thread stuck in a dialog) must not keep the process alive.
+        Environment.Exit(If(failed = 0 AndAlso passed > 0, 0, 1))
+        Return 1
     End Function
 End Module

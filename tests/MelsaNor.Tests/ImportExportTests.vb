@@ -63,7 +63,7 @@ Public Class ImportExportTests
 
     ''' <summary>
     ''' Runs setup on a UI thread with a message loop whose timer answers dialogs; each step is posted to
-    ''' that loop once the step before has shown its message box (max 180 s each, as a slow machine
+    ''' that loop once the step before has shown its message box (max 240 s each, as a slow machine
     ''' takes long to start a helper exe); then the loop ends.
     ''' </summary>
     Private Sub RunSteps(ByVal setup As Action, ByVal ParamArray steps As Action())
@@ -84,7 +84,7 @@ Public Class ImportExportTests
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         For i As Integer = 0 To steps.Length
-            Dim limit As DateTime = DateTime.Now.AddSeconds(180)
+            Dim limit As DateTime = DateTime.Now.AddSeconds(240)
             While t.IsAlive AndAlso DateTime.Now < limit AndAlso (ui Is Nothing OrElse Messages.Count < i OrElse
                     (frmMain1 IsNot Nothing AndAlso frmMain1.TreeView1.Nodes.Count = 0))
                 Thread.Sleep(200)
@@ -185,10 +185,10 @@ Public Class ImportExportTests
     End Sub
     ''' <summary>
     ''' Clicks, from another thread, a control of a helper program's window on the display: Mono names each
-    ''' control's X window by its text, so xdotool finds it by name (waiting up to 120 s for it to show).
+    ''' control's X window by its text, so xdotool finds it by name (waiting up to 180 s for it to show).
     ''' </summary>
     Private Shared Sub XClick(ByVal sText As String, Optional ByVal iWait As Integer = 0)
-        Dim limit As DateTime = DateTime.Now.AddSeconds(120), w As String = ""
+        Dim limit As DateTime = DateTime.Now.AddSeconds(180), w As String = ""
         While w = "" AndAlso DateTime.Now < limit
             Thread.Sleep(300)
             Dim p As Process = Process.Start(New ProcessStartInfo("xdotool", "search --onlyvisible --name ""^" & sText & "$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -214,9 +214,10 @@ Public Class ImportExportTests
         File.WriteAllText(store & "/Personal Folders/Sent Items/m2.eml", Eml("Sent from Outlook", "carol@example.com"))
         RunSteps(AddressOf StartMain,
                  Sub()
-                     ' ImpMSOutlook.exe lists the store's items: the user ticks them all and clicks OK.
+                     ' ImpMSOutlook.exe lists the store's items (on its first timer tick, after it shows): the
+                     ' user ticks them all and clicks OK.
                      Dim t As New Thread(Sub()
-                                             XClick("Import all mail messages from Microsoft Outlook", 1500)
+                                             XClick("Import all mail messages from Microsoft Outlook", 5000)
                                              XClick("&OK", 500)
                                          End Sub)
                      t.Start()
