@@ -101,7 +101,7 @@ Public Class ImportExportTests
     Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType.Name.Contains("MessageBox") Then
-                Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                Messages.Add(MessageBoxText(f))
                 f.Close()
             ElseIf f.Text = "Browse For Folder" AndAlso PickFolder <> "" Then
                 ' Mono's folder browser: My Computer, the disk, each folder of the path, then OK.

@@ -22,6 +22,11 @@ Public Module ProgramStart
     ''' <summary>Called for each open window while a modal one runs (the steps wait meanwhile).</summary>
     Public OnDialog As Action(Of Form)
 
+    ''' <summary>A message box's text: Mono's box draws its text itself, from a field of its own.</summary>
+    Public Function MessageBoxText(ByVal f As Form) As String
+        Return CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f))
+    End Function
+
     Public Function OpenForm(Of T As Form)() As T
         For Each f As Form In Application.OpenForms
             If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
@@ -53,8 +58,8 @@ Public Module ProgramStart
                                                                     If OnDialog IsNot Nothing AndAlso f.Visible Then OnDialog(f)
                                                                     If f.IsDisposed Then Continue For
                                                                     If f.GetType.Name.Contains("MessageBox") Then
-                                                                        SyncLock Messages       ' Mono's box draws its text itself
-                                                                            Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                                        SyncLock Messages
+                                                                            Messages.Add(MessageBoxText(f))
                                                                         End SyncLock
                                                                         f.Close()
                                                                     End If

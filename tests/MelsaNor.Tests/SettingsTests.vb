@@ -18,10 +18,6 @@ Public Class SettingsTests
         frmMain1.BeginInvoke(New Action(AddressOf m.PerformClick))
     End Sub
 
-    Private Shared Function Open(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
-    End Function
-
     Private Function Key(ByVal p As String) As String
         Return New frmLogin().SECERT_KEY & p
     End Function
@@ -66,7 +62,7 @@ Public Class SettingsTests
                 AddHandler closer.Tick, Sub()
                                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                                 If f.GetType.Name.Contains("MessageBox") AndAlso f.Visible Then
-                                                    Messages.Add(CStr(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                                                    Messages.Add(MessageBoxText(f))
                                                     Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "OK" OrElse x.Text.Replace("&", "") = "Yes")
                                                     If Answer AndAlso b IsNot Nothing Then b.PerformClick() Else f.Close()
                                                 End If
@@ -187,13 +183,13 @@ Public Class SettingsTests
                 Return True
             End Function,
             Function()
-                man = Open(Of frmManageAccount)()
+                man = OpenForm(Of frmManageAccount)()
                 If man Is Nothing Then Return False
                 Click(man.cmdNew)
                 Return True
             End Function,
             Function()
-                Dim s As frmSetting = Open(Of frmSetting)()
+                Dim s As frmSetting = OpenForm(Of frmSetting)()
                 If s Is Nothing Then Return False
                 s.cmdPopDefault.PerformClick()
                 popDefault = s.txtPOP3Port.Text
@@ -204,7 +200,7 @@ Public Class SettingsTests
                 Return True
             End Function,
             Function()
-                If Open(Of frmSetting)() IsNot Nothing Then Return False
+                If OpenForm(Of frmSetting)() IsNot Nothing Then Return False
                 stored = Decrypt(Dir & "Default\account.stp", g_Password)
                 names = String.Join(",", act_AccntName.Skip(1))
                 sig = act_Signatures(Array.IndexOf(act_AccntName, "Test"))
@@ -241,7 +237,7 @@ Public Class SettingsTests
                                               Return True
                                           End Function
         Dim finished As Func(Of Boolean) = Function()
-                                               If tst Is Nothing Then tst = Open(Of frmAccntTest)()
+                                               If tst Is Nothing Then tst = OpenForm(Of frmAccntTest)()
                                                Return tst IsNot Nothing AndAlso (tst.cmdOK.Text <> "&Cancel" OrElse (Now - t0).TotalSeconds > 40)
                                            End Function
         Run(Nothing,
@@ -250,13 +246,13 @@ Public Class SettingsTests
                 Return True
             End Function,
             Function()
-                Dim man = Open(Of frmManageAccount)()
+                Dim man = OpenForm(Of frmManageAccount)()
                 If man Is Nothing Then Return False
                 Click(man.cmdNew)
                 Return True
             End Function,
             Function()
-                st = Open(Of frmSetting)()
+                st = OpenForm(Of frmSetting)()
                 If st Is Nothing Then Return False
                 st.txtAccntName.Text = "Probe" : st.txtFromName.Text = "Probe" : st.txtFromAddress.Text = "testuser@localhost"
                 st.txtUserName.Text = "testuser" : st.txtPassword.Text = "testpass"
@@ -270,7 +266,7 @@ Public Class SettingsTests
                 st.txtPassword.Text = "wrongpass"
                 Return True
             End Function,
-            Function() Open(Of frmAccntTest)() Is Nothing,
+            Function() OpenForm(Of frmAccntTest)() Is Nothing,
             runTest, finished,
             Function()
                 badError = tst.txtError.Text
@@ -299,34 +295,34 @@ Public Class SettingsTests
                     Return True
                 End Function,
                 Function()
-                    Dim man = Open(Of frmManageAccount)()
+                    Dim man = OpenForm(Of frmManageAccount)()
                     If man Is Nothing Then Return False
                     Click(man.cmdOption)
                     Return True
                 End Function,
                 Function()
-                    Dim o = Open(Of frmOptions)()
+                    Dim o = OpenForm(Of frmOptions)()
                     If o Is Nothing Then Return False
                     o.RadioBNoPreview.Checked = True : o.ChkBoxAutoRecv.Checked = True : o.ComboBoxMin.Text = "30"
                     Click(o.cmdOK)
                     Return True
                 End Function,
                 Function()
-                    If Open(Of frmOptions)() IsNot Nothing Then Return False
+                    If OpenForm(Of frmOptions)() IsNot Nothing Then Return False
                     timerOn = frmMain1.Timer2RecvAuto.Enabled
-                    Open(Of frmManageAccount)().Close()
+                    OpenForm(Of frmManageAccount)().Close()
                     Click(frmMain1.mnuHelpLanguage)
                     Return True
                 End Function,
                 Function()
-                    Dim l = Open(Of frmLanguage)()
+                    Dim l = OpenForm(Of frmLanguage)()
                     If l Is Nothing Then Return False
                     l.cblcid.SelectedIndex = l.cblcid.Items.IndexOf("0407 Deutsch")
                     Click(l.cmdOK)
                     Return True
                 End Function,
                 Function()
-                    If Open(Of frmLanguage)() IsNot Nothing Then Return False
+                    If OpenForm(Of frmLanguage)() IsNot Nothing Then Return False
                     langSet = ModIniFile.GetLanguage
                     Dim sk As New frmSkin      ' its menu item stays hidden
                     sk.Show()
@@ -335,7 +331,7 @@ Public Class SettingsTests
                     Return True
                 End Function,
                 Function()
-                    If Open(Of frmSkin)() IsNot Nothing Then Return False
+                    If OpenForm(Of frmSkin)() IsNot Nothing Then Return False
                     skinSet = ReadINI("Skin", "SkinFile", "", Dir & "setting.ini")
                     Return True
                 End Function)
@@ -369,7 +365,7 @@ Public Class SettingsTests
                 Return True
             End Function,
             Function()
-                Dim a = Open(Of frmAbout)()
+                Dim a = OpenForm(Of frmAbout)()
                 If a Is Nothing Then Return False
                 about = True
                 a.Close()
@@ -398,7 +394,7 @@ Public Class SettingsTests
             menu(Function() frmMain1.mnuLicenseBuy), answered,
             menu(Function() frmMain1.mnuLicenseEnter), answered,
             Function()
-                signInLeft = Open(Of frmSignIn)() IsNot Nothing
+                signInLeft = OpenForm(Of frmSignIn)() IsNot Nothing
                 Return True
             End Function,
             menu(Function() frmMain1.mnuLicenseLost), answered,
