@@ -134,11 +134,12 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Adds a message to a folder's index (through a QueAdd queue file while the index is held) and
-    ''' to the list when that folder is shown. NewMail_In 1 is received mail: it is marked unread.
+    ''' to the list when that folder is shown. NewMail_In 1 or 2 is received mail (Receive, Receive All):
+    ''' it is marked unread; 0 (imports, Outbox, Drafts) is not.
     ''' </summary>
     Public Function UpdateMailContent(ByVal Folder_In As String, ByVal AccntPos_In As Integer, ByVal From_In As String, ByVal Subject_In As String, ByVal Date_In As String, ByVal Size_In As String, ByVal FileId As String, ByVal To1_In As String, ByVal Read_In As String, ByVal Attach_In As Object, ByVal UnRead_In As Boolean, ByVal CompressFlag As Boolean, ByVal NewMail_In As Integer) As Boolean
         Dim sIndex As String, sAttach As String, sLine As String
-        Dim bUnread As Boolean = UnRead_In And NewMail_In = 1
+        Dim bUnread As Boolean = UnRead_In And NewMail_In <> 0
         Try
             If TypeOf Attach_In Is Boolean Then sAttach = If(CBool(Attach_In), "1", "0") Else sAttach = Trim(CStr(Attach_In))
             If sAttach = "" Then sAttach = "0"
@@ -287,7 +288,7 @@ Partial Public Class frmMain
         If sel IsNot Nothing AndAlso TreeView1.SelectedNode IsNot sel Then TreeView1.SelectedNode = sel
     End Sub
 
-    ''' <summary>Starts the automatic receive timer when automatic direct download is on with an interval (never in trial).</summary>
+    ''' <summary>Starts the automatic receive timer when automatic direct download is on with an interval (a trial run starts with it off).</summary>
     Public Sub RunRecvAuto()
         If RecvAutoFlag AndAlso RecvClassicFlag AndAlso RecvAutoMin > 0 Then
             RecvAutoTime = RecvAutoMin * 60000

@@ -5,6 +5,7 @@ Partial Public Class frmMain
 
     Private Sub mnuNewMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewMail.Click, mnuNewMail2.Click
         Dim frm As New frmMail
+        frm.SelectAccntPos = ActiveAccntPos
         frm.Show()
     End Sub
 

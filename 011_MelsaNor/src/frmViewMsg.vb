@@ -1050,9 +1050,9 @@ Public Class frmViewMsg
     ''' name "..\..\x.exe" give "C:\App\TempAttachment\View7\x.exe".
     ''' </summary>
     Private Shared Function GetAttachmentFilePath(ByVal FolderPath As String, ByVal FileName As String) As String
-        Dim BaseFolder As String = System.IO.Path.GetFullPath(FolderPath).TrimEnd("\"c) & "\"
+        Dim BaseFolder As String = System.IO.Path.GetFullPath(FolderPath).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
         Dim FilePath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(BaseFolder, System.IO.Path.GetFileName(FileName)))
-        ' The trailing backslash on BaseFolder stops a sibling such as "View70" from matching
+        ' The trailing separator on BaseFolder stops a sibling such as "View70" from matching
         ' "View7". A name that resolves to the folder itself or outside it (empty, ".", "..")
         ' throws ArgumentException, and every caller catches that.
         If (Not FilePath.StartsWith(BaseFolder, StringComparison.OrdinalIgnoreCase)) OrElse FilePath.Length <= BaseFolder.Length Then

@@ -134,10 +134,12 @@ Namespace Global.EAGetMail
             End Get
         End Property
 
-        ''' <summary>The HTML body, "" when the message has none.</summary>
+        ''' <summary>The HTML body; a message with only a text body gives that text as HTML (encoded, line
+        ''' breaks kept); "" when the message has neither.</summary>
         Public ReadOnly Property HtmlBody As String
             Get
-                Return If(m_Msg.HtmlBody, "")
+                If m_Msg.HtmlBody IsNot Nothing OrElse m_Msg.TextBody Is Nothing Then Return If(m_Msg.HtmlBody, "")
+                Return New MimeKit.Text.TextToHtml() With {.OutputHtmlFragment = True}.Convert(m_Msg.TextBody)
             End Get
         End Property
 

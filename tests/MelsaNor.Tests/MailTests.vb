@@ -33,11 +33,10 @@ Public Class MailTests
         Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray()
     End Function
 
-    ''' <summary>New mail from the toolbar: frmMail for the active account, filled in and sent (menu Send).</summary>
+    ''' <summary>File > New Mail: frmMail for the account shown in the tree, filled in (a step then sends it).</summary>
     Private Function Compose(ByVal subject As String, ByVal body As String) As frmMail
-        Dim frm As New frmMail
-        frm.SelectAccntPos = ActiveAccntPos
-        frm.Show()
+        frmMain1.mnuNewMail.PerformClick()
+        Dim frm As frmMail = Application.OpenForms.OfType(Of frmMail).Last()
         frm.txtTo.Text = ADDR
         frm.txtSubject.Text = subject
         frm.m_htmlDoc.body.innerHTML = body
@@ -48,10 +47,14 @@ Public Class MailTests
     Public Sub Send_NewMail_ReachesTheMailbox_AndMovesFromOutboxToSentItems()
         Prepare(1110, "testpass")
         Mailbox()
+        File.WriteAllText(Dir & "note.txt", "attached text")
         Dim sent As Boolean
         RunLoggedIn(False, PASS, 100,
             Function()
-                Compose("Hello from MelsaNor", "<b>Hi</b> there").mnuSend.PerformClick()
+                Dim frm = Compose("Hello from MelsaNor", "<b>Hi</b> there")
+                frm.txtTo.Text = ADDR & "; testuser@example.com"     ' both reach the test user's box
+                frm.LVAttach.Items.Add("note.txt").SubItems.Add(Dir & "note.txt")
+                frm.mnuSend.PerformClick()
                 sent = frmSend1 IsNot Nothing
                 Return True
             End Function,
@@ -60,8 +63,9 @@ Public Class MailTests
         Assert.Empty(IndexRows("Outbox"))
         Dim row = IndexRows("Sent Items").Single()
         Assert.Equal("Hello from MelsaNor", row(4))
+        Assert.Equal("1", row(6))                                  ' with attachment
         Assert.True(File.Exists(Dir & "Default\Test\Sent Items\" & row(0) & ".eml"))
-        Assert.Equal({"Hello from MelsaNor"}, ServerMail().Values.ToArray())
+        Assert.Equal({"Hello from MelsaNor", "Hello from MelsaNor"}, ServerMail().Values.ToArray())
     End Sub
     <Fact>
     Public Sub ReceiveClassic_MailSentFromTheProgram_ShowsInTheInboxList()
@@ -93,12 +97,36 @@ Public Class MailTests
         Assert.Equal(uidl, File.ReadAllText(Dir & "Default\Test\Uidl.ste").Trim())
     End Sub
 
+    ''' <summary>Received mail comes in unread: bold rows, a count in the tree; reading one lowers it (licensed: a trial keeps it).</summary>
+    <Fact>
+    Public Sub ReceiveClassic_NewMailIsUnread_ReadingOneLowersTheCount()
+        Prepare(1110, "testpass", "DownMethod", "1")
+        Mailbox("Unread 1", "Unread 2")
+        Dim inbox As Func(Of String) = Function() frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Inbox@1").Text
+        Dim bold() As Boolean = Nothing, counted As String = ""
+        RunLoggedIn(True, PASS, 100,
+            Function()
+                InvokeRecv(ActiveAccntPos)
+                Return True
+            End Function,
+            Function() frmReceiveAll1 Is Nothing,
+            Function()
+                bold = frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.Font.Bold).ToArray()
+                counted = inbox()
+                frmMain1.lvMessages.Items(0).Selected = True
+                Return True
+            End Function,
+            Function() inbox() = "Inbox (1)")
+        Assert.Equal({True, True}, bold)
+        Assert.Equal("Inbox (2)", counted)
+    End Sub
+
     ''' <summary>Preview mode is chosen in the options; a trial start always runs classic, so this runs licensed.</summary>
     <Fact>
     Public Sub ReceivePreview_TickedMessageIsDownloadedZippedAndDeleted_TheOtherStays()
         Prepare(1110, "testpass", "DownMethod", "0", "CompressMethod", "1")
         Mailbox("Keep on server")
-        Dim listed() As String = Nothing, shown() As String = Nothing
+        Dim listed() As String = Nothing, shown() As String = Nothing, unread As Boolean
         RunLoggedIn(True, PASS, 100,
             Function()
                 Compose("Round trip preview", "text").mnuSend.PerformClick()
@@ -124,10 +152,12 @@ Public Class MailTests
             Function() frmRecvHeader1 Is Nothing AndAlso frmReceive1 Is Nothing,
             Function()
                 shown = ListSubjects()
+                unread = frmMain1.lvMessages.Items(0).Font.Bold
                 Return True
             End Function)
         Assert.Equal({"Keep on server", "Round trip preview"}, listed)
         Assert.Equal({"Round trip preview"}, shown)
+        Assert.True(unread, "received mail is unread")
         Dim row = IndexRows("Inbox").Single()
         Assert.True(File.Exists(Dir & "Default\Test\Inbox\" & row(0) & ".zip"))
         Assert.Equal({"Keep on server"}, ServerMail().Values.ToArray())
