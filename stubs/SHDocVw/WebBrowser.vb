@@ -94,12 +94,22 @@ Namespace Global.mshtml
                 Dim lines() As String = text.Replace(vbCr, "").Split(CChar(vbLf))
                 Dim pos As Integer = 0
                 AddHandler doc.PrintPage, Sub(s, e)
+                                              ' Mono's printer Graphics takes the page's 1/100-inch units as points.
+                                              If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.ScaleTransform(0.72F, 0.72F)
                                               Using f As New Font("Tahoma", 9)
                                                   Dim y As Single = e.MarginBounds.Top
                                                   While pos < lines.Length AndAlso y < e.MarginBounds.Bottom
-                                                      e.Graphics.DrawString(lines(pos), f, Brushes.Black, e.MarginBounds.Left, y)
+                                                      ' The longest start of the line that fits the width, cut after its last space if it has
+                                                      ' one; the rest goes on in the next row.
+                                                      Dim line As String = lines(pos), lo As Integer = 1, hi As Integer = Math.Max(1, line.Length)
+                                                      While lo < hi
+                                                          Dim m As Integer = (lo + hi + 1) \ 2
+                                                          If e.Graphics.MeasureString(line.Substring(0, m), f).Width <= e.MarginBounds.Width Then lo = m Else hi = m - 1
+                                                      End While
+                                                      If lo < line.Length AndAlso line.LastIndexOf(" "c, lo - 1) > 0 Then lo = line.LastIndexOf(" "c, lo - 1) + 1
+                                                      e.Graphics.DrawString(Left(line, lo), f, Brushes.Black, e.MarginBounds.Left, y)
+                                                      If lo < line.Length Then lines(pos) = line.Substring(lo) Else pos += 1
                                                       y += f.GetHeight(e.Graphics)
-                                                      pos += 1
                                                   End While
                                               End Using
                                               e.HasMorePages = pos < lines.Length

@@ -21,7 +21,7 @@ Public Class MainWindowTests
     Private Sub Deliver(ByVal id As String, ByVal subject As String)
         Directory.CreateDirectory(Dir & "Default\Test\Inbox")
         File.WriteAllText(Dir & "Default\Test\Inbox\" & id & ".eml", "From: sender@localhost" & vbCrLf & "To: testuser@localhost" & vbCrLf &
-            "Subject: " & subject & vbCrLf & "Date: Tue, 15 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & subject & vbCrLf)
+            "Subject: " & subject & vbCrLf & "Date: Tue, 15 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & subject & vbCrLf & "Second line" & vbCrLf)
         frmMain1.UpdateMailContent("Inbox", 1, "sender@localhost", subject, "Tue, 15 Dec 2026 10:00:00 +0000", "300", id, "testuser@localhost", "0", "0", True, False, 1)
     End Sub
 
@@ -41,21 +41,33 @@ Public Class MainWindowTests
         Return True
     End Function
 
+    ''' <summary>What an IE stand-in shows: the HTML as text.</summary>
+    Private Function Shown(ByVal browser As AxSHDocVw.AxWebBrowser) As String
+        Return DirectCast(browser.Document, mshtml.IHTMLDocument2).body.innerHTML
+    End Function
+
+    ''' <summary>
+    ''' The message is text only: its lines show as HTML in the preview and viewer, Reply quotes them, and
+    ''' Print makes a page (a PDF from the printer stand-in) with the subject and the body.
+    ''' </summary>
     <Fact>
-    Public Sub Read_SelectShowsPreview_OpenShowsViewer_ReplyAndForwardFillTheCompose()
+    Public Sub Read_SelectShowsPreview_OpenShowsViewer_ReplyAndForwardFillTheCompose_PrintPrints()
         Prepare()
+        Const LINES As String = "Body of Hello one<br/>Second line"
         Dim viewer As frmViewMsg = Nothing, reply As frmMail = Nothing
-        RunLoggedIn(False, PASS, 60,
+        Dim page As String = PrintedText(Sub() RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("m1", "Hello one")
                 Return frmMain1.lvMessages.Items.Count = 1 AndAlso SelectRow(0)
             End Function,
             Function() frmMain1.txtSub.Text = "Hello one",
             Function()
+                Assert.Contains(LINES, Shown(frmMain1.HtmlMail))
                 frmMain1.CMenuItemOpen.PerformClick()
                 viewer = OpenForm(Of frmViewMsg)()
                 Return viewer IsNot Nothing
             End Function,
+            Function() Shown(viewer.HtmlMail).Contains(LINES),          ' the viewer loads the body on its timer
             Function()
                 Assert.Equal("Hello one", viewer.txtSub.Text)
                 viewer.Close()
@@ -65,6 +77,7 @@ Public Class MainWindowTests
             End Function,
             Function()
                 Assert.Equal("Re: Hello one", reply.txtSubject.Text)
+                Assert.Contains(LINES, reply.m_htmlDoc.body.innerHTML)
                 reply.Close()
                 frmMain1.mnuForward.PerformClick()
                 reply = OpenForm(Of frmMail)()
@@ -74,10 +87,12 @@ Public Class MainWindowTests
                 Assert.Equal("Fw: Hello one", reply.txtSubject.Text)
                 reply.Close()
                 frmMain1.CMenuItemPrint.PerformClick()
-                Dim prn As frmPrint = Application.OpenForms.OfType(Of frmPrint)().Single()
-                Assert.Equal("Hello one", prn.strSub_select)
                 Return True
-            End Function)
+            End Function,
+            Function() Not Application.OpenForms.OfType(Of frmPrint)().Any()))      ' it prints on its timer, then closes
+        Assert.Contains("Subject: </b>Hello one", page)
+        Assert.Contains("Second line", page)
+        Assert.Empty(Messages)
     End Sub
 
     <Fact>
@@ -365,9 +380,12 @@ Public Class MainWindowTests
         Assert.Equal("3,1", File.ReadAllText(Dir & "Default\CompressMethod.ste").Trim())
     End Sub
 
-    ''' <summary>A received message's attachment is listed under the preview and Save As writes it where the save dialog says.</summary>
+    ''' <summary>
+    ''' A received message's attachments are listed under the preview; Save As writes one where the save dialog
+    ''' says; Open writes it under TempAttachment\View&lt;id&gt; (a name with folders stays in that folder).
+    ''' </summary>
     <Fact>
-    Public Sub Read_AttachmentIsListed_AndSaveAsWritesIt()
+    Public Sub Read_AttachmentIsListed_SaveAsWritesIt_OpenWritesItToTheTempFolder()
         Prepare()
         Dim target As String = Dir & "saved-note.txt", listed() As String = Nothing
         If File.Exists(target) Then File.Delete(target)
@@ -390,9 +408,16 @@ Public Class MainWindowTests
                 listed = frmMain1.ListViewAttach.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
                 frmMain1.ListViewAttach.Items(0).Selected = True
                 frmMain1.CMenuItemAttachSaveAs.PerformClick()
+                frmMain1.CMenuItemAttachOpen.PerformClick()
+                Assert.Equal("attached text", File.ReadAllText(Dir & "TempAttachment\Viewa1\note.txt").Trim())
                 Return True
             End Function)
+        Assert.Empty(Messages)
         Assert.Equal({"note.txt"}, listed)
+        ' Open's path rule: folder parts of a name are dropped (a received name has none left); ".." is refused.
+        Dim pathFor = Function(name As String) GetType(frmViewMsg).GetMethod("GetAttachmentFilePath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Dir & "TempAttachment\Viewa1", name})
+        Assert.Equal(Path.GetFullPath(Dir & "TempAttachment\Viewa1\x.txt"), CStr(pathFor("..\x.txt")))
+        Assert.IsType(Of ArgumentException)(Assert.Throws(Of Reflection.TargetInvocationException)(Sub() pathFor("..")).InnerException)
         Assert.Equal("attached text", File.ReadAllText(target).Trim())
     End Sub
 

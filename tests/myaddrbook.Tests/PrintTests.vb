@@ -1,15 +1,10 @@
 ' A6: list > Print and Find > Print build the HTML of the chosen contacts, print it through the IE
-' stand-in (no printer here: nothing comes out, and no message) and delete the file. A hard link to the
-' file keeps what was written.
+' stand-in to the PDF printer stand-in (stubs/print) and delete the page file.
 Public Class PrintTests
     Private Shared Function Printed(act As Action) As String
-        Dim page As String = Dir & "STAddtTemp.html", kept As String = Dir & "printed.html"
-        File.Delete(kept)
-        File.WriteAllText(page, "")
-        Process.Start("ln", """" & page & """ """ & kept & """").WaitForExit()
-        act()
-        Assert.False(File.Exists(page))
-        Return File.ReadAllText(kept)
+        Dim text As String = PrintedText(act)
+        Assert.False(File.Exists(Dir & "STAddtTemp.html"))
+        Return text
     End Function
 
     <Fact>
@@ -18,12 +13,13 @@ Public Class PrintTests
         OnGui(Sub()
                   OpenMain(1)
                   Row("Cy Ong").Selected = True
-                  Dim html As String = Printed(Sub() mainFrmMain.MenuItem1.PerformClick())
-                  Assert.Contains("<font size=5><bold>Ann Lee<bold></font>", html)
-                  Assert.Contains("23@example.org", html)
-                  Assert.Contains(" : Malaysia", html)
-                  Assert.Contains(" : My Family", html)
-                  Assert.DoesNotContain("Bob Tan", html)
+                  Dim page As String = Printed(Sub() mainFrmMain.MenuItem1.PerformClick())
+                  Assert.Contains("Ann Lee", page)
+                  Assert.Contains("Cy Ong", page)
+                  Assert.Contains("23@example.org", page)
+                  Assert.Contains(" : Malaysia", page)
+                  Assert.Contains(" : My Family", page)
+                  Assert.DoesNotContain("Bob Tan", page)
 
                   mainFrmMain.mnuContactFind.PerformClick()
                   Pump()
@@ -31,9 +27,9 @@ Public Class PrintTests
                   f.txtName.Text = "bob"
                   f.btnFind.PerformClick()
                   f.ListView1.Items(0).Selected = True
-                  html = Printed(Sub() f.cMnuPrint.PerformClick())
-                  Assert.Contains("Bob Tan", html)
-                  Assert.DoesNotContain("Ann Lee", html)
+                  page = Printed(Sub() f.cMnuPrint.PerformClick())
+                  Assert.Contains("Bob Tan", page)
+                  Assert.DoesNotContain("Ann Lee", page)
                   f.Close()
               End Sub)
         Assert.Empty(Messages)
