@@ -24,7 +24,9 @@ Module ModGeneral
 
     Public Sub RunProgram(ByVal l_Pos As Integer)
         Try
-            Process.Start(g_ProgramExe(l_Pos))
+            Dim l_Start As New ProcessStartInfo(g_ProgramExe(l_Pos).Replace("\"c, IO.Path.DirectorySeparatorChar))
+            l_Start.WorkingDirectory = IO.Path.GetDirectoryName(l_Start.FileName)
+            Process.Start(l_Start)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, g_ProgramName(l_Pos))
         End Try

@@ -61,4 +61,22 @@ Public Class ProgramListTests
         Assert.DoesNotContain("old", File.ReadAllText(m_InitXML))
     End Sub
 
+    ' The exe is a script that writes the path it was started by into its working folder.
+    <Fact>
+    Public Sub StartRunsTheExeByItsPathInItsOwnFolder()
+        Dim sExe As String = Path.Combine(m_Top, "mymail", "MelsaNor.exe"), sOut As String = Path.Combine(m_Top, "mymail", "started.txt")
+        AddProgram("mymail", "MelsaNor", "MelsaNor.exe", False)
+        File.WriteAllText(sExe, "#!/bin/sh" & vbLf & "echo ""$0"" > s.tmp && mv s.tmp started.txt" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & sExe).WaitForExit()
+        ModXML.InitProgramXML()
+
+        ModGeneral.RunProgram(1)
+
+        Dim tEnd As Date = Now.AddSeconds(20)
+        Do Until File.Exists(sOut) OrElse Now > tEnd
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal(sExe, File.ReadAllText(sOut).Trim())
+    End Sub
+
 End Class

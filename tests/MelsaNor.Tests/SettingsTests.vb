@@ -224,12 +224,12 @@ Public Class SettingsTests
         Assert.True(removed)
         Assert.DoesNotContain("Second", Decrypt(Dir & "Default\account.stp", g_Password))
     End Sub
-    ''' <summary>The test ends when the program sets the button from Cancel to its closing caption (a refused logon takes a few seconds).</summary>
+    ''' <summary>The servers come from the shipped preset (PopServerSetting.ini). The test ends when the program sets the button from Cancel to its closing caption (a refused logon takes a few seconds).</summary>
     <Fact>
-    Public Sub AccountTest_FromSettings_ReceivesAndSendsToItself_AndReportsAWrongPassword()
+    Public Sub AccountTest_FromSettings_LoopbackPreset_ReceivesAndSendsToItself_AndReportsAWrongPassword()
         Prepare("Test")
         Mailbox()
-        Dim st As frmSetting = Nothing, tst As frmAccntTest = Nothing
+        Dim st As frmSetting = Nothing, tst As frmAccntTest = Nothing, preset As String = ""
         Dim t0 As Date, goodError As String = Nothing, goodRows As Integer, badError As String = ""
         Dim runTest As Func(Of Boolean) = Function()
                                               tst = Nothing : t0 = Now
@@ -254,9 +254,10 @@ Public Class SettingsTests
             Function()
                 st = OpenForm(Of frmSetting)()
                 If st Is Nothing Then Return False
+                st.ComboServerSetting.SelectedIndex = 0
+                preset = String.Join(",", st.ComboServerSetting.Text, st.txtPop3Server.Text, st.txtPOP3Port.Text, st.txtSMTPServer.Text, st.txtSMTPPort.Text, st.CBoxPOPSSL.Checked, st.CBoxSMTPSSL.Checked, st.CBoxAuth.Checked)
                 st.txtAccntName.Text = "Probe" : st.txtFromName.Text = "Probe" : st.txtFromAddress.Text = "testuser@localhost"
                 st.txtUserName.Text = "testuser" : st.txtPassword.Text = "testpass"
-                st.txtPop3Server.Text = "127.0.0.1" : st.txtPOP3Port.Text = "1110" : st.txtSMTPServer.Text = "127.0.0.1" : st.txtSMTPPort.Text = "2525"
                 Return True
             End Function,
             runTest, finished,
@@ -272,6 +273,7 @@ Public Class SettingsTests
                 badError = tst.txtError.Text
                 Return True
             End Function)
+        Assert.Equal("Loopback 127.0.0.1,127.0.0.1,1110,127.0.0.1,2525,False,False,False", preset)
         Assert.Equal("", Trim(goodError))
         Assert.Equal(5, goodRows)
         Assert.EndsWith("testing account email message.", ServerMail().Values.Single())
