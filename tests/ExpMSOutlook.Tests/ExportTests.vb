@@ -88,7 +88,7 @@ Public Class ExportTests
         End Using
         Dim two = Items("Sent Items").Single()
         Assert.Equal("Export two", two.Subject)
-        Assert.Contains("text two", two.TextBody)
+        Assert.Contains("text two", two.HtmlBody)          ' a text-only message: the reader gives its text as HTML
         Assert.Empty(Items("Drafts"))
         Assert.False(File.Exists(Application.StartupPath & "\101.eml"))    ' the extracted copy is wiped
         Assert.False(File.Exists(Application.StartupPath & "\Da736134.ste"))
