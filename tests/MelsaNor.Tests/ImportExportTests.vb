@@ -233,7 +233,7 @@ Public Class ImportExportTests
                  Sub()
                      ' Export of the Sent Items folder's messages, all ticked, into another store.
                      Environment.SetEnvironmentVariable("OUTLOOK_STORE", store2)
-                     frmMain1.TreeView1.SelectedNode = frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Sent Items@1")
+                     frmMain1.TreeView1.SelectedNode = Node("Sent Items")
                      OnForm = Function(f)
                                   Dim x = TryCast(f, frmExpOutlook)
                                   If x Is Nothing OrElse x.ListView1.Items.Count < 1 Then Return False

@@ -36,7 +36,7 @@ Public Class MailTests
     ''' <summary>File > New Mail: frmMail for the account shown in the tree, filled in (a step then sends it).</summary>
     Private Function Compose(ByVal subject As String, ByVal body As String) As frmMail
         frmMain1.mnuNewMail.PerformClick()
-        Dim frm As frmMail = Application.OpenForms.OfType(Of frmMail).Last()
+        Dim frm As frmMail = OpenForm(Of frmMail)()
         frm.txtTo.Text = ADDR
         frm.txtSubject.Text = subject
         frm.m_htmlDoc.body.innerHTML = body
@@ -102,7 +102,6 @@ Public Class MailTests
     Public Sub ReceiveClassic_NewMailIsUnread_ReadingOneLowersTheCount()
         Prepare(1110, "testpass", "DownMethod", "1")
         Mailbox("Unread 1", "Unread 2")
-        Dim inbox As Func(Of String) = Function() frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Inbox@1").Text
         Dim bold() As Boolean = Nothing, counted As String = ""
         RunLoggedIn(True, PASS, 100,
             Function()
@@ -112,11 +111,11 @@ Public Class MailTests
             Function() frmReceiveAll1 Is Nothing,
             Function()
                 bold = frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.Font.Bold).ToArray()
-                counted = inbox()
+                counted = Node("Inbox").Text
                 frmMain1.lvMessages.Items(0).Selected = True
                 Return True
             End Function,
-            Function() inbox() = "Inbox (1)")
+            Function() Node("Inbox").Text = "Inbox (1)")
         Assert.Equal({True, True}, bold)
         Assert.Equal("Inbox (2)", counted)
     End Sub

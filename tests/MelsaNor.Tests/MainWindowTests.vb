@@ -31,10 +31,6 @@ Public Class MainWindowTests
         Return File.ReadAllLines(p).Where(Function(l) l.Trim <> "").Select(Function(l) Split(l, "<~|!>")(0)).ToArray()
     End Function
 
-    Private Function Node(ByVal folder As String) As TreeNode
-        Return frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) CStr(n.Tag) = folder & "@1")
-    End Function
-
     Private Function SelectRow(ByVal i As Integer) As Boolean
         frmMain1.lvMessages.SelectedItems.Cast(Of ListViewItem).ToList().ForEach(Sub(x) x.Selected = False)
         frmMain1.lvMessages.Items(i).Selected = True

@@ -34,6 +34,11 @@ Public Module ProgramStart
         Return Nothing
     End Function
 
+    ''' <summary>The main window's tree node of a folder of the first account.</summary>
+    Public Function Node(ByVal folder As String) As TreeNode
+        Return frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) CStr(n.Tag) = folder & "@1")
+    End Function
+
     ''' <summary>
     ''' Logs in through frmLogin with pass (trial unless licensed is set), waits for the main window, runs
     ''' the steps in turn (a step returns True when done), then closes the other windows and the main window,
