@@ -517,8 +517,8 @@ NextOne:
         Try
             Dim i As Integer = 0
             Dim szCategory As String
-            ' With no node or the root "Category" selected, no category id is found and the form
-            ' preselects its first category.
+            ' With no node or the root "Category" selected, no category id is found: the form's
+            ' category box starts blank, and the contact is saved without a category unless one is chosen.
             If TreeView1.SelectedNode Is Nothing Then
                 szCategory = Trim("Category")
             Else

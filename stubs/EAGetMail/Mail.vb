@@ -1,6 +1,7 @@
 ' Stand-in for EAGetMail (outside code, not available): the parsed e-mail message, done with MimeKit.
 ' Only the members the suite calls.
 Imports MimeKit
+Imports MimeKit.Text
 
 Namespace Global.EAGetMail
     Public Class MailAddress
@@ -139,14 +140,28 @@ Namespace Global.EAGetMail
         Public ReadOnly Property HtmlBody As String
             Get
                 If m_Msg.HtmlBody IsNot Nothing OrElse m_Msg.TextBody Is Nothing Then Return If(m_Msg.HtmlBody, "")
-                Return New MimeKit.Text.TextToHtml() With {.OutputHtmlFragment = True}.Convert(m_Msg.TextBody)
+                Return New TextToHtml() With {.OutputHtmlFragment = True}.Convert(m_Msg.TextBody)
             End Get
         End Property
 
-        ''' <summary>The plain text body, "" when the message has none.</summary>
+        ''' <summary>The plain text body; a message with only an HTML body gives that HTML's text (tags, title
+        ''' and style dropped, entities decoded, a line break for each br); "" when the message has neither.</summary>
         Public ReadOnly Property TextBody As String
             Get
-                Return If(m_Msg.TextBody, "")
+                If m_Msg.TextBody IsNot Nothing OrElse m_Msg.HtmlBody Is Nothing Then Return If(m_Msg.TextBody, "")
+                Dim text As New System.Text.StringBuilder(), token As HtmlToken = Nothing, skip As Boolean
+                Dim html As New HtmlTokenizer(New StringReader(m_Msg.HtmlBody))
+                While html.ReadNextToken(token)
+                    Dim tag = TryCast(token, HtmlTagToken)
+                    If tag Is Nothing Then
+                        If token.Kind = HtmlTokenKind.Data AndAlso Not skip Then text.Append(DirectCast(token, HtmlDataToken).Data)
+                    ElseIf tag.Id = HtmlTagId.Title OrElse tag.Id = HtmlTagId.Style Then
+                        skip = Not tag.IsEndTag
+                    ElseIf tag.Id = HtmlTagId.Br Then
+                        text.AppendLine()
+                    End If
+                End While
+                Return text.ToString()
             End Get
         End Property
 

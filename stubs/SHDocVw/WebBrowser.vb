@@ -94,8 +94,9 @@ Namespace Global.mshtml
                 Dim lines() As String = text.Replace(vbCr, "").Split(CChar(vbLf))
                 Dim pos As Integer = 0
                 AddHandler doc.PrintPage, Sub(s, e)
-                                              ' Mono's printer Graphics takes the page's 1/100-inch units as points.
-                                              If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.ScaleTransform(0.72F, 0.72F)
+                                              ' Mono's printer Graphics takes the page's 1/100-inch units as points, and keeps
+                                              ' its transform from the page before, so each page starts from none.
+                                              If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.ResetTransform() : e.Graphics.ScaleTransform(0.72F, 0.72F)
                                               Using f As New Font("Tahoma", 9)
                                                   Dim y As Single = e.MarginBounds.Top
                                                   While pos < lines.Length AndAlso y < e.MarginBounds.Bottom

@@ -12,7 +12,7 @@ Public Class MainWindowTests
         If Directory.Exists(Dir & "Default") Then Directory.Delete(Dir & "Default", True)
         Directory.CreateDirectory(Dir & "Default")
         File.WriteAllText(Dir & "Default\account.ini", String.Join(vbCrLf, {"[NoOfAccnt]", "NoOfAccnt=1", "[Accnt1]", "Name=Test",
-            "[TestFrom]", "Name=Test User", "Email=testuser@localhost", "[TestReceive]", "Server=127.0.0.1", "Port=1", "[TestSend]", "Server=127.0.0.1", "Port=1", ""}))
+            "[TestFrom]", "Name=Test User", "Email=testuser@localhost", "[TestReceive]", "Server=127.0.0.1", "Port=1", "[TestSend]", "Server=127.0.0.1", "Port=2525", ""}))
         Messages.Clear()
         OnDialog = Nothing
     End Sub
@@ -36,6 +36,16 @@ Public Class MainWindowTests
         frmMain1.lvMessages.Items(i).Selected = True
         Return True
     End Function
+
+    ''' <summary>Answers the next folder dialog (Move To, Browse): selects the account's folder and presses OK.</summary>
+    Private Sub ChooseFolder(ByVal folder As String)
+        OnDialog = Sub(f)
+                       Dim tree = f.Controls.OfType(Of TreeView)().FirstOrDefault()
+                       If tree Is Nothing OrElse Not f.Modal Then Exit Sub
+                       tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = folder & "@1")
+                       DirectCast(f.Controls("cmdOK"), Button).PerformClick()
+                   End Sub
+    End Sub
 
     ''' <summary>What an IE stand-in shows: the HTML as text.</summary>
     Private Function Shown(ByVal browser As AxSHDocVw.AxWebBrowser) As String
@@ -113,12 +123,7 @@ Public Class MainWindowTests
                 Return SelectRow(0)
             End Function,
             Function()
-                OnDialog = Sub(f)
-                               Dim chose = TryCast(f, frmChoseMoveFolder)
-                               If chose Is Nothing Then Exit Sub
-                               chose.TreeView1.SelectedNode = chose.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = "Work@1")
-                               chose.cmdOK.PerformClick()
-                           End Sub
+                ChooseFolder("Work")
                 frmMain1.CMenuItemMoveTo.PerformClick()
                 Return True
             End Function,
@@ -179,23 +184,30 @@ Public Class MainWindowTests
             End Function)
     End Sub
 
+    ''' <summary>A subject word finds received mail; a body word finds mail sent from File > New Mail, which is HTML only.</summary>
     <Fact>
-    Public Sub Find_BySubject_ListsTheMessage_AndOpensIt()
+    Public Sub Find_BySubject_ListsTheMessage_AndOpensIt_ByBodyWord_FindsSentHtmlMail()
         Prepare()
         Dim find As frmFindMsg = Nothing
         RunLoggedIn(False, PASS, 60,
             Function()
                 Deliver("f1", "Quarterly report")
                 Deliver("f2", "Lunch")
+                frmMain1.mnuNewMail.PerformClick()
+                Dim mail As frmMail = OpenForm(Of frmMail)()
+                mail.txtTo.Text = "testuser@localhost"
+                mail.txtSubject.Text = "Plans"
+                mail.m_htmlDoc.body.innerHTML = "The <b>budget</b> &amp; more"
+                mail.mnuSend.PerformClick()
+                Return True
+            End Function,
+            Function() frmSend1 Is Nothing,
+            Function()
                 frmMain1.mnuFindMsg.PerformClick()
                 find = frmFindMsg1
                 Return find IsNot Nothing AndAlso find.Visible
             End Function,
-            Function()
-                find.txtSubject.Text = "report"
-                find.cmdFind.PerformClick()
-                Return True
-            End Function,
+            Function() Search(find, "report", ""),
             Function() find.cmdFind.Enabled AndAlso find.lvMessages.Items.Count > 0,
             Function()
                 Assert.Equal({"f1"}, find.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text).ToArray())
@@ -203,8 +215,27 @@ Public Class MainWindowTests
                 find.CMenuItemOpen.PerformClick()
                 Dim v As frmViewMsg = OpenForm(Of frmViewMsg)()
                 Return v IsNot Nothing AndAlso v.txtSub.Text = "Quarterly report"
+            End Function,
+            Function()
+                ChooseFolder("Sent Items")
+                find.cmdBrowse.PerformClick()                      ' Look in
+                Assert.Equal("Test\Sent Items", find.txtLookIn.Text)
+                Return Search(find, "", "budget & more")
+            End Function,
+            Function() find.cmdFind.Enabled AndAlso find.lvMessages.Items.Count > 0,
+            Function()
+                Assert.Equal({"Plans|Sent Items"}, find.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text & "|" & i.SubItems(12).Text).ToArray())
+                Return True
             End Function)
     End Sub
+
+    ''' <summary>Find with these subject and message words; a later step waits for the results.</summary>
+    Private Function Search(ByVal find As frmFindMsg, ByVal subject As String, ByVal message As String) As Boolean
+        find.txtSubject.Text = subject
+        find.txtMessage.Text = message
+        find.cmdFind.PerformClick()
+        Return True
+    End Function
 
     ''' <summary>
     ''' A right click on the folder's node shows the folder menu, which holds this thread in its own
