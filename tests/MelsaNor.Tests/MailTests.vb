@@ -33,16 +33,6 @@ Public Class MailTests
         Return frmMain1.lvMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray()
     End Function
 
-    ''' <summary>File > New Mail: frmMail for the account shown in the tree, filled in (a step then sends it).</summary>
-    Private Function Compose(ByVal subject As String, ByVal body As String) As frmMail
-        frmMain1.mnuNewMail.PerformClick()
-        Dim frm As frmMail = OpenForm(Of frmMail)()
-        frm.txtTo.Text = ADDR
-        frm.txtSubject.Text = subject
-        frm.m_htmlDoc.body.innerHTML = body
-        Return frm
-    End Function
-
     <Fact>
     Public Sub Send_NewMail_ReachesTheMailbox_AndMovesFromOutboxToSentItems()
         Prepare(1110, "testpass")

@@ -42,7 +42,7 @@ Public Class MainWindowTests
         OnDialog = Sub(f)
                        Dim tree = f.Controls.OfType(Of TreeView)().FirstOrDefault()
                        If tree Is Nothing OrElse Not f.Modal Then Exit Sub
-                       tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = folder & "@1")
+                       tree.SelectedNode = Node(folder, tree)
                        DirectCast(f.Controls("cmdOK"), Button).PerformClick()
                    End Sub
     End Sub
@@ -193,12 +193,7 @@ Public Class MainWindowTests
             Function()
                 Deliver("f1", "Quarterly report")
                 Deliver("f2", "Lunch")
-                frmMain1.mnuNewMail.PerformClick()
-                Dim mail As frmMail = OpenForm(Of frmMail)()
-                mail.txtTo.Text = "testuser@localhost"
-                mail.txtSubject.Text = "Plans"
-                mail.m_htmlDoc.body.innerHTML = "The <b>budget</b> &amp; more"
-                mail.mnuSend.PerformClick()
+                Compose("Plans", "The <b>budget</b> &amp; more").mnuSend.PerformClick()
                 Return True
             End Function,
             Function() frmSend1 Is Nothing,

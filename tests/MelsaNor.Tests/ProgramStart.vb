@@ -34,9 +34,19 @@ Public Module ProgramStart
         Return Nothing
     End Function
 
-    ''' <summary>The main window's tree node of a folder of the first account.</summary>
-    Public Function Node(ByVal folder As String) As TreeNode
-        Return frmMain1.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) CStr(n.Tag) = folder & "@1")
+    ''' <summary>The tree node of a folder of the first account, in the main window or in tree (a folder dialog's).</summary>
+    Public Function Node(ByVal folder As String, Optional ByVal tree As TreeView = Nothing) As TreeNode
+        Return If(tree, frmMain1.TreeView1).Nodes(0).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) CStr(n.Tag) = folder & "@1")
+    End Function
+
+    ''' <summary>File > New Mail: frmMail for the account shown in the tree, filled in (a step then sends it).</summary>
+    Public Function Compose(ByVal subject As String, ByVal body As String) As frmMail
+        frmMain1.mnuNewMail.PerformClick()
+        Dim frm As frmMail = OpenForm(Of frmMail)()
+        frm.txtTo.Text = ADDR
+        frm.txtSubject.Text = subject
+        frm.m_htmlDoc.body.innerHTML = body
+        Return frm
     End Function
 
     ''' <summary>
