@@ -14,10 +14,12 @@ Module ModIniFile
 
         ' First tries the folder left after dropping the last nine characters of the startup path,
         ' so a 20-character path keeps its first 11. If setting.ini exists there, it is used as it
-        ' is and no missing keys are filled. A path shorter than nine characters raises an error,
-        ' and the function returns False with SettingPath still "".
-        SettingPath = Left(System.Windows.Forms.Application.StartupPath, Len(System.Windows.Forms.Application.StartupPath) - 9) & "\setting.ini"
-        If ModGeneral.FileExists(SettingPath) = True Then
+        ' is and no missing keys are filled. A path shorter than nine characters skips this folder.
+        SettingPath = ""
+        If Len(System.Windows.Forms.Application.StartupPath) >= 9 Then
+            SettingPath = Left(System.Windows.Forms.Application.StartupPath, Len(System.Windows.Forms.Application.StartupPath) - 9) & "\setting.ini"
+        End If
+        If SettingPath <> "" AndAlso ModGeneral.FileExists(SettingPath) = True Then
             Return True
         Else
             ' Otherwise the file sits beside the executable.
