@@ -120,8 +120,8 @@ Public Class frmImpOutlook
         Dim strSubject As String
         Dim strSize As String
 
-        Dim lintCounter As Int16
-        Dim lintItemCounter As Int16
+        Dim lintCounter As Integer
+        Dim lintItemCounter As Integer
 
         Dim lintSubFolders As Integer
 
@@ -151,7 +151,7 @@ Public Class frmImpOutlook
                 Next lintSubFolders
 
                 objItems = objSubFolder.Items
-                lintCounter = CShort(objItems.Count)
+                lintCounter = CInt(objItems.Count)
 
                 For lintItemCounter = 1 To lintCounter
                     If boolCancel = True Then
@@ -308,7 +308,7 @@ Public Class frmImpOutlook
 
         objWriterDown.Close()
         boolStartDownload = False
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
 
     End Sub
 
@@ -319,8 +319,8 @@ Public Class frmImpOutlook
         Dim objItems As Outlook._Items
         Dim strSenderAddress As String
         Dim EmlFile As String
-        Dim lintCounter As Int16
-        Dim lintItemCounter As Int16
+        Dim lintCounter As Integer
+        Dim lintItemCounter As Integer
         Dim I As Integer
         Dim attstrFile As String
         Dim myBccString, myBody As String
@@ -334,7 +334,7 @@ Public Class frmImpOutlook
             If ProgressValue > ProgressBar1.Maximum Then
                 ProgressValue = 1
             End If
-            ProgressBar1.Value = ProgressValue
+            Me.Invoke(New MethodInvoker(AddressOf ShowProgress))
             GetOutlookFolderData(objSubFolder)
 
             If boolCancel = True Then
@@ -345,7 +345,7 @@ Public Class frmImpOutlook
             If objSubFolder.DefaultItemType = Outlook.OlItemType.olMailItem Then
 
                 objItems = objSubFolder.Items
-                lintCounter = CShort(objItems.Count)
+                lintCounter = CInt(objItems.Count)
 
                 For lintItemCounter = 1 To lintCounter
                     If TypeOf (objItems(lintItemCounter)) Is Outlook.MailItem Then
@@ -377,12 +377,12 @@ Public Class frmImpOutlook
 
                             myBody = ""
                             ' The HTML body is preferred and the plain body is the fallback.
-                            ' Either one goes through ImportHtml.
+                            ' Only the HTML body goes through ImportHtml; the plain body is set as text.
                             If Trim(objItems.Item(lintItemCounter).HTMLBody) <> "" Then
                                 myBody = objItems.Item(lintItemCounter).HTMLBody
                             Else
                                 If Trim(objItems.Item(lintItemCounter).Body) <> "" Then
-                                    myBody = objItems.Item(lintItemCounter).Body
+                                    MailMsg.TextBody = objItems.Item(lintItemCounter).Body
                                 End If
                             End If
 
@@ -411,7 +411,9 @@ Public Class frmImpOutlook
                             ' Eml files are named by a counter that runs across all folders in one
                             ' export. The same number ends the message's index line.
                             EmlFile = MelsaNorTempFolder & "\" & CStr(EmlPos) & ".eml"
+                            Err.Clear()
                             MailMsg.SaveAs(EmlFile, True)
+                            Dim boolSaved As Boolean = (Err.Number = 0)
                             ' One SmtpMail object is reused for every message. To and Cc are set
                             ' only when non-empty, so this Reset keeps the previous message's
                             ' recipients and body from leaking into the next one.
@@ -427,7 +429,7 @@ Public Class frmImpOutlook
                             ' <entry ID> <eml number>". The lengths let a reader split fields even
                             ' when the folder holds spaces, e.g. folder "Sent Items" as message 3
                             ' starts "10 Sent Items ".
-                            objWriterDown.WriteLine(Len(DownFolderArr(Pos)) & " " & DownFolderArr(Pos) & " " & Len(objItems.Item(lintItemCounter).ENTRYID) & " " & objItems.Item(lintItemCounter).ENTRYID & " " & CStr(EmlPos))
+                            If boolSaved Then objWriterDown.WriteLine(Len(DownFolderArr(Pos)) & " " & DownFolderArr(Pos) & " " & Len(objItems.Item(lintItemCounter).ENTRYID) & " " & objItems.Item(lintItemCounter).ENTRYID & " " & CStr(EmlPos))
 
                         End If
                     End If
@@ -439,6 +441,10 @@ Public Class frmImpOutlook
         MailMsg = Nothing
     End Function
 
+
+    Private Sub ShowProgress()
+        ProgressBar1.Value = ProgressValue
+    End Sub
 
     ''' <summary>
     ''' Returns the text after the last "\", "/" or ":". For example, "C:\a\b.txt" gives "b.txt", a
