@@ -11,6 +11,8 @@ Public Class frmExpMSOutlook
     Dim boolCancel As Boolean
     Dim NumMailExport As Int32 = 0
     Private Delegate Sub CompletedEventHandler()
+    Private Delegate Sub SetProgressHandler(ByVal intMax As Int32, ByVal intValue As Int32)
+    Private Delegate Sub SetLabelHandler(ByVal strText As String)
     Private Event Completed As CompletedEventHandler
     Private Sub frmExpMSOutlook_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error Resume Next
@@ -42,6 +44,28 @@ Public Class frmExpMSOutlook
     Private Sub ExpMSOutlook1()
 
     End Sub
+    ' A positive intMax sets Maximum first. Value is only set within Maximum.
+    Private Sub SetProgress(ByVal intMax As Int32, ByVal intValue As Int32)
+        On Error Resume Next
+        If Me.InvokeRequired Then
+            Me.Invoke(New SetProgressHandler(AddressOf SetProgress), intMax, intValue)
+            Return
+        End If
+        If intMax > 0 Then
+            ProgressBar1.Maximum = intMax
+        End If
+        If intValue <= ProgressBar1.Maximum Then
+            ProgressBar1.Value = intValue
+        End If
+    End Sub
+    Private Sub SetLabel(ByVal strText As String)
+        On Error Resume Next
+        If Me.InvokeRequired Then
+            Me.Invoke(New SetLabelHandler(AddressOf SetLabel), strText)
+            Return
+        End If
+        Label1.Text = strText
+    End Sub
     ''' <summary>
     ''' Hides the form, shows the count with string 103 (or the English text when 103 is blank),
     ''' then closes.
@@ -59,9 +83,11 @@ Public Class frmExpMSOutlook
         Me.Close()
     End Sub
     Private Sub ExpMSOutlook()
+        Dim sr As StreamReader = Nothing
         Try
             If Not (FileExists(Application.StartupPath & ("\ExpData") & g_DataFileExtension)) Then
-                Me.Close()
+                Me.BeginInvoke(New CompletedEventHandler(AddressOf Me.Close))
+                Exit Sub
             End If
 
             Dim iCntr As Int32
@@ -86,6 +112,7 @@ Public Class frmExpMSOutlook
                 strJunk2 = sr0.ReadLine()
                 sr0.Close()
                 If Trim(strJunk2) = "" Then
+                    Directory.Delete(MelsaNorTempFolder2, True)
                     GoTo SkipThis
                 Else
                     Dim ClsEncDec2 As clsEncDecString = New clsEncDecString
@@ -103,7 +130,7 @@ Public Class frmExpMSOutlook
 
                 intTotalRecord = 0
                 intCntr = 0
-                Dim sr As StreamReader = New StreamReader(Application.StartupPath & ("\ExpData") & g_DataFileExtension)
+                sr = New StreamReader(Application.StartupPath & ("\ExpData") & g_DataFileExtension)
 
                 ' This first pass only counts lines to size the progress bar. The second pass
                 ' below reads the paths.
@@ -113,8 +140,7 @@ Public Class frmExpMSOutlook
                 Loop
                 sr.Close()
                 If intTotalRecord > 0 Then
-                    ProgressBar1.Maximum = intTotalRecord
-                    ProgressBar1.Value = 0
+                    SetProgress(intTotalRecord, 0)
                 End If
 
                 sr = New StreamReader(Application.StartupPath & "\ExpData" & g_DataFileExtension)
@@ -122,10 +148,8 @@ Public Class frmExpMSOutlook
 
                 Do While (sr.Peek() <> -1)
                     intCntr = intCntr + 1
-                    ' This guard keeps Value within Maximum.
-                    If intCntr <= ProgressBar1.Maximum Then
-                        ProgressBar1.Value = intCntr
-                    End If
+                    ' SetProgress keeps Value within Maximum.
+                    SetProgress(0, intCntr)
                     If boolCancel = True Then
                         Exit Do
                     End If
@@ -244,16 +268,16 @@ Public Class frmExpMSOutlook
                             Dim objCurrentFolder As Outlook.MAPIFolder
                             objCurrentFolder = RetOutlookMatchFolder(strFolderName)
                             If Not (objCurrentFolder Is Nothing) Then
-                                Label1.Text = "1 In : " & objCurrentFolder.Name
+                                SetLabel("1 In : " & objCurrentFolder.Name)
                                 ' The move is tried twice. If it fails both times the item stays
                                 ' in Drafts and is still counted below.
                                 Try
                                     objNewMSG.Move(objCurrentFolder)
-                                    Label1.Text = "1 out : " & objCurrentFolder.Name
+                                    SetLabel("1 out : " & objCurrentFolder.Name)
                                 Catch ex As Exception
                                     Try
                                         objNewMSG.Move(objCurrentFolder)
-                                        Label1.Text = "1 out : " & objCurrentFolder.Name
+                                        SetLabel("1 out : " & objCurrentFolder.Name)
                                     Catch ex1 As Exception
 
                                     End Try
@@ -265,14 +289,14 @@ Public Class frmExpMSOutlook
                                 Dim objNameSpace As Outlook._NameSpace
                                 objNameSpace = OLApp0.Session
                                 objCurrentFolder = objNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
-                                Label1.Text = "2 In : " & objCurrentFolder.Name
+                                SetLabel("2 In : " & objCurrentFolder.Name)
                                 Try
                                     objNewMSG.Move(objCurrentFolder)
-                                    Label1.Text = "2 out : " & objCurrentFolder.Name
+                                    SetLabel("2 out : " & objCurrentFolder.Name)
                                 Catch ex As Exception
                                     Try
                                         objNewMSG.Move(objCurrentFolder)
-                                        Label1.Text = "2 out : " & objCurrentFolder.Name
+                                        SetLabel("2 out : " & objCurrentFolder.Name)
                                     Catch ex1 As Exception
 
                                     End Try
@@ -310,6 +334,18 @@ SkipThis:
             RaiseEvent Completed()
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "frmExpMSOutlook-ExpMsOutlook")
+            If Not (sr Is Nothing) Then
+                sr.Close()
+            End If
+            Try
+                If FolderExists(MelsaNorTempFolder2) Then
+                    Dim di3 As New DirectoryInfo(MelsaNorTempFolder2)
+                    di3.Delete(True)
+                End If
+            Catch ex2 As Exception
+
+            End Try
+            RaiseEvent Completed()
         End Try
 
     End Sub
@@ -341,6 +377,9 @@ SkipThis:
             ElseIf Microsoft.VisualBasic.Left(TempStr, 5) = "date:" Or Microsoft.VisualBasic.Left(TempStr, 6) = "date :" Then
                 Exit For
             Else
+                If strBcc <> "" And Microsoft.VisualBasic.Left(arrHeader(ctr), 1) <> " " And Microsoft.VisualBasic.Left(arrHeader(ctr), 1) <> vbTab Then
+                    Exit For
+                End If
                 boolContinue = True
             End If
             If strBcc <> "" And boolContinue = True Then
