@@ -36,6 +36,8 @@ Partial Public Class sync
     Dim arCat() As String
     Dim arID2() As String
     Dim boolFail As Boolean
+    Dim szRowCountry As String
+    Dim szRowCatID As String
     Private lvwColumnSorter As New ListViewColumnSorter
     ''' <summary>
     ''' Each caption is replaced only when the localized string is non-blank, so the designer
@@ -426,7 +428,7 @@ err_:
                 .dwCountry = Me.ListView2.Items(jj).SubItems(1).Text
                 .szCategory = Me.ListView2.Items(jj).SubItems(9).Text
             End With
-            saveData(propInfo1)
+            If saveData(propInfo1) = False Then Exit Function
             Me.ProgressBar1.Value = jj
         Next
 
@@ -445,10 +447,12 @@ err_:
         Dim id As String
         Dim stream2 As System.IO.StreamWriter
         saveData = False
+        szRowCountry = Trim(propInfo0.dwCountry)
+        szRowCatID = propInfo0.szCategory
         ' An ID is reused only if a stored contact with the same name, ignoring case, also has
-        ' the same category ID and the country now selected in cbCountry. Otherwise a new GUID
+        ' the same category ID and the row's own country. Otherwise a new GUID
         ' makes it a separate contact.
-        boolNameExists = NameFound(propInfo0.szName, id, propInfo0.szCategory, Trim(Me.cbCountry.Text))
+        boolNameExists = NameFound(propInfo0.szName, id, propInfo0.szCategory, szRowCountry)
 
         If Not boolNameExists Then
             szInfoId = ModGeneral.GUID()
@@ -477,16 +481,16 @@ err_:
             stream2.WriteLine("country=" + propInfo0.dwCountry)
             ' The category line holds the category ID from ListView2 column 9, not its name.
             stream2.WriteLine("category=" + propInfo0.szCategory)
-            stream2.WriteLine("tel1=" + propInfo0.szTelNo1)
-            stream2.WriteLine("ext1=")
-            stream2.WriteLine("tel2=")
-            stream2.WriteLine("ext2=")
-            stream2.WriteLine("mobile=" + propInfo0.szMobile)
-            stream2.WriteLine("fax=")
-            stream2.WriteLine("company=")
-            stream2.WriteLine("designation=")
-            stream2.WriteLine("addr=")
-            stream2.WriteLine("notes=")
+            stream2.WriteLine("tel1=" + If(propInfo0.szTelNo1 <> "", propInfo0.szTelNo1, propInfo.szTelNo1))
+            stream2.WriteLine("ext1=" + propInfo.szExt1)
+            stream2.WriteLine("tel2=" + propInfo.szTelNo2)
+            stream2.WriteLine("ext2=" + propInfo.szExt2)
+            stream2.WriteLine("mobile=" + If(propInfo0.szMobile <> "", propInfo0.szMobile, propInfo.szMobile))
+            stream2.WriteLine("fax=" + propInfo.szFaxNo)
+            stream2.WriteLine("company=" + If(propInfo0.szCompany <> "", propInfo0.szCompany, propInfo.szCompany))
+            stream2.WriteLine("designation=" + If(propInfo0.szDesignation <> "", propInfo0.szDesignation, propInfo.szDesignation))
+            stream2.WriteLine("addr=" + propInfo.szAddr)
+            stream2.WriteLine("notes=" + If(propInfo0.szNotes <> "", propInfo0.szNotes, propInfo.szNotes))
             stream2.WriteLine("mail=" + propInfo0.szMail)
             stream2.Close()
 
@@ -510,16 +514,15 @@ err_:
             stream2.WriteLine("ext2=")
             stream2.WriteLine("mobile=" + propInfo0.szMobile)
             stream2.WriteLine("fax=")
-            stream2.WriteLine("company=")
-            stream2.WriteLine("designation=")
+            stream2.WriteLine("company=" + propInfo0.szCompany)
+            stream2.WriteLine("designation=" + propInfo0.szDesignation)
             stream2.WriteLine("addr=")
-            stream2.WriteLine("notes=")
+            stream2.WriteLine("notes=" + propInfo0.szNotes)
             stream2.WriteLine("mail=" + propInfo0.szMail)
             stream2.Close()
 
 
-            ' These calls take country and category from the current combo values, not from
-            ' the row's own columns.
+            ' These calls take country and category from the row's own columns.
             AddCat(szInfoId)
             AddCty(szInfoId)
             AddName(szInfoId, propInfo0.szName)
@@ -619,7 +622,7 @@ err_:
     End Function
     ''' <summary>
     ''' Rewrites every cat line into temp\cat.temp, replacing the line for szCode with the
-    ''' current country and category ID. An ID with no line here gains none.
+    ''' country and category ID of the row being saved. An ID with no line here gains none.
     ''' </summary>
     Private Function updateCat(ByVal szCode As String) As Boolean
         On Error GoTo err_
@@ -638,9 +641,9 @@ err_:
         Dim f As String
         Dim g As String
         updateCat = False
-        newcountry = Trim(Me.cbCountry.Text)
+        newcountry = szRowCountry
 
-        newcat = findCatID(Me.cbCategory.Text)
+        newcat = szRowCatID
         tmpfile = Application.StartupPath + "\cat" + extensionName
         f = Application.StartupPath + "\temp\cat.temp"
 
@@ -701,7 +704,7 @@ err_:
         Dim tmpfile As String
         Dim f As String
         updateCty = False
-        newcountry = Trim(Me.cbCountry.Text)
+        newcountry = szRowCountry
 
         tmpfile = Application.StartupPath + "\cty" + extensionName
         f = Application.StartupPath + "\temp\cty.temp"
@@ -776,7 +779,7 @@ err_:
                 ReDim Preserve arr1(cntArr)
                 ReDim Preserve arr2(cntArr)
                 arr2(cntArr) = TrimQuotes(ar(0))
-                arr1(cntArr) = TrimQuotes(ar(1))
+                arr1(cntArr) = TrimQuotes(Mid(szBuf, InStr(szBuf, ",") + 1))
             End If
 
         Loop
@@ -861,8 +864,8 @@ err_:
 
         Dim tmpfile As String
         Dim stream2 As System.IO.StreamWriter
-        newcountry = Trim(Me.cbCountry.Text)
-        newcat = findCatID(Me.cbCategory.Text)
+        newcountry = szRowCountry
+        newcat = szRowCatID
         tmpfile = Application.StartupPath + "\cat" + extensionName
 
         stream2 = New System.IO.StreamWriter(tmpfile, True)
@@ -880,7 +883,7 @@ err_:
         Dim tmpfile As String
         Dim stream2 As System.IO.StreamWriter
 
-        newcountry = Trim(Me.cbCountry.Text)
+        newcountry = szRowCountry
         tmpfile = Application.StartupPath + "\cty" + extensionName
 
         stream2 = New System.IO.StreamWriter(tmpfile, True)
@@ -992,6 +995,7 @@ err_:
             Me.ListView2.Items.Clear()
             Me.Timer1.Enabled = True
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
