@@ -24,6 +24,7 @@ Public Class syncMS
     Dim arID() As String, arName() As String
     Dim arCountry1() As String, arCat() As String, arID2() As String
     Dim boolFail As Boolean
+    Dim szSaveCountry As String
 
 #End Region
 
@@ -439,8 +440,8 @@ Public Class syncMS
                             Exit For
                         End If
                     Next e
-                    ct = 1
-                    If ProgressBar1.Maximum >= (ct + 1) Then
+                    ct = I
+                    If ProgressBar1.Maximum >= ct Then
                         ProgressBar1.Value = ct
                     Else
                         ProgressBar1.Value = ct + 1
@@ -454,7 +455,8 @@ Public Class syncMS
         Next objSubFolder
         Return True
 L0:
-        Return True
+        MsgBox(Err.Description, MsgBoxStyle.Critical, LoadAString(301))
+        Return False
     End Function
     ''' <summary>
     ''' Appends "name,GUID" to the category file for each folder name not already in it.
@@ -490,6 +492,9 @@ L0:
         Dim I As Integer
 
         catExists = False
+        If FileExists(Application.StartupPath & "\category" & ExtensionName) = False Then
+            Exit Function
+        End If
         objCatF = New System.IO.StreamReader(Application.StartupPath & "\category" & ExtensionName)
         While objCatF.Peek <> -1
             strLine = objCatF.ReadLine
@@ -730,14 +735,16 @@ L0:
             propInfo0.szCompany = Trim(ListView2.Items(I).SubItems(7).Text)
             propInfo0.szDesignation = Trim(ListView2.Items(I).SubItems(8).Text)
             ' The record's country comes from column 1, set when the row was added. NameFound and
-            ' the index routines use the combo box text at save time instead.
+            ' the index routines use the same country.
             propInfo0.dwCountry = Trim(ListView2.Items(I).SubItems(1).Text)
             propInfo0.szTelNo2 = Trim(ListView2.Items(I).SubItems(10).Text)
             propInfo0.szMobile = Trim(ListView2.Items(I).SubItems(11).Text)
             propInfo0.szFaxNo = Trim(ListView2.Items(I).SubItems(12).Text)
             propInfo0.szAddr = Trim(ListView2.Items(I).SubItems(13).Text)
 
-            Call saveData(propInfo0)
+            If saveData(propInfo0) = False Then
+                Exit Function
+            End If
             ProgressBar1.Value = I
         Next
         Return True
@@ -756,7 +763,8 @@ L0:
 
         ' An existing record is reused only when the name (any case), category ID and country all
         ' match. The same name under another category or country gets a new GUID.
-        isInfoName = NameFound(propInfo0.szName, szId, propInfo0.szCategory, Trim(cbCountry.Text))
+        szSaveCountry = Trim(propInfo0.dwCountry)
+        isInfoName = NameFound(propInfo0.szName, szId, propInfo0.szCategory, szSaveCountry)
 
 
         If isInfoName = False Then
@@ -920,7 +928,7 @@ L0:
     End Function
     
     ''' <summary>
-    ''' Rewrites the cat index into temp\cat.temp, changing the country (from the combo box) and the
+    ''' Rewrites the cat index into temp\cat.temp, changing the country (from the saved row) and the
     ''' category ID on this contact's line.
     ''' </summary>
     Private Function updateCat(ByVal szCode As String, ByVal szcat As String) As Boolean
@@ -935,7 +943,7 @@ L0:
         Dim I As Integer
 
         updateCat = False
-        strCountry = Trim(cbCountry.Text)
+        strCountry = szSaveCountry
         strCat = szcat
         szfilename = Application.StartupPath & "\cat" & ExtensionName
         szfilename1 = Application.StartupPath & "\temp\cat.temp"
@@ -993,7 +1001,7 @@ L0:
         Dim I As Integer
 
         updateCty = False
-        strCountry = Trim(cbCountry.Text)
+        strCountry = szSaveCountry
         szfilename = Application.StartupPath & "\cty" & ExtensionName
         szfilename1 = Application.StartupPath & "\temp\cty.temp"
 
@@ -1150,7 +1158,7 @@ L0:
         Dim objStreamWriter As System.IO.StreamWriter
         Dim szfilename, szfilename1, strCountry, strCat As String
 
-        strCountry = Trim(cbCountry.Text)
+        strCountry = szSaveCountry
         strCat = szcat
         szfilename = Application.StartupPath & "\cat" & ExtensionName
         objStreamWriter = New System.IO.StreamWriter(szfilename, True)
@@ -1162,7 +1170,7 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Appends country,code to the cty index, using the combo box country.
+    ''' Appends country,code to the cty index, using the saved row's country.
     ''' </summary>
     Private Function AddCty(ByVal szCode As String) As Boolean
         On Error GoTo L0
@@ -1170,7 +1178,7 @@ L0:
         Dim objStreamWriter As System.IO.StreamWriter
         Dim szfilename, strCountry As String
 
-        strCountry = Trim(cbCountry.Text)
+        strCountry = szSaveCountry
         szfilename = Application.StartupPath & "\cty" & ExtensionName
         objStreamWriter = New System.IO.StreamWriter(szfilename, True)
         objStreamWriter.WriteLine(strCountry & "," & szCode)
