@@ -81,7 +81,9 @@ Public Class Form1
         If szinfoExist = True Then
         Else
             'get data
-            LoadInfo(szinfoID, szPath)
+            If LoadInfo(szinfoID, szPath) <> True Then
+                Exit Function
+            End If
             'find country name
             Dim szCtyName As String
             ' The country is stored by name rather than by the old ID. An ID not in the country
