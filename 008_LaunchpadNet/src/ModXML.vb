@@ -170,6 +170,7 @@ Module ModXML
                 Application.DoEvents()
                 If FileExists(CurrDriveLetter & l_ProgramPath(l_Pos3) & "ProgramInfo.xml") = True Then
                     l_eReader = New XmlTextReader(CurrDriveLetter & l_ProgramPath(l_Pos3) & "ProgramInfo.xml")
+                    Try
                     l_eReader.XmlResolver = Nothing
                     l_eReader.WhitespaceHandling = WhitespaceHandling.None
                     ' Three reads pass the declaration and the root tag and land on the first
@@ -222,7 +223,9 @@ Module ModXML
                             End If
                         End If
                     End If
-                    l_eReader.Close()
+                    Finally
+                        l_eReader.Close()
+                    End Try
                 End If
             Next
 
@@ -303,6 +306,7 @@ Module ModXML
             Console.WriteLine(("Node Type:" + mXmlTextReader.NodeType.ToString()))
             Console.WriteLine(("Attribute Count:" + mXmlTextReader.Value.ToString()))
         End If
+        mXmlTextReader.Close()
     End Sub
     'All Passed Stub
     Public Sub ReadXMLTest()
@@ -314,6 +318,7 @@ Module ModXML
             ' The indexer returns the second attribute of the current node.
             MsgBox(mXmlTextReader(1).ToString)
         End If
+        mXmlTextReader.Close()
     End Sub
     'All Passed Stub
     Public Sub WriteXMLFamily()
@@ -449,6 +454,7 @@ Module ModXML
         Console.WriteLine(("Total Declaration:" + mDeclaration.ToString()))
         Console.WriteLine(("Total DocumentType:" + mDoc.ToString()))
         Console.WriteLine(("Total WhiteSpaces:" + mWhiteSpace.ToString()))
+        mXmlTextReader.Close()
     End Sub
 
 End Module
