@@ -24,7 +24,7 @@ namespace ConvertMailData
 
 		public string EncryptString128Bit(string vstrTextToBeEncrypted, string vstrEncryptionKey)
 		{
-			byte[] bytValue = Encoding.ASCII.GetBytes(vstrTextToBeEncrypted.Replace("\0", ""));
+			byte[] bytValue = Encoding.UTF8.GetBytes(vstrTextToBeEncrypted.Replace("\0", ""));
 			RijndaelManaged objRijndaelManaged = new RijndaelManaged();
 			byte[] bytEncoded = objRijndaelManaged.CreateEncryptor(MakeKey(vstrEncryptionKey), bytIV).TransformFinalBlock(bytValue, 0, bytValue.Length);
 			StringBuilder sb = new StringBuilder();
@@ -42,7 +42,7 @@ namespace ConvertMailData
 					bytDVal[i] = Convert.ToByte(vstrStringToBeDecrypted.Substring(i * 2, 2), 16);
 				RijndaelManaged objRijndaelManaged = new RijndaelManaged();
 				byte[] bytTemp = objRijndaelManaged.CreateDecryptor(MakeKey(vstrDecryptionKey), bytIV).TransformFinalBlock(bytDVal, 0, bytDVal.Length);
-				return Encoding.ASCII.GetString(bytTemp).Replace("\0", "");
+				return Encoding.UTF8.GetString(bytTemp).Replace("\0", "");
 			}
 			catch (Exception)
 			{

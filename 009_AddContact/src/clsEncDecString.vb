@@ -34,7 +34,7 @@ Public Class clsEncDecString
         vstrTextToBeEncrypted = StripNullCharacters(vstrTextToBeEncrypted)
 
         ' Convert the encryption text to byte array
-        bytValue = System.Text.Encoding.ASCII.GetBytes(vstrTextToBeEncrypted.ToCharArray)
+        bytValue = System.Text.Encoding.UTF8.GetBytes(vstrTextToBeEncrypted.ToCharArray)
 
         ' Make sure the key is 256 bit, padded with the character "X", if it is less than
         ' 32 characters
@@ -150,16 +150,19 @@ Public Class clsEncDecString
 
             ' Read from the decrpytion stream
             objCryptoStream.Read(bytTemp, 0, bytTemp.Length)
-            objCryptoStream.FlushFinalBlock()
+            If Not objCryptoStream.HasFlushedFinalBlock Then
+                objCryptoStream.FlushFinalBlock()
+            End If
 
             ' Close the streams
             objMemoryStream.Close()
             objCryptoStream.Close()
         Catch
+            Return String.Empty
         End Try
 
         ' Return the value from the function
-        Return StripNullCharacters(System.Text.Encoding.ASCII.GetString(bytTemp))
+        Return StripNullCharacters(System.Text.Encoding.UTF8.GetString(bytTemp))
 
     End Function
 
