@@ -93,7 +93,7 @@ Module ModGeneral
 	Public Find_strCountry As String
 	Public lastSelect As Integer = - 1
 	
-	Private Declare Function GetDiskFreeSpaceEx Lib "kernel32"  Alias "GetDiskFreeSpaceExA"(ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Long
+	Private Declare Function GetDiskFreeSpaceEx Lib "kernel32"  Alias "GetDiskFreeSpaceExA"(ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Integer
 	Private Declare Function GetVolumeInformation Lib "kernel32"  Alias "GetVolumeInformationA"(ByVal lpRootPathName As String, ByVal lpVolumeNameBuffer As String, ByVal nVolumeNameSize As Integer, ByRef lpVolumeSerialNumber As Integer, ByRef lpMaximumComponentLength As Integer, ByRef lpFileSystemFlags As Integer, ByVal lpFileSystemNameBuffer As String, ByVal nFileSystemNameSize As Integer) As Integer
 	
 	<STAThread()> _
