@@ -13,7 +13,7 @@ Module ModIniFile
 		On Error GoTo errHandle
         CheckINI = False
         Dim ft As StreamWriter
-        Dim bWritten As Boolean
+        Dim bWritten As Boolean = True
         If Not FileExists(Application.StartupPath & "\setting.ini") Then
             ' File number 1 must not already be open elsewhere, or FileOpen raises an error and
             ' the function returns False.
@@ -55,7 +55,7 @@ Module ModIniFile
                 sKey = "Language"
                 sDefault = "0409"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "Setting"
@@ -69,7 +69,7 @@ Module ModIniFile
                 sKey = "Charset"
                 sDefault = "0"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "Setting"
@@ -83,7 +83,7 @@ Module ModIniFile
                 sKey = "Country"
                 sDefault = "Malaysia"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "Skin"
@@ -97,7 +97,7 @@ Module ModIniFile
                 sKey = "SkinFile"
                 sDefault = "Skins\default.skf"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "LVHeader"
@@ -111,7 +111,7 @@ Module ModIniFile
                 sKey = "Item2"
                 sDefault = "4454.929"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "LVHeader"
@@ -125,7 +125,7 @@ Module ModIniFile
                 sKey = "Item3"
                 sDefault = "4770.142"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "LVHeader"
@@ -139,7 +139,7 @@ Module ModIniFile
                 sKey = "Item4"
                 sDefault = "1140.095"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
 
             sSection = "LVHeader"
@@ -153,7 +153,7 @@ Module ModIniFile
                 sKey = "Item5"
                 sDefault = "1099.843"
                 sFilename = Application.StartupPath & "\setting.ini"
-                bWritten = WriteINI(sSection, sKey, sDefault, sFilename)
+                bWritten = WriteINI(sSection, sKey, sDefault, sFilename) And bWritten
             End If
         End If
 
@@ -210,8 +210,8 @@ Module ModIniFile
             Directory.CreateDirectory(Application.StartupPath & "\data\")
         End If
 
-        ' Reached only if no earlier step raised an error.
-        CheckINI = True
+        ' Reached only if no earlier step raised an error; a failed key write still gives False.
+        CheckINI = bWritten
 
 errHandle:
 
