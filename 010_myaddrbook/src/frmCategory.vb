@@ -38,6 +38,7 @@ Public Class frmCategory
 		Dim objFrmUpdate As New frmUpdateCat
 
 		objFrmUpdate.ShowDialog()
+		objFrmUpdate.Dispose()
 		' loadCategory only appends rows, so the list must be cleared first or every category
 		' would show twice.
 		Me.ListView1.Items.Clear()
@@ -61,6 +62,7 @@ Public Class frmCategory
 		objFrmUpdate.catID.Text = Me.ListView1.SelectedItems.Item(0).SubItems(2).Text
 
 		objFrmUpdate.ShowDialog()
+		objFrmUpdate.Dispose()
 		Me.ListView1.Items.Clear()
 		Call loadCategory()
            SortListView()
