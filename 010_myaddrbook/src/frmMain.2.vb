@@ -500,6 +500,9 @@ NextOne:
         If Me.WindowState = 2 Then
             m_sw.WriteLine("MeHeigh=1")
             m_sw.WriteLine("MeWidth=1")
+        ElseIf Me.WindowState = FormWindowState.Minimized Then
+            m_sw.WriteLine("MeHeigh=" & CStr(Me.RestoreBounds.Height))
+            m_sw.WriteLine("MeWidth=" & CStr(Me.RestoreBounds.Width))
         Else
             m_sw.WriteLine("MeHeigh=" & CStr(Me.Height))
             m_sw.WriteLine("MeWidth=" & CStr(Me.Width))
