@@ -60,16 +60,15 @@ Public Class frmprint
         Dim szBold_end As String
         ' These markers are plain text, so they pass through the escaping in TxtToHTMLField
         ' unchanged, and only then are swapped for real font tags.
-        szBold_begin = "ftbold23298746io" ': "<font size=5><bold>"
-        szBold_end = ":end23298746io" ': "<bold></font>"
+        szBold_begin = "ftbold23298746io" ': "<font size=5><b>"
+        szBold_end = ":end23298746io" ': "</b></font>"
 
         strBody = strBody & TxtToHTMLField(szBold_begin & ConvertUnicode("GROUPING") & szBold_end & vbCrLf)
         strBody = strBody & "<table border=0><tr><td>" & TxtToHTMLField(ConvertUnicode(LoadAString(508))) & "</td><td>" & TxtToHTMLField(" : " & ConvertUnicode(strGroup)) & "</td></tr>"
         strBody = strBody & "<tr><td>" & TxtToHTMLField(ConvertUnicode(LoadAString(501))) & "</td><td>" & TxtToHTMLField(" : " & ConvertUnicode(strCountry)) & "</td></tr></table>"
 
         For ii = 1 To UBound(arSelectedId)
-            LoadInfo(arSelectedId(ii))
-            strBody = strBody & ConstructBody2() & cr
+            If LoadInfo(arSelectedId(ii)) Then strBody = strBody & ConstructBody2() & cr
             ProgressBar1.Value = ii
             Application.DoEvents()
         Next
@@ -84,10 +83,13 @@ Public Class frmprint
         ProgressBar1.Value = ii + 1
         browser.Navigate("about:blank")
         browser.Navigate(strPath)
+        Do While browser.Busy Or browser.ReadyState <> SHDocVw.tagREADYSTATE.READYSTATE_COMPLETE
+            Application.DoEvents()
+        Loop
 
         ProgressBar1.Value = ii + 2
         PrintWebMail1()
-        ProgressBar1.Value = ii + 4
+        ProgressBar1.Value = ii + 3
         Close()
         Return
 ' Any error ends the print silently.
@@ -129,8 +131,8 @@ print_Error:
         For lIndex = 0 To UBound(tmpArray)
             If InStr(tmpArray(lIndex), "\") > 0 And InStr(tmpArray(lIndex), "u") > 0 Then
                 If VB.Mid(tmpArray(lIndex), InStr(tmpArray(lIndex), "\") + 1, 1) = "u" Then
-                    strUnicode = Replace(tmpArray(lIndex), "\", "&", InStr(tmpArray(lIndex), "\"))
-                    strUnicode = Replace(strUnicode, "u", "#", InStr(tmpArray(lIndex), "\"))
+                    strUnicode = VB.Left(tmpArray(lIndex), InStr(tmpArray(lIndex), "\") - 1) & "&#"
+                    strUnicode = strUnicode & VB.Mid(tmpArray(lIndex), InStr(tmpArray(lIndex), "\") + 2)
                     strNewVal = strNewVal + strUnicode & ";"
                 Else
                     strNewVal = strNewVal + tmpArray(lIndex) & "?"
@@ -139,9 +141,9 @@ print_Error:
                 strNewVal = strNewVal + tmpArray(lIndex) & "?"
             End If
         Next
-        ' The loop appends "?" after every piece, so the last one is dropped unless the input
-        ' itself ended in "?".
-        If VB.Right(strInputMessage, 1) <> "?" Then
+        ' The loop appends "?" after every piece, including the last, so that trailing one is
+        ' dropped.
+        If VB.Right(strNewVal, 1) = "?" Then
             strNewVal = VB.Left(strNewVal, Len(strNewVal) - 1)
         End If
         strInputMessage = strNewVal
@@ -151,13 +153,13 @@ print_Error:
         Dim szBold_begin As String
         Dim szBold_end As String
         Dim szBreadLine As String
-        szBold_begin = "ftbold23298746io" ': "<font size=5><bold>"
-        szBold_end = ":end23298746io" ': "<bold></font>"
+        szBold_begin = "ftbold23298746io" ': "<font size=5><b>"
+        szBold_end = ":end23298746io" ': "</b></font>"
         ccc = szBold_begin
-        Dest = "<font size=5><bold>"
+        Dest = "<font size=5><b>"
         strInputMessage = Replace(strInputMessage, ccc, Dest)
         ccc = szBold_end
-        Dest = "<bold></font>"
+        Dest = "</b></font>"
         strInputMessage = Replace(strInputMessage, ccc, Dest)
 
         szBreadLine = "283746vbcrlf36473"
@@ -219,8 +221,8 @@ GetWindowTemp_Error:
         Dim szBold_begin As String
         Dim szBold_end As String
         Dim szBreadLine As String
-        szBold_begin = "ftbold23298746io" ': "<font size=5><bold>"
-        szBold_end = ":end23298746io" ': "<bold></font>"
+        szBold_begin = "ftbold23298746io" ': "<font size=5><b>"
+        szBold_end = ":end23298746io" ': "</b></font>"
         szBreadLine = "283746vbcrlf36473" ': "<BR>&nbsp;"
         ' The two leading line breaks become <BR><BR>, which separates this contact from the
         ' previous one.

@@ -18,6 +18,14 @@ Namespace Global.SHDocVw
         OLECMDEXECOPT_PROMPTUSER = 1
         OLECMDEXECOPT_DONTPROMPTUSER = 2
     End Enum
+
+    Public Enum tagREADYSTATE
+        READYSTATE_UNINITIALIZED = 0
+        READYSTATE_LOADING = 1
+        READYSTATE_LOADED = 2
+        READYSTATE_INTERACTIVE = 3
+        READYSTATE_COMPLETE = 4
+    End Enum
 End Namespace
 
 Namespace Global.mshtml
@@ -163,6 +171,10 @@ Namespace Global.AxSHDocVw
         End Property
 
         Public ReadOnly Property LocationURL() As String
+
+        ''' <summary>Navigate loads at once, so the browser is never busy and always complete.</summary>
+        Public ReadOnly Property Busy() As Boolean = False
+        Public ReadOnly Property ReadyState() As SHDocVw.tagREADYSTATE = SHDocVw.tagREADYSTATE.READYSTATE_COMPLETE
 
         ''' <summary>Loads about:blank (empty) or a file's text; NavigateComplete2 follows as a posted message, as in IE.</summary>
         Public Sub Navigate(ByVal URL As String, Optional ByRef Flags As Object = Nothing, Optional ByRef TargetFrameName As Object = Nothing, Optional ByRef PostData As Object = Nothing, Optional ByRef Headers As Object = Nothing)
