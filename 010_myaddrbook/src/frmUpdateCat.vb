@@ -13,8 +13,9 @@ Partial Public Class frmUpdateCat
     End Sub
 
     Private Sub btnSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnSave.Click
-        ' The tree is refreshed after the form closes, whether or not saveCat wrote a line.
+        ' A used name keeps the form open; otherwise the tree is refreshed after the form closes, whether or not saveCat wrote a line.
         Call saveCat()
+        If checkCatExist(Trim(txtCat.Text)) Then Exit Sub
         Me.Close()
         mainFrmMain.refreshNode()
     End Sub
