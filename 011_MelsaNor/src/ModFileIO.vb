@@ -45,7 +45,7 @@ Module ModFileIO
         End Try
     End Function
 
-    Public Function WriteTextToFile(ByVal strData As String, ByVal FullPath As String, ByVal Append As Boolean, Optional ByVal ErrInfo As String = "") As Boolean
+    Public Function WriteTextToFile(ByVal strData As String, ByVal FullPath As String, ByVal Append As Boolean, Optional ByRef ErrInfo As String = "") As Boolean
         Dim bAns As Boolean = False
         Try
             Dim objReader As New IO.StreamWriter(FullPath, Append)
@@ -61,7 +61,7 @@ Module ModFileIO
     Public Function ReadBinFile(ByVal FullPath As String) As String
 
         On Error Resume Next
-        Dim fsImage As New IO.FileStream(FullPath, IO.FileMode.Open, IO.FileAccess.ReadWrite)
+        Dim fsImage As New IO.FileStream(FullPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
         Dim brImageData As New IO.BinaryReader(fsImage)
         Dim strUDT As String
         ' ReadString reads one length-prefixed string, so only the first string written by
