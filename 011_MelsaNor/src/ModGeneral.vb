@@ -53,7 +53,7 @@ Module ModGeneral
     Private m_UniqueIdentifier As String
     Public g_OpenLogFile As Boolean
 
-    Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias "GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Long
+    Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias "GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, ByRef lpFreeBytesAvailableToCaller As Long, ByRef lpTotalNumberOfBytes As Long, ByRef lpTotalNumberOfFreeBytes As Long) As Integer
 
     ''' <summary>
     ''' The order matters. The single-instance check comes first. setting.ini is ensured before the
@@ -373,8 +373,10 @@ L1:
     Public Sub FileExecuteTilFinish(ByVal FilePath As String)
         Dim proc1 As System.Diagnostics.Process
         proc1 = System.Diagnostics.Process.Start(FilePath)
-        proc1.WaitForExit()
-        proc1.Close()
+        If proc1 IsNot Nothing Then
+            proc1.WaitForExit()
+            proc1.Close()
+        End If
     End Sub
 
     Public Function GetInternetTempFolder() As String
