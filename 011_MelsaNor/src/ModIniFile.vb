@@ -11,11 +11,13 @@ Module ModIniFile
     Public Function CheckINI() As Boolean
         ' Check for INI settings file and create one if not found.
         On Error GoTo The_Error
+        Dim bFileOpen As Boolean
         CheckINI = False
         If FileExists(Application.StartupPath & "\setting.ini") = False Then
             ' Output mode overwrites the file. File number 1 must not already be open elsewhere,
             ' or this fails and returns False.
             FileOpen(1, Application.StartupPath & "\setting.ini", OpenMode.Output)
+            bFileOpen = True
             PrintLine(1, "[Setting]")
             PrintLine(1, "Language=0409")
             PrintLine(1, "Charset=0")
@@ -30,6 +32,7 @@ Module ModIniFile
             PrintLine(1, "[Skin]")
             PrintLine(1, "SkinFile=Skins\default.skf")
             FileClose(1)
+            bFileOpen = False
             ' The file can still be missing, e.g. on a write-protected drive.
             If FileExists(Application.StartupPath & "\setting.ini") = False Then Exit Function
         End If
@@ -39,41 +42,50 @@ Module ModIniFile
         t = ReadINI("Setting", "Language", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("Setting", "Language", "0409", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         'Charset
         t = ReadINI("Setting", "Charset", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("Setting", "Charset", "0", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         t = ReadINI("Setting", "Country", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("Setting", "Country", "113", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         t = ReadINI("Skin", "SkinFile", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("Skin", "SkinFile", "Skins\default.skf", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         'LVHeader
         t = ReadINI("LVHeader", "Item2", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("LVHeader", "Item2", "4454.929", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         t = ReadINI("LVHeader", "Item3", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("LVHeader", "Item3", "4770.142", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         t = ReadINI("LVHeader", "Item4", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("LVHeader", "Item4", "1140.095", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
         t = ReadINI("LVHeader", "Item5", "", Application.StartupPath & "\setting.ini")
         If Trim(t) = "" Then
             poption = WriteINI("LVHeader", "Item5", "1099.843", Application.StartupPath & "\setting.ini")
+            If Not poption Then Exit Function
         End If
 
         Return True
 
 The_Error:
+        If bFileOpen Then FileClose(1)
 
     End Function
     ''' <summary>
