@@ -26,6 +26,7 @@ Module ModOEM
     ''' are swallowed, so this never throws to the caller.
     ''' </summary>
     Public Sub LoadOEMData()
+        Dim sr As StreamReader = Nothing
         Try
             g_OEMFeaturePath = ""
             g_OEMCheckURL = ""
@@ -42,7 +43,6 @@ Module ModOEM
             Dim strOEMFile1 As String = Application.StartupPath & "\stoem" & g_DataFileExtension
             If FileExists(strOEMFile1) = False Then Exit Sub
             Dim objStEnc As clsEncDecString = New clsEncDecString
-            Dim sr As StreamReader
             Dim intI As Integer = 0
             Dim strarrLine() As String
             ReDim strarrLine(intI)
@@ -344,6 +344,8 @@ Module ModOEM
             End If
         Catch ex As Exception
 
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
     End Sub
 
