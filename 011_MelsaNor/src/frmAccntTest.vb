@@ -78,11 +78,16 @@ Public Class frmAccntTest
     End Sub
 
     ''' <summary>
-    ''' Runs on the worker thread. Sending is tried only if receiving left txtError blank, and
+    ''' Started on the worker thread and passed to the UI thread, where the controls are used.
+    ''' Sending is tried only if receiving left txtError blank, and
     ''' Completed is raised only when an error text was set.
     ''' </summary>
     Private Sub AccntTestRun()
         On Error Resume Next
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf AccntTestRun))
+            Exit Sub
+        End If
         TestRecv()
         If Trim(txtError.Text) = "" Then
             TestSend()
@@ -123,6 +128,11 @@ Public Class frmAccntTest
 
     End Sub
 
+    ' The test runs on the UI thread: the window is kept painted while a client waits.
+    Public Sub OnIdle(ByVal sender As Object, ByRef cancel As Boolean)
+        Application.DoEvents()
+    End Sub
+
  
     Private Sub TestRecv()
         Dim oClient As New EAGetMail.MailClient("YOUR-EAGETMAIL-LICENSE-CODE")
@@ -145,6 +155,7 @@ Public Class frmAccntTest
 
         ' Connect both connects and logs on, which is why row 2 is marked only after it returns.
         ' Row 3 is set to 600 before Quit, ahead of the SMTP test.
+        Try
         oServer = New EAGetMail.MailServer(Pop3Server, UserName, Password, bSSL, EAGetMail.ServerAuthType.AuthLogin, EAGetMail.ServerProtocol.Pop3)
         ' Option Strict Off converts the port text to a number implicitly.
         oServer.Port = frmSetting1.txtPOP3Port.Text
@@ -167,8 +178,7 @@ Public Class frmAccntTest
         End If
         AddHandler oClient.OnAuthorized, AddressOf OnAuthorized
         AddHandler oClient.OnConnected, AddressOf OnConnected
-
-        Try
+        AddHandler oClient.OnIdle, AddressOf OnIdle
             ' Connect Mail Server 
             oClient.Connect(oServer)
             ListView1.Items(2).SubItems(1).Text = LoadAString(601)
@@ -194,6 +204,9 @@ Public Class frmAccntTest
             End If
             If ListView1.Items(2).SubItems(1).Text = LoadAString(600) Then
                 ListView1.Items(2).SubItems(1).Text = LoadAString(602)
+            End If
+            If ListView1.Items(3).SubItems(1).Text = LoadAString(600) Then
+                ListView1.Items(3).SubItems(1).Text = LoadAString(602)
             End If
             txtError.Text = sErrMsg
         End If
@@ -333,6 +346,7 @@ Public Class frmAccntTest
 
             AddHandler oSmtp.OnAuthorized, AddressOf OnAuthorizedSend
             AddHandler oSmtp.OnConnected, AddressOf OnConnectedSend
+            AddHandler oSmtp.OnIdle, AddressOf OnIdle
 
             ' The test message goes from the account's own address to itself, so only the SMTP
             ' server is exercised, not another mailbox.
