@@ -122,7 +122,7 @@ Public Class frmExpOutlookEML
         ExpEmlPath = Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(ExpAccntPos) & "\" & ExpFolder & "\"
         boolCancel = False
 
-        If Trim(LoadAString(722)) <> "" Then
+        If Trim(LoadAString(720)) <> "" Then
             StatusBar1.Panels(0).Text = LoadAString(720) & " ..."
         Else
             StatusBar1.Panels(0).Text = "Please wait. Exporting mail messages to EML files ..."
@@ -131,9 +131,9 @@ Public Class frmExpOutlookEML
 
         ' cmdOK stays disabled from here on, so the handler is attached only once per dialog.
         AddHandler Completed, AddressOf EvntCompleted
-        ' The export runs on its own thread. The dialog reports and closes only when Completed is
-        ' raised.
-        Dim thread1 As New System.Threading.Thread(AddressOf ExportEML)
+        ' The export is started from its own thread and runs on the form's thread. The dialog
+        ' reports and closes only when Completed is raised.
+        Dim thread1 As New System.Threading.Thread(AddressOf ExportEMLOnUI)
         thread1.Start()
 
     End Sub
@@ -149,6 +149,10 @@ Public Class frmExpOutlookEML
             MsgBox(CStr(NumMailExport) & " Email message(s) have been successfully exported into EML files.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
         End If
         Me.Close()
+    End Sub
+
+    Private Sub ExportEMLOnUI()
+        Me.Invoke(New MethodInvoker(AddressOf ExportEML))
     End Sub
 
     Private Sub ExportEML()
@@ -205,6 +209,7 @@ Public Class frmExpOutlookEML
                     End If
                     If FileExists(strEmlFile1) Then
                         System.IO.File.Copy(strEmlFile1, strEmlFile, True)
+                        NumMailExport = NumMailExport + 1
                     Else
                         If FileExists(ExpEmlPath & ListView1.Items.Item(j).SubItems(5).Text & ".zip") Then
                             ' The archive unpacks to <id>.eml inside ExportPath, so an existing
@@ -226,11 +231,11 @@ Public Class frmExpOutlookEML
                             If rc = 1 Then
                                 If FileExists(ExportPath & "\" & ListView1.Items.Item(j).SubItems(5).Text & ".eml") Then
                                     Rename(ExportPath & "\" & ListView1.Items.Item(j).SubItems(5).Text & ".eml", strEmlFile)
+                                    NumMailExport = NumMailExport + 1
                                 End If
                             End If
                         End If
                     End If
-                    NumMailExport = NumMailExport + 1
                 Catch ex
                     MsgBox(ex.Message)
                 End Try
