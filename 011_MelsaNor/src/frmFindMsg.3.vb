@@ -524,6 +524,7 @@ Partial Public Class frmFindMsg
             RecFolder = New frmChooseFolder
             RecFolder.SelectTVFolder = m_AccountIndex
             RecFolder.ShowDialog()
+            RecFolder.Dispose()
             GetChooseFolder()
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-CmdBrowse")
