@@ -24,8 +24,9 @@ Partial Public Class frmFindMsg
 		cmdClose.Enabled = False
 		m_bcancel = False
 		cmdStop.Enabled = True
-		' The search runs on its own thread so the Stop button stays clickable. Stop only sets
-		' m_bcancel, which is polled per folder and per match.
+		' The search is started from its own thread and runs on the form's thread, pumping messages
+		' so the Stop button stays clickable. Stop only sets m_bcancel, which is polled per folder
+		' and per match.
 		Dim m_Thread As New System.Threading.Thread(AddressOf FindNow)
 		m_Thread.Start()
 	End Sub
@@ -34,6 +35,10 @@ Partial Public Class frmFindMsg
 		' Any failing statement is skipped and execution goes on with the next one, so one bad
 		' record does not end the search.
 		On Error Resume Next
+		If Me.InvokeRequired Then
+			Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf FindNow))
+			Exit Sub
+		End If
 		Dim NumSelAccnt As Integer
 		Dim CurrAccntFind As String
 		Dim CurrFolderFind As String
@@ -166,6 +171,7 @@ Partial Public Class frmFindMsg
 				If NumMsginFolder > 0 Then
 					' Lines are visited last to first, so items are added in reverse file order.
 					For Index = NumMsginFolder To 1 Step -1
+						Application.DoEvents()
 						CompressFlag = False
 						' A record is split on "<~|!>" and needs at least eight fields: 0 ID, 1
 						' from, 2 to, 3 date, 4 subject, 5 size, 6 attachment flag, 7 read field.
@@ -208,6 +214,7 @@ Partial Public Class frmFindMsg
 								' Dates compare by whole day after converting to UTC, so both
 								' bounds are inclusive. A message on the chosen day passes both
 								' checks.
+								If (DateTimePickerBefore.Checked Or DateTimePickerAfter.Checked) AndAlso Not IsDate(arrDataCheck(3)) Then blSkip = True
 								If DateTimePickerBefore.Checked And Not blSkip Then 'timebefore
 									timebefore = CType(arrDataCheck(3), Date)
 									timebefore = timebefore.ToUniversalTime
@@ -263,6 +270,8 @@ Partial Public Class frmFindMsg
 										supercls.Clear()
 										supercls = Nothing
 										If blDelFile = True Then STWipe(strEMLName)
+									Else
+										blSkip = True
 									End If
 								End If
 								If Not blSkip Then
