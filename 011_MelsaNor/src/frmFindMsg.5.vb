@@ -202,12 +202,12 @@ Partial Public Class frmFindMsg
                         MsgBox(ex.Message, MsgBoxStyle.Critical, "GenerateHtmlForShow")
                         tmpOK = True
                     End Try
-                    ' Saving failed. Declining returns at once, so no .htm is written for this
-                    ' message. Accepting sets NotZeroFootPrint and moves this attachment, all
+                    ' Saving failed. Declining skips this attachment, and the .htm is still written
+                    ' for this message. Accepting sets NotZeroFootPrint and moves this attachment, all
                     ' later ones and the .htm file to the internet temp folder.
                     If tmpOK = True Then
                         If MessageBox.Show(NotZeroFootPrintStr, "Attachment", MessageBoxButtons.YesNo, _
-                        MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+                        MessageBoxIcon.Question) = DialogResult.No Then Continue For
 
                         tmpAttachmentFolder = GetInternetTempFolder
                         NotZeroFootPrint = True
@@ -317,7 +317,8 @@ Partial Public Class frmFindMsg
                                     "Error code :" & CStr(tmpExtract), MsgBoxStyle.Critical)
                     End If
                 Catch ex As Exception
-
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, "frmFindMsg-ReplyMail")
+                    Exit Function
                 End Try
             End If
         End If
