@@ -147,7 +147,7 @@ Partial Public Class frmFindMsg
 					ModMail.WaitFileToExists(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension)
 					CallNSeeGotQueueMsgStatus(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension)
 					If FileExists(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension) Then
-						If CheckFileInUse(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension, "FindMsg-MoveMail-MsgStatus") Then Exit Function
+						If CheckFileInUse(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension, "FindMsg-MoveMail-MsgStatus") Then Exit Try
 
 						Application.DoEvents()
 						ModMail.SetFileIsReading(Application.StartupPath & "\" & UserFolder & "\MsgStatus" & g_DataFileExtension, True)
@@ -219,7 +219,7 @@ Partial Public Class frmFindMsg
 
 						ModMail.WaitFileToExists(rFileName)
 						If FileExists(rFileName) Then
-							If CheckFileInUse(rFileName, "MoveMail") Then Exit Function
+							If CheckFileInUse(rFileName, "MoveMail") Then Exit Try
 							boolWriteFile = CheckSetFileInUse(rFileName)
 							If Not boolWriteFile Then boolFileInWrite = True
 							boolMoveFolder = CheckSetFileInUse(wFileName)
@@ -242,7 +242,7 @@ Partial Public Class frmFindMsg
 
 								' meaning kita jarang check strComsID = UIDL From MsgStatus
 								' Cause logic if move must be successful and jarang di baca
-								If CheckFileInUse(wFileName, "MoveMail") Then Exit Function
+								If CheckFileInUse(wFileName, "MoveMail") Then Exit Try
 
 								If boolWriteFile Then
 									wqFileName = GetValidQueueFile(rFileName, "QueDel")
@@ -362,6 +362,7 @@ Partial Public Class frmFindMsg
 											boolFileInWrite = True
 											QueueDatFileProcess(rFileName)
 										Catch ex
+											MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-MoveMail")
 										End Try
 										FreeFileInUse(rFileName)
 										boolFileInWrite = False
@@ -370,6 +371,7 @@ Partial Public Class frmFindMsg
 									Try
 										CombineQueueDatFile(rFileName, wqFileName)
 									Catch ex
+										MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-MoveMail")
 									End Try
 									FreeFileInUse(rFileName)
 									boolFileInWrite = False
@@ -382,6 +384,7 @@ Partial Public Class frmFindMsg
 											boolReadFile = True
 											QueueDatFileProcess(wFileName)
 										Catch ex
+											MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-MoveMail")
 										End Try
 										FreeFileInUse(wFileName)
 										boolReadFile = False
@@ -390,6 +393,7 @@ Partial Public Class frmFindMsg
 									Try
 										QueueDatFileProcess(wFileName)
 									Catch ex
+										MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-MoveMail")
 									End Try
 									FreeFileInUse(wFileName)
 									boolReadFile = False
@@ -440,6 +444,8 @@ Partial Public Class frmFindMsg
 						End If
 					End If
 				Catch ex
+					If fIN_qStrm IsNot Nothing Then fIN_qStrm.Close()
+					If fOUT_qStrm IsNot Nothing Then fOUT_qStrm.Close()
 					If boolFileInWrite = True Then
 						FreeFileInUse(rFileName)
 						boolFileInWrite = False
@@ -482,6 +488,7 @@ Partial Public Class frmFindMsg
 				MoveMail(g_MoveFolderSelect)
 			End If
 		Catch ex As Exception
+			MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmFindMsg-CMenuItemMoveTo_Click")
 
 		End Try
 
