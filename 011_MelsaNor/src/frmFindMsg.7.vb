@@ -66,10 +66,10 @@ Partial Public Class frmFindMsg
                     If zipfile(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(SelectedAccntPos) & "\" & Trim(SearchResultItem.SubItems(12).Text) & "\" & Trim(SearchResultItem.SubItems(5).Text) & ".eml", g_LoginPass) = True Then
                         'wipe file
                         Call STWipe(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(SelectedAccntPos) & "\" & Trim(SearchResultItem.SubItems(12).Text) & "\" & Trim(SearchResultItem.SubItems(5).Text) & ".eml")
+                        SearchResultItem.ForeColor = System.Drawing.Color.Blue
+                        'update listview and array
+                        frmMain1.UpdateLVCompress((Trim(SearchResultItem.SubItems(12).Text)), (SelectedAccntPos), Trim(SearchResultItem.SubItems(5).Text), True)
                     End If 'compress
-                    SearchResultItem.ForeColor = System.Drawing.Color.Blue
-                    'update listview and array
-                    frmMain1.UpdateLVCompress((Trim(SearchResultItem.SubItems(12).Text)), (SelectedAccntPos), Trim(SearchResultItem.SubItems(5).Text), True)
                 End If 'if eml
             Next SearchResultItem
             ProgressBarShowMail.Visible = False '//hide progress bar
@@ -135,10 +135,10 @@ Partial Public Class frmFindMsg
                     If extractfile(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(SelectedAccntPos) & "\" & Trim(SearchResultItem.SubItems(12).Text) & "\" & Trim(SearchResultItem.SubItems(5).Text) & ".zip", g_LoginPass) = 1 Then
                         'wipe file
                         System.IO.File.Delete(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(SelectedAccntPos) & "\" & Trim(SearchResultItem.SubItems(12).Text) & "\" & Trim(SearchResultItem.SubItems(5).Text) & ".zip")
+                        SearchResultItem.ForeColor = System.Drawing.Color.Black
+                        'update listview and array
+                        frmMain1.UpdateLVCompress((Trim(SearchResultItem.SubItems(12).Text)), (SelectedAccntPos), Trim(SearchResultItem.SubItems(5).Text), False)
                     End If 'uncompress successfully
-                    SearchResultItem.ForeColor = System.Drawing.Color.Black
-                    'update listview and array
-                    frmMain1.UpdateLVCompress((Trim(SearchResultItem.SubItems(12).Text)), (SelectedAccntPos), Trim(SearchResultItem.SubItems(5).Text), False)
                 End If 'if zip
             Next SearchResultItem
             ProgressBarShowMail.Visible = False '//hide progress bar
