@@ -85,6 +85,8 @@ Public Class frmImpOutExp
         End If
     End Sub
     Private Sub GetDataImpEmlPath()
+        ' A cancel closes the window while the helper runs; the calls to it below then fail and are skipped.
+        On Error Resume Next
         FileExecuteTilFinishLocal(Application.StartupPath & "\MSOutlookExp\ImpOutlookExp.exe")
         If FileExists(ImpEmlPath) Then
             Dim tr3 As New IO.StreamReader(ImpEmlPath)
@@ -94,12 +96,12 @@ Public Class frmImpOutExp
             ' The helper's first line decides the outcome: only "Done" starts the import, and any
             ' other text is treated as a cancel.
             If Trim(ImpEmlPathOK) = "Done" Then
-                ImpMSOutlookExp()
+                Me.Invoke(New MethodInvoker(AddressOf ImpMSOutlookExp))
             Else
-                cmdCancel_Click(Nothing, Nothing)
+                Me.Invoke(New EventHandler(AddressOf cmdCancel_Click), New Object() {Nothing, Nothing})
             End If
         Else
-            Me.Close()
+            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
         End If
     End Sub
     Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
