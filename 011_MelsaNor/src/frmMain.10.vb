@@ -108,6 +108,7 @@ Partial Public Class frmMain
 
 NextLine:
             Loop
+            tr.Close()
         Catch ex As Exception
             'No handler needed, just continue if error (SHOULDN'T ERROR!!!)
             Exit Try
@@ -197,6 +198,7 @@ NextLine:
         Dim ListItem1 As New ListViewItem
         Dim CuttedDate As String
         Dim UniDate As Integer
+        Dim ZoneMinutes As Integer
         Dim d_Date As Date
         Dim Size_Out As Integer
 
@@ -210,18 +212,21 @@ NextLine:
 'Message(7) ---> Read
         UniDate = InStr(Date_In, "+")
         ' InStr is 1-based and returns 0 when the text is not found. A '+' or '-' past position 2
-        ' is taken as the zone offset, and the text before it is read as GMT; the offset value is
-        ' dropped. Example: "Tue, 5 Mar 2002 10:00:00 +0800" becomes "Tue, 5 Mar 2002 10:00:00
+        ' is taken as the zone offset, and the text before it is read as GMT; the offset is then
+        ' taken off. Example: "Tue, 5 Mar 2002 10:00:00 +0800" becomes "Tue, 5 Mar 2002 10:00:00
         ' GMT".
         If UniDate < 2 Then UniDate = InStr(Date_In, "-")
         If UniDate > 2 Then
             CuttedDate = Microsoft.VisualBasic.Left(Date_In, UniDate - 1) & " GMT"
+            ZoneMinutes = Val(Mid(Date_In, UniDate + 1, 2)) * 60 + Val(Mid(Date_In, UniDate + 3, 2))
+            If Mid(Date_In, UniDate, 1) = "-" Then ZoneMinutes = -ZoneMinutes
         Else
             CuttedDate = Date_In
         End If
         ' Under On Error Resume Next, a date string that doesn't convert leaves d_Date at its
         ' default value, and the row is still added.
         d_Date = CuttedDate
+        d_Date = d_Date.AddMinutes(-ZoneMinutes)
         Dim sngSize As Integer
         If IsDigit(Size_In) = True Then
             sngSize = CInt(Size_In)
@@ -294,6 +299,7 @@ NextLine:
         Dim ListItem1 As New ListViewItem
         Dim CuttedDate As String
         Dim UniDate As Integer
+        Dim ZoneMinutes As Integer
         Dim d_Date As Date
         Dim Size_Out As Integer
 
@@ -309,10 +315,13 @@ NextLine:
         If UniDate < 2 Then UniDate = InStr(Date_In, "-")
         If UniDate > 2 Then
             CuttedDate = Microsoft.VisualBasic.Left(Date_In, UniDate - 1) & " GMT"
+            ZoneMinutes = Val(Mid(Date_In, UniDate + 1, 2)) * 60 + Val(Mid(Date_In, UniDate + 3, 2))
+            If Mid(Date_In, UniDate, 1) = "-" Then ZoneMinutes = -ZoneMinutes
         Else
             CuttedDate = Date_In
         End If
         d_Date = CuttedDate
+        d_Date = d_Date.AddMinutes(-ZoneMinutes)
         Dim sngSize As Integer
         If IsDigit(Size_In) = True Then
             sngSize = CInt(Size_In)
