@@ -52,6 +52,10 @@ Partial Public Class frmMain
                     MoveOutboxToSent = False
                     Exit Function
                 End If
+                If CheckFileInUse(SentFilePath, "MoveOutboxToSent") = True Then
+                    MoveOutboxToSent = False
+                    Exit Function
+                End If
                 Call TestSendMailProblem("4")
                 ' False marks the index in use by this call (SrcFileInUse), so every later path
                 ' must free it. True sends the change through a "QueDel" queue file instead of a
@@ -159,10 +163,6 @@ Partial Public Class frmMain
                     ' The sent index is changed only if the outbox held a matching record.
                     If MoveStr <> "" Then
                         Call TestSendMailProblem("25")
-                        If CheckFileInUse(SentFilePath, "MoveOutboxToSent") = True Then
-                            MoveOutboxToSent = False
-                            Exit Function
-                        End If
                         Call TestSendMailProblem("26")
                         QueueSent = CheckSetFileInUse(SentFilePath)
                         If QueueSent = True Then
