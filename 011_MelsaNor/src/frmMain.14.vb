@@ -162,8 +162,7 @@ Partial Public Class frmMain
                 If ArrCount > 0 Then
 
                     If CheckFileInUse(SourceBeforeMovefile, "MoveMail") = True Then
-                        UnLockControl()
-                        Exit Function
+                        Exit Try
                     End If
 
                     ' If the source is held elsewhere, QueDel gets only the ids of the moved rows.
@@ -564,6 +563,7 @@ Step0:
                             CombineQueueDatFile(FileFolder, MoveQueueFile)
 
                         Catch ex2 As Exception
+                            Success = False
                         End Try
                         FreeFileInUse(FileFolder)
                         FileInuseFlag = False
