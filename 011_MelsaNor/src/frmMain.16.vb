@@ -122,7 +122,7 @@ Partial Public Class frmMain
 
                 If MailCounterReader > 0 Then
 
-                    If CheckFileInUse(SRCFileBase, "MoveMailToTrash") Then Exit Function
+                    If CheckFileInUse(SRCFileBase, "MoveMailToTrash") Then Exit Try
 
                     ' When held, only the IDs to drop are queued for the holder to apply. When
                     ' free, the Rep file receives every line to keep and replaces the index
@@ -242,7 +242,7 @@ Partial Public Class frmMain
                         Try
                             CombineQueueDatFile(DestFileBase, QueueStr)
                         Catch ex As Exception
-
+                            Throw
                         End Try
                         FreeFileInUse(DestFileBase)
 
@@ -500,7 +500,12 @@ Partial Public Class frmMain
 
                                 If SearchKW <> "" Then
                                     If Trim(tagstr(0)) = Trim(FileID_In) Then
-                                        System.IO.File.Delete(TrashDir & Trim(tagstr(0)) & SearchKW)
+                                        Try
+                                            System.IO.File.Delete(TrashDir & Trim(tagstr(0)) & SearchKW)
+                                        Catch ex As Exception
+                                            If Not isRead Then m_Writer.WriteLine(AllFileID(j))
+                                            Throw
+                                        End Try
                                         If isRead Then
                                             m_Writer.WriteLine(Trim(tagstr(0)))
                                         End If
@@ -542,7 +547,7 @@ Partial Public Class frmMain
                         Try
                             CombineQueueDatFile(strFileNameDat, QueueStr)
                         Catch ex As Exception
-
+                            Throw
                         End Try
                         FreeFileInUse(strFileNameDat)
                         NeedDatRemoveCheck = False
