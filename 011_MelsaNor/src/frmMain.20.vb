@@ -16,7 +16,7 @@ Partial Public Class frmMain
         Dim str As String
 
 
-        If Trim(LoadLicString(110)) <> "" Then
+        If Trim(LoadLicString(103)) <> "" Then
             mnuHelp.Text = LoadLicString(103)
         End If
         If Trim(LoadLicString(108)) <> "" Then
@@ -91,7 +91,7 @@ Partial Public Class frmMain
 
 
         If g_OEMGotOtherComp = True Then
-            If Not g_OEMWhatIsPath = "" Then
+            If Not g_OEMFeaturePath = "" Then
                 str = Trim(GetOEMLangStr(122))
                 If str <> "" Then
                     mnuHelpFeature.Text = str
