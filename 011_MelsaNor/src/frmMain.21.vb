@@ -311,6 +311,10 @@ jumpnext:
 
     Private Sub ShowRemainSpace()
         On Error Resume Next
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New MethodInvoker(AddressOf ShowRemainSpace))
+            Exit Sub
+        End If
 
         Dim TotalSpace, FreeSpace As Double
         Dim percentTemp As Double
@@ -712,11 +716,11 @@ jumpnext:
                     ' message readable.
                     If ModZip.zipfile(tFolder & Trim(eLVmItem.SubItems(5).Text) & ".eml", ModZip.g_LoginPass) Then
                         ModZip.STWipe(tFolder & Trim(eLVmItem.SubItems(5).Text) & ".eml")
-                    End If
 
-                    ' Blue marks a compressed message and black an uncompressed one.
-                    ' UpdateLVCompress uses the same colours, so both places must change together.
-                    eLVmItem.ForeColor = Color.Blue
+                        ' Blue marks a compressed message and black an uncompressed one.
+                        ' UpdateLVCompress uses the same colours, so both places must change together.
+                        eLVmItem.ForeColor = Color.Blue
+                    End If
                 End If
 
             Next
@@ -795,9 +799,8 @@ jumpnext:
                     ' extraction keeps the .zip.
                     If (ModZip.extractfile(tFolder & Trim(eLVmItem.SubItems(5).Text) & ".zip", ModZip.g_LoginPass) = 1) Then
                         System.IO.File.Delete(tFolder & Trim(eLVmItem.SubItems(5).Text) & ".zip")
+                        eLVmItem.ForeColor = Color.Black
                     End If
-
-                    eLVmItem.ForeColor = Color.Black
                 End If
             Next
             ProgressBarShowMail.Visible = False
