@@ -108,7 +108,13 @@ SubErrr:
 
         If (FileExists(Data_File_Stream) = True) And (FileExists(nyFilename) = False) Then
             encDec.EncryptFile128Bit(Data_File_Stream, nyFilename, g_Password)
-            Call STWipe(Data_File_Stream)
+            ' The encryption swallows its own errors: only a whole .stp (always longer than its
+            ' plain text) lets the plain file go. The flag is set first, as an error skips a line.
+            Dim bEncrypted As Boolean = False
+            bEncrypted = FileExists(nyFilename) AndAlso FileLen(nyFilename) > FileLen(Data_File_Stream)
+            If bEncrypted Then
+                Call STWipe(Data_File_Stream)
+            End If
         End If
 
         ' Reuses the variable for the temporary decrypted copy, which is wiped after all accounts
