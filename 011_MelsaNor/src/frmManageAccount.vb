@@ -428,8 +428,10 @@ Public Class frmManageAccount
 				End If
 			End If
 		Catch ex As Exception
+			MsgBox(ex.Message.ToString, 0 + 16, "frmManageAccount-SetDown")
+			Exit Sub
 		End Try
-		' The confirmation shows even when writing failed, because the Catch above is empty.
+		' The confirmation shows only when writing succeeded, because the Catch above exits.
 		MsgBox(LoadAString(640), 64 + 0, LoadAString(337))
 	End Sub
 	Private Sub frmManageAccount_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
