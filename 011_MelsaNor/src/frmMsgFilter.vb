@@ -371,30 +371,42 @@ SkipRec:
         'Delete last record
         If Not ctrlChkbox1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrlChkbox1)
+            ctrlChkbox1.Dispose()
         End If
         If Not ctrlcbFromAdr1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrlcbFromAdr1)
+            ctrlcbFromAdr1.Dispose()
         End If
         If Not ctrlcboxEqual1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrlcboxEqual1)
+            ctrlcboxEqual1.Dispose()
         End If
         If Not ctrltxtFromAd1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrltxtFromAd1)
+            ctrltxtFromAd1.Dispose()
         End If
         If Not ctrllnkLblMov1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrllnkLblMov1)
+            RemoveHandler CType(ctrllnkLblMov1, LinkLabel).LinkClicked, AddressOf Me.LinkLabelMove_LinkClicked
+            ctrllnkLblMov1.Dispose()
         End If
         If Not ctrltxtMovFol1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrltxtMovFol1)
+            ctrltxtMovFol1.Dispose()
         End If
         If Not ctrlcmdAddFil1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrlcmdAddFil1)
+            RemoveHandler ctrlcmdAddFil1.Click, AddressOf Me.cmdAddClick
+            ctrlcmdAddFil1.Dispose()
         End If
         If Not ctrlcmdRemove1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrlcmdRemove1)
+            RemoveHandler ctrlcmdRemove1.Click, AddressOf Me.cmdRemoveClick
+            ctrlcmdRemove1.Dispose()
         End If
         If Not ctrllblNumber1 Is Nothing Then
             Me.Panel1.Controls.Remove(ctrllblNumber1)
+            ctrllblNumber1.Dispose()
         End If
         ControlPos = ControlPos - 1
     End Sub
@@ -498,9 +510,13 @@ SkipRec:
         Dim txtFromAd As String = ""
         Dim counter As Integer = 0
         Dim x As String
-        Dim outfile As System.IO.StreamWriter
+        Dim outfile As System.IO.StreamWriter = Nothing
         ' The file is opened without append, so it is rewritten with exactly the rows on screen.
         outfile = New System.IO.StreamWriter(Application.StartupPath & "\" & UserFolder & "\" & act_AccntName(SelectAccntPos) & "\MsgFilterDetail" & g_DataFileExtension, False)
+        If outfile Is Nothing Then
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         ' Rows are read in ascending order through MovePos. This holds because rows are only
         ' appended at the end and RemoveRec deletes only the last one.
         For Each Ctrl As Control In Me.Panel1.Controls
