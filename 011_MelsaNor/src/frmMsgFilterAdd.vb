@@ -150,6 +150,7 @@ Public Class frmMsgFilterAdd
         Panel2.Left = Panel1.Left + Panel1.Width - Panel2.Width + 5
         Panel2.Visible = True
         TreeView1.Nodes.Clear()
+        If ComboBoxAccntName.SelectedIndex >= 0 Then SelectAccntPos = ComboBoxAccntName.SelectedIndex + 1
         Dim fromRootNode As TreeNode = frmMain1.TreeView1.Nodes(SelectAccntPos - 1)
         Dim copyRootNode As New TreeNode
         copyRootNode.Text = fromRootNode.Text
