@@ -61,6 +61,7 @@ Public Class frmMsgFilterMain
 		
 		
 		MsgFilter.ShowDialog()
+		MsgFilter.Dispose()
 	End Sub
 	
 	Private Sub frmMsgFilterMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
