@@ -84,7 +84,7 @@ Public Class frmOptions
             Me.RadioBNoPreview.Checked = True
             Me.ChkBoxDeleteMail.Enabled = True
             Me.ChkBoxAutoRecv.Enabled = True
-            Me.ComboBoxMin.Enabled = True
+            Me.ComboBoxMin.Enabled = Me.ChkBoxAutoRecv.Checked
         Else
             Me.RadioBPreview.Checked = True
 
@@ -380,6 +380,7 @@ Public Class frmOptions
 
     Private Sub CheckBoxApplyAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxApplyAll.CheckedChanged
         On Error Resume Next
+        Dim wasChanged As Boolean = OptGotChange(Me.TabControl1.SelectedIndex)
         Me.cmdApply.Enabled = True
         OptGotChange(Me.TabControl1.SelectedIndex) = True
 
@@ -417,8 +418,8 @@ Public Class frmOptions
                 ' Unchecking re-enters this handler, which marks the page changed again, so the
                 ' reset of Apply and the flag must come after it.
                 Me.CheckBoxApplyAll.Checked = False
-                Me.cmdApply.Enabled = False
-                OptGotChange(Me.TabControl1.SelectedIndex) = False
+                Me.cmdApply.Enabled = wasChanged
+                OptGotChange(Me.TabControl1.SelectedIndex) = wasChanged
             End If
         End If
 
