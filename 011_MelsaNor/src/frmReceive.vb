@@ -272,6 +272,7 @@ Public Class frmReceive
                     Me.Close()
                 End If
             Else
+                RecvRunning = False
                 Me.Close()
             End If
         Catch threadex As ThreadAbortException
@@ -384,6 +385,8 @@ Public Class frmReceive
                 ' Cancel is checked before each message, so a message already being saved and
                 ' indexed finishes first.
                 If m_bcancel = True Then
+                    RemoveHandler oClient.OnIdle, AddressOf OnIdle
+                    oClient.Quit()
 
                     oClient.Close()
 
@@ -592,6 +595,7 @@ Public Class frmReceive
             Next
             '-end of connect
 
+            RemoveHandler oClient.OnIdle, AddressOf OnIdle
             oClient.Quit()
 
             ' The item added by AddLV for this account is the last one, so its status is set here.
@@ -619,6 +623,11 @@ Public Class frmReceive
         ' An error marks this account's task as Failed and appends the message to the Errors tab,
         ' separated by a blank line.
         If ErrMsgStr <> "" Then
+            Try
+                RemoveHandler oClient.OnIdle, AddressOf OnIdle
+                oClient.Quit()
+            Catch
+            End Try
             If Trim(LoadAString(602)) <> "" Then
                 ListView1.Items(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
             Else
@@ -751,10 +760,11 @@ Public Class frmReceive
     End Sub
 
     Private Sub frmReceive_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' A running receive thread is aborted when the form closes.
+        ' A running receive is asked to stop; its thread closes the form itself when it ends.
         If Not newThread Is Nothing Then
-            If newThread.IsAlive = True Then
-                newThread.Abort()
+            If newThread.IsAlive = True AndAlso RecvRunning = True Then
+                m_bcancel = True
+                e.Cancel = True
             End If
         End If
     End Sub
