@@ -35,10 +35,10 @@ Public Class frmReceiveAll
     ' A blank localized string falls back to the built-in English text. The same pattern is used
     ' throughout.
     If Trim(LoadAString(708)) <> "" Then
-      lbConn1.Text = LoadAString(708) & " ..."
+      SetCtlText(lbConn1, LoadAString(708) & " ...")
       ShowRecvStatus(LoadAString(708) & " ...")
     Else
-      lbConn1.Text = "Connected ..."
+      SetCtlText(lbConn1, "Connected ...")
       ShowRecvStatus("Connected ...")
     End If
     ' Returning m_bcancel through the ByRef flag asks the mail client to abort. This is how
@@ -50,10 +50,10 @@ Public Class frmReceiveAll
   Public Sub OnQuit(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(520)) <> "" Then
-      lbConn1.Text = LoadAString(520) & " ..."
+      SetCtlText(lbConn1, LoadAString(520) & " ...")
       ShowRecvStatus(LoadAString(520) & " ...")
     Else
-      lbConn1.Text = "Disconnecting ..."
+      SetCtlText(lbConn1, "Disconnecting ...")
       ShowRecvStatus("Disconnecting ...")
     End If
 
@@ -63,10 +63,7 @@ Public Class frmReceiveAll
 
   Public Sub OnReceivingDataStream(ByVal sender As Object, ByVal info As EAGetMail.MailInfo, ByVal received As Integer, ByVal total As Integer, ByRef cancel As Boolean)
     On Error Resume Next
-    ProgressBar1.Minimum = 0
-    ' Maximum is set before Value, so received stays within range as long as received <= total.
-    ProgressBar1.Maximum = total
-    ProgressBar1.Value = received
+    SetProgress(received, total)
     cancel = m_bcancel
     System.Windows.Forms.Application.DoEvents()
   End Sub
@@ -79,10 +76,10 @@ Public Class frmReceiveAll
   Public Sub OnAuthorized(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(707)) <> "" Then
-      lbConn1.Text = LoadAString(707) & " ..."
+      SetCtlText(lbConn1, LoadAString(707) & " ...")
       ShowRecvStatus(LoadAString(707) & " ...")
     Else
-      lbConn1.Text = "Authorized User ..."
+      SetCtlText(lbConn1, "Authorized User ...")
       ShowRecvStatus("Authorized User ...")
     End If
     cancel = m_bcancel
@@ -92,10 +89,10 @@ Public Class frmReceiveAll
   Public Sub OnSecuring(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(709)) <> "" Then
-      lbConn1.Text = LoadAString(709) & " ..."
+      SetCtlText(lbConn1, LoadAString(709) & " ...")
       ShowRecvStatus(LoadAString(709) & " ...")
     Else
-      lbConn1.Text = "Securing connection ..."
+      SetCtlText(lbConn1, "Securing connection ...")
       ShowRecvStatus("Securing connection ...")
     End If
     cancel = m_bcancel
@@ -130,8 +127,7 @@ Public Class frmReceiveAll
     Me.TabControl1.SelectedIndex = 1
     Me.TabControl1.SelectedIndex = 0
 
-    ' Completed is raised from the worker thread once all accounts are done and errors were
-    ' collected.
+    ' Completed is raised once all accounts are done and errors were collected.
     AddHandler Completed, AddressOf Me.ErrorView
 
   End Sub
@@ -142,6 +138,33 @@ Public Class frmReceiveAll
     Item.Text = TaskStr
     Item.SubItems.Add(StatusStr)
     ListView1.Items.Add(Item)
+  End Sub
+
+  Private Sub RunOnUI(ByVal act As MethodInvoker)
+    If Me.InvokeRequired Then
+      Me.Invoke(act)
+    Else
+      act()
+    End If
+  End Sub
+
+  Private Sub SetCtlText(ByVal ctl As Control, ByVal txt As String)
+    If ctl.InvokeRequired Then
+      ctl.Invoke(New Action(Of Control, String)(AddressOf SetCtlText), ctl, txt)
+    Else
+      ctl.Text = txt
+    End If
+  End Sub
+
+  Private Sub SetProgress(ByVal received As Integer, ByVal total As Integer)
+    If ProgressBar1.InvokeRequired Then
+      ProgressBar1.Invoke(New Action(Of Integer, Integer)(AddressOf SetProgress), received, total)
+    Else
+      ProgressBar1.Minimum = 0
+      ' Maximum is set before Value, so received stays within range as long as received <= total.
+      ProgressBar1.Maximum = total
+      ProgressBar1.Value = received
+    End If
   End Sub
 
 
@@ -185,6 +208,7 @@ Public Class frmReceiveAll
       If Not MainProgramIsRunning Then
         Return
       End If
+      RunOnUI(Sub()
       If NewMailRecv > 0 Then
         If Trim(LoadAString(792)) <> "" Then
           frmMain1.StatusBar1.Panels(0).Text = CStr(NewMailRecv) & " " & LoadAString(792)
@@ -205,6 +229,7 @@ Public Class frmReceiveAll
       Else
         Me.Close()
       End If
+      End Sub)
     Catch thrEx As System.Threading.ThreadAbortException
     Catch ex As Exception
       If MainProgramIsRunning Then
@@ -214,6 +239,10 @@ Public Class frmReceiveAll
   End Sub
 
   Private Function ShowRecvStatus(ByVal StatusStr As String)
+    If frmMain1.InvokeRequired Then
+      frmMain1.Invoke(New Action(Of String)(AddressOf ShowRecvStatus), StatusStr)
+      Exit Function
+    End If
     frmMain1.StatusBar1.Panels(1).Text = StatusStr
   End Function
 
@@ -280,12 +309,14 @@ Public Class frmReceiveAll
       str_connecting = "Connecting"
     End If
     ' The row is added before the Try, so the Failed status below always has a row to mark.
+    RunOnUI(Sub()
     AddLV(Str1 & " : " & strServer, str2 & "...")
     lbConn1.Text = str_connecting & " " & strServer
     lbConn2.Text = ""
     ProgressBar1.Value = 0
 
     ShowRecvStatus(str_connecting & " " & strServer)
+    End Sub)
 
     Try
       Dim iCount As Integer
@@ -343,7 +374,7 @@ Public Class frmReceiveAll
         oServer = Nothing
         Return
       End If
-      lbConn1.Text = Str1 & " : " & strServer
+      SetCtlText(lbConn1, Str1 & " : " & strServer)
       ShowRecvStatus(Str1 & " : " & strServer)
 
       Dim CurRunDLMailNumRecv As Boolean
@@ -371,7 +402,7 @@ Public Class frmReceiveAll
         If CurRunDLMailNumRecv = True Then
           RecvMailPos = RecvMailPos + 1
           MsgCountCurRunRecv = MsgCountCurRunRecv + 1
-          lbConn2.Text = str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv
+          SetCtlText(lbConn2, str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv)
           ShowRecvStatus(str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv)
 
           LogReceiveAll("Start download mail UIDL :" & strUIDL)
@@ -482,7 +513,8 @@ Public Class frmReceiveAll
             LogReceiveAll("Before begin UpdateMailContent")
 
 
-            If frmMain1.UpdateMailContent(strFilter,
+            Dim bRecorded As Boolean = False
+            RunOnUI(Sub() bRecorded = frmMain1.UpdateMailContent(strFilter,
                                           AccntPos_In,
                                           strFrom,
                                           strSubject,
@@ -494,7 +526,8 @@ Public Class frmReceiveAll
                                           strWithAtt,
                                           True,
                                           AccntCompresFlag,
-                                          2) = True Then
+                                          2))
+            If bRecorded = True Then
 
               ' The UIDL is recorded only after UpdateMailContent succeeds, so a message whose
               ' record fails is downloaded again on the next run. Server deletion comes after
@@ -525,6 +558,7 @@ Public Class frmReceiveAll
       oClient.Quit()
 
       ' The last row is this account's, added by AddLV at the start.
+      RunOnUI(Sub()
       If ListView1.Items.Count > 0 Then
         If Trim(LoadAString(601)) <> "" Then
           ListView1.Items.Item(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(601)
@@ -533,6 +567,7 @@ Public Class frmReceiveAll
         End If
         ListView1.Items.Item(ListView1.Items.Count - 1).ImageIndex = 0
       End If
+      End Sub)
 
     Catch ep As MailServerException
       ' Server replies and socket failures carry the account and server name. Other errors give
@@ -545,6 +580,7 @@ Public Class frmReceiveAll
     End Try
 
     If strMailError <> "" Then
+      RunOnUI(Sub()
       If Trim(LoadAString(602)) <> "" Then
         ListView1.Items.Item(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
       Else
@@ -558,6 +594,7 @@ Public Class frmReceiveAll
       Else
         TextBox1.Text = TextBox1.Text & vbCrLf & vbCrLf & "==> " & strMailError
       End If
+      End Sub)
 
       LogReceiveAll("Error Str : " & strMailError)
     End If

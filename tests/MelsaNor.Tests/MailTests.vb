@@ -289,7 +289,8 @@ Public Class MailTests
                 Return True
             End Function,
             Function()
-                If frmReceiveAll1 Is Nothing OrElse frmReceiveAll1.TextBox1.Text = "" Then Return False
+                ' The run has ended when the window turns to its Errors tab.
+                If frmReceiveAll1 Is Nothing OrElse frmReceiveAll1.TabControl1.SelectedIndex <> 1 Then Return False
                 errText = frmReceiveAll1.TextBox1.Text
                 frmReceiveAll1.cmdHide.PerformClick()
                 Return True
