@@ -198,10 +198,16 @@ Partial Public Class frmSetting
 			'open account.ini to replace
 			objAccntFileStream = New StreamWriter(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\account.ini", False)
 			
-			' account.ini is opened with append False, so its previous content is replaced. When
-			' adding, the header count is the stored count plus one.
+			' account.ini is opened with append False, so its previous content is replaced. The
+			' header counts the stored accounts with a name, plus one when adding.
+			tmpNewNoOfAccnt = 0
+			For ctr = 1 To tmpNoOfAccnt
+				If Trim(ReadINI("Accnt" & ctr, "Name", "", strOutputFilename)) <> "" Then
+					tmpNewNoOfAccnt = tmpNewNoOfAccnt + 1
+				End If
+			Next ctr
 			If AccntFlag = "Add" Then
-				tmpNewNoOfAccnt = tmpNoOfAccnt + 1
+				tmpNewNoOfAccnt = tmpNewNoOfAccnt + 1
 				'adding the no of accnt length
 				objAccntFileStream.WriteLine("[NoOfAccnt]")
 				objAccntFileStream.WriteLine("NoOfAccnt=" & CStr(tmpNewNoOfAccnt))
@@ -209,7 +215,7 @@ Partial Public Class frmSetting
 			Else
 				'adding the no of accnt length
 				objAccntFileStream.WriteLine("[NoOfAccnt]")
-				objAccntFileStream.WriteLine("NoOfAccnt=" & CStr(tmpNoOfAccnt))
+				objAccntFileStream.WriteLine("NoOfAccnt=" & CStr(tmpNewNoOfAccnt))
 				objAccntFileStream.WriteLine("")
 			End If
 			
@@ -876,9 +882,15 @@ Partial Public Class frmSetting
 			
 			Me.Close()
 		Catch Errstr As Exception
-			' Only the writer is closed here. Files already written are left as they are.
+			' The writer is closed and the plain account files are wiped while account.stp remains.
 			If Not objAccntFileStream Is Nothing Then
 				objAccntFileStream.Close()
+			End If
+			If FileExists(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\tp_account.ini") Then
+				STWipe(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\tp_account.ini")
+			End If
+			If FileExists(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\account.stp") And FileExists(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\account.ini") Then
+				STWipe(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\account.ini")
 			End If
 			MsgBox(Errstr.Message.ToString, MsgBoxStyle.Critical, "frmSetting-OK")
 		End Try
