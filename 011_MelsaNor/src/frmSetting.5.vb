@@ -148,6 +148,7 @@ Partial Public Class frmSetting
             SetForm.AccntName_Sig = txtAccntName.Text
         End If
         SetForm.ShowDialog()
+        SetForm.Dispose()
 
     End Sub
 
