@@ -167,9 +167,11 @@ Partial Public Class frmSetting
         For iCount = 1 To iSNum
             Dim sServerName As String
             sServerName = ReadINI("ServerSetting", "SName" & CStr(iCount), "", Application.StartupPath & "\PopServerSetting.ini")
-            ' Blank names are left out of the list.
+            ' Blank names stay in the list as empty entries, so list positions match the file.
             If Trim(sServerName) <> "" Then
                 ComboServerSetting.Items.Add(Trim(sServerName))
+            Else
+                ComboServerSetting.Items.Add("")
             End If
         Next
     End Sub
