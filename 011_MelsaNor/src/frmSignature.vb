@@ -238,7 +238,7 @@ Public Class frmSignature
             If Trim(FONT_STRING) <> "" Then
                 ' Counting starts at 1 so the placeholder at index 0 is never matched against a
                 ' stored font name. The comparison ignores case and surrounding spaces.
-                For i = 1 To lstFont.Items.Count
+                For i = 1 To lstFont.Items.Count - 1
 
                     Select Case LCase(Trim(FONT_STRING))
                         Case LCase(lstFont.Items(i))
