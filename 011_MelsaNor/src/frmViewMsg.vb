@@ -1030,9 +1030,9 @@ Public Class frmViewMsg
                 Dim tmpPos As Integer = 0
 
                 tmpPos = FileName_Out.LastIndexOf(".")
-                ' A dot at index 0 or 1, or no dot at all, puts the suffix at the end. Example:
+                ' A dot at index 0, or no dot at all, puts the suffix at the end. Example:
                 ' ".cfg" with n = 1 becomes ".cfg(1)", while "ab.cfg" becomes "ab(1).cfg".
-                If tmpPos > 1 Then
+                If tmpPos > 0 Then
                     FileName_Out = FileName_Out.Substring(0, tmpPos) & "(" & CStr(FileCount) & ")." & FileName_Out.Substring(tmpPos + 1)
                 Else
                     FileName_Out = FileName_Out & "(" & CStr(FileCount) & ")"
