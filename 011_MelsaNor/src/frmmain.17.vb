@@ -79,15 +79,18 @@ Partial Public Class frmMain
                 ' after End Try release it.
                 If FileIsInUse = False Then FileInUse = True
                 SetFileIsReading(Data_DatFileName, True)
-                DatFileStreamReader = New System.IO.StreamReader(Data_DatFileName)
-                Do While (DatFileStreamReader.Peek <> -1)
-                    cnt = cnt + 1
-                    ReDim Preserve strTemp(cnt)
-                    strTemp(cnt) = Trim(DatFileStreamReader.ReadLine)
-                Loop
-                DatFileStreamReader.Close()
-                DatFileStreamReader = Nothing
-                SetFileIsReading(Data_DatFileName, False)
+                Try
+                    DatFileStreamReader = New System.IO.StreamReader(Data_DatFileName)
+                    Do While (DatFileStreamReader.Peek <> -1)
+                        cnt = cnt + 1
+                        ReDim Preserve strTemp(cnt)
+                        strTemp(cnt) = Trim(DatFileStreamReader.ReadLine)
+                    Loop
+                Finally
+                    If DatFileStreamReader IsNot Nothing Then DatFileStreamReader.Close()
+                    DatFileStreamReader = Nothing
+                    SetFileIsReading(Data_DatFileName, False)
+                End Try
 
                 If cnt > 0 Then
                     ' If the index was already marked in use, the new file gets only the names of
@@ -188,6 +191,7 @@ Partial Public Class frmMain
                         Try
                             CombineQueueDatFile(Data_DatFileName, Data_NewDatFileName)
                         Catch ex As Exception
+                            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmmain-DeleteTrash")
                         End Try
                         FreeFileInUse(Data_DatFileName)
                         FileInUse = False
@@ -269,7 +273,7 @@ Partial Public Class frmMain
         Dim Data_DatFileName As String, Data_FolderPath As String, Count As Integer
         Dim NewFileStreamWriter As System.IO.StreamWriter, strData As String
         Dim SelectAccntPos As Integer, DeleteMsgID As String
-        Dim DatFileStreamReader As System.IO.StreamReader, EmptyTrashMsg As String
+        Dim DatFileStreamReader As System.IO.StreamReader, EmptyTrashMsg As String, FileInUse As Boolean
         Try
             ' DeleteTrash is True only when this folder is the selected node, meaning its messages
             ' fill lvMessages. Only then are list rows removed and the preview cleared.
@@ -300,6 +304,8 @@ Partial Public Class frmMain
 
             If FileExists(Data_DatFileName) Then
                 If CheckFileInUse(Data_DatFileName, "EmptyTrash") Then Exit Function
+                If CheckSetFileInUse(Data_DatFileName) Then Exit Function
+                FileInUse = True
                 SetFileIsReading(Data_DatFileName, True)
                 DatFileStreamReader = New System.IO.StreamReader(Data_DatFileName)
                 Do While (DatFileStreamReader.Peek <> -1)
@@ -417,6 +423,10 @@ Partial Public Class frmMain
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmmain-EmptyTrash")
         End Try
+        If FileInUse Then
+            FreeFileInUse(Data_DatFileName)
+            FileInUse = False
+        End If
 
         ' This also runs after an exception, so the progress bar is never left showing.
         If Me.ProgressBarShowMail.Visible Then
@@ -449,22 +459,25 @@ Partial Public Class frmMain
                 LineCount = 0
                 ReDim SingleData(LineCount)
                 SetFileIsReading(Data_FolderPath & SelectAccntName & g_DataFileExtension, True)
-                DatFileStreamReader = New System.IO.StreamReader(Data_FolderPath & SelectAccntName & g_DataFileExtension)
-                Do While (DatFileStreamReader.Peek <> -1)
-                    Application.DoEvents()
+                Try
+                    DatFileStreamReader = New System.IO.StreamReader(Data_FolderPath & SelectAccntName & g_DataFileExtension)
+                    Do While (DatFileStreamReader.Peek <> -1)
+                        Application.DoEvents()
 
-                    strData = Trim(DatFileStreamReader.ReadLine)
-                    'When shutting down computer, .dat file will end with empty line(s)! Without checking empty line, this
-                    'will be detected as an empty folder as there is a blank line at the end of the file.
-                    If Trim(strData) <> "" Then
-                        LineCount = LineCount + 1
-                        ReDim Preserve SingleData(LineCount)
-                        SingleData(LineCount) = strData    'Do not trim value here!
-                    End If
-                Loop
-                DatFileStreamReader.Close()
-                DatFileStreamReader = Nothing
-                SetFileIsReading(Data_FolderPath & SelectAccntName & g_DataFileExtension, False)
+                        strData = Trim(DatFileStreamReader.ReadLine)
+                        'When shutting down computer, .dat file will end with empty line(s)! Without checking empty line, this
+                        'will be detected as an empty folder as there is a blank line at the end of the file.
+                        If Trim(strData) <> "" Then
+                            LineCount = LineCount + 1
+                            ReDim Preserve SingleData(LineCount)
+                            SingleData(LineCount) = strData    'Do not trim value here!
+                        End If
+                    Loop
+                Finally
+                    If DatFileStreamReader IsNot Nothing Then DatFileStreamReader.Close()
+                    DatFileStreamReader = Nothing
+                    SetFileIsReading(Data_FolderPath & SelectAccntName & g_DataFileExtension, False)
+                End Try
 
                 If LineCount > 0 Then
                     Dim Index As Integer
