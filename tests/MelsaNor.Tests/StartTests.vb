@@ -161,5 +161,9 @@ Public Class StartTests
         If File.Exists(dec) Then File.Delete(dec)
         c.DecryptFile128Bit(enc, dec, "key-one-123")
         Assert.Equal(File.ReadAllText(src), File.ReadAllText(dec))
+        ' The passphrase handed to the export helper: any letter goes through, a wrong key gives "".
+        Dim hidden As String = c.EncryptString128Bit("pässwörd of 25 characters", "3jForExport4&@Lo..")
+        Assert.Equal("pässwörd of 25 characters", c.DecryptString128Bit(hidden, "3jForExport4&@Lo.."))
+        Assert.Equal("", c.DecryptString128Bit(hidden, "key-two-456"))
     End Sub
 End Class
