@@ -102,21 +102,21 @@ Public Class frmExpMSOutlook
             Else
                 MkDir(MelsaNorTempFolder2)
 
-                Dim strJunk2 As String
-                Dim strJunk0 As String
+                Dim strKeyLine As String
+                Dim strZipKey As String
                 ' Only the first line of this file is read. It is decrypted into the key that
                 ' extractfileTo uses for zipped messages, and the file is deleted right after, so
                 ' a second run finds no key. A blank first line jumps to SkipThis, and nothing is
                 ' exported.
                 Dim sr0 As StreamReader = New StreamReader(Application.StartupPath & ("\Da736134") & g_DataFileExtension)
-                strJunk2 = sr0.ReadLine()
+                strKeyLine = sr0.ReadLine()
                 sr0.Close()
-                If Trim(strJunk2) = "" Then
+                If Trim(strKeyLine) = "" Then
                     Directory.Delete(MelsaNorTempFolder2, True)
                     GoTo SkipThis
                 Else
                     Dim ClsEncDec2 As clsEncDecString = New clsEncDecString
-                    strJunk0 = ClsEncDec2.DecryptString128Bit(strJunk2, "3jForExport4&@Lo..")
+                    strZipKey = ClsEncDec2.DecryptString128Bit(strKeyLine, "3jForExport4&@Lo..")
                     System.IO.File.Delete(Application.StartupPath & ("\Da736134") & g_DataFileExtension)
                 End If
                 Dim OLApp As New Outlook.ApplicationClass
@@ -163,7 +163,7 @@ Public Class frmExpMSOutlook
                     If Not (FileExists(strTempData)) Then
                         strZipFullPath = arrMailPath & ".zip"
                         If FileExists(strZipFullPath) Then
-                            ZipStat = ModZip.extractfileTo(strZipFullPath, strJunk0, Application.StartupPath)
+                            ZipStat = ModZip.extractfileTo(strZipFullPath, strZipKey, Application.StartupPath)
                             If ZipStat = 1 Then
                                 strZipFileName = Path.GetFileNameWithoutExtension(arrMailPath)
                                 strTempData = Application.StartupPath & "\" & strZipFileName & ".eml"
