@@ -1,9 +1,10 @@
 Imports System.Threading
 Imports MelsaNor
 
-' Issue 8's jobs (M18, M19, M23, M24) run from MelsaNor's windows under Xvfb, as login leaves the
-' program (account "Home", CompressMethod 1: messages zipped with the passphrase): the test clicks the
-' menu item, answers the folder browser and the message boxes as a user does, and reads the files.
+' The import and export jobs, Add to Address Book and the old-mail conversion run from MelsaNor's
+' windows under Xvfb, as login leaves the program (account "Home", CompressMethod 1: messages zipped
+' with the passphrase): the test clicks the menu item, answers the folder browser and the message
+' boxes as a user does, and reads the files.
 ' The MSOutlook\ exes are copied beside the test exe from the suite's out/mymail (four folders up, as
 ' tests/MelsaNor.Tests/bin/Release lies); the programs whose own jobs are elsewhere (myaddrbook.exe,
 ' AddContact.exe, ConvertMailData.exe) are small scripts here that note how they were started.
@@ -148,7 +149,7 @@ Public Class ImportExportTests
     End Function
 
     <Fact>
-    Public Sub M18_ImportEML_ThenExportEML_RoundTripsTheMessages()
+    Public Sub ImportEML_ThenExportEML_RoundTripsTheMessages()
         Clean()
         Dim src As String = NewFolder(Dir & "emlin"), dst As String = NewFolder(Dir & "emlout")
         File.WriteAllText(src & "/a.eml", Eml("Report: v1.2?", "bob@example.com, carol@example.com"))
@@ -201,7 +202,7 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub M19_ImportMSOutlook_ThenAgain_ThenExportMSOutlook()
+    Public Sub ImportMSOutlook_ThenAgain_ThenExportMSOutlook()
         Clean()
         ' The Outlook stand-in's store (Session.vb): store folder, mail folders, an item per .eml file named by its ENTRYID.
         Dim store As String = NewFolder(Dir & "olstore"), store2 As String = NewFolder(Dir & "olstore2")
@@ -268,7 +269,7 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub M23_AddressBook_AddContact_AndCompletionFromEmailSte()
+    Public Sub AddressBook_AddContact_AndCompletionFromEmailSte()
         Clean()
         StandIn("myaddrbook/myaddrbook.exe")
         StandIn("myaddrbook/AddContact.exe")
@@ -300,7 +301,7 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
-    Public Sub M24_Login_WithOldMailToConvert_HandsThePassphraseToConvertMailData()
+    Public Sub Login_WithOldMailToConvert_HandsThePassphraseToConvertMailData()
         Clean()
         StandIn("Convert/ConvertMailData.exe")
         File.WriteAllText(Dir & "Convert/Cont736134.ste", New clsEncDecString().EncryptString128Bit("continue", CONVERT_KEY) & vbCrLf)

@@ -1,7 +1,7 @@
 Imports MelsaNor
 
-' Passphrase, accounts, account test, options, language, skin, help and licence dialogs (M2-M4,
-' M20-M22), run from the login or the main window on the shared UI thread. A timer takes one
+' Passphrase, accounts, account test, options, language, skin, help and licence dialogs, run from
+' the login or the main window on the shared UI thread. A timer takes one
 ' step a tick; a step opens a modal window with Click (posted), so the next steps run inside it.
 ' Message boxes are answered (Answer: OK/Yes when True) and their text kept in Messages.
 Public Class SettingsTests
