@@ -151,7 +151,7 @@ Public Class frmImpOutlook
                 Next lintSubFolders
 
                 objItems = objSubFolder.Items
-                lintCounter = CInt(objItems.Count)
+                lintCounter = objItems.Count
 
                 For lintItemCounter = 1 To lintCounter
                     If boolCancel = True Then
@@ -345,7 +345,7 @@ Public Class frmImpOutlook
             If objSubFolder.DefaultItemType = Outlook.OlItemType.olMailItem Then
 
                 objItems = objSubFolder.Items
-                lintCounter = CInt(objItems.Count)
+                lintCounter = objItems.Count
 
                 For lintItemCounter = 1 To lintCounter
                     If TypeOf (objItems(lintItemCounter)) Is Outlook.MailItem Then
