@@ -783,8 +783,8 @@ L0:
         End If
 
         If isInfoName = True Then
-            ' LoadInfo fills propInfo from data\<id>.b64, but the record written below takes every
-            ' field from propInfo0, so all stored values are replaced.
+            ' LoadInfo fills propInfo from data\<id>.b64. The record written below keeps its
+            ' extensions, which the row does not carry, and takes every other field from propInfo0.
             Call LoadInfo(strInfo1)
 
             ' Appends to temp\<id>.temp. copyTempFile deletes that file after copying it, so each
@@ -796,9 +796,9 @@ L0:
             objTmpF.WriteLine("country=" & propInfo0.dwCountry)
             objTmpF.WriteLine("category=" & propInfo0.szCategory)
             objTmpF.WriteLine("tel1=" & propInfo0.szTelNo1)
-            objTmpF.WriteLine("ext1=")
+            objTmpF.WriteLine("ext1=" & propInfo.szExt1)
             objTmpF.WriteLine("tel2=" & propInfo0.szTelNo2)
-            objTmpF.WriteLine("ext2=")
+            objTmpF.WriteLine("ext2=" & propInfo.szExt2)
             objTmpF.WriteLine("mobile=" & propInfo0.szMobile)
             objTmpF.WriteLine("fax=" & propInfo0.szFaxNo)
             objTmpF.WriteLine("company=" & propInfo0.szCompany)

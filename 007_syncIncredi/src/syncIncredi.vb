@@ -610,10 +610,10 @@ ErrorHandler:
             SWriter.WriteLine("country=" & propInfo0.dwCountry)
             SWriter.WriteLine("category=" & propInfo0.szCategory)
             SWriter.WriteLine("tel1=" & propInfo0.szTelNo1)
-            ' ext1 and ext2 are always written empty because the list rows carry no extensions.
-            SWriter.WriteLine("ext1=")
+            ' The list rows carry no extensions, so ext1 and ext2 keep the stored ones LoadInfo read.
+            SWriter.WriteLine("ext1=" & propInfo.szExt1)
             SWriter.WriteLine("tel2=" & propInfo0.szTelNo2)
-            SWriter.WriteLine("ext2=")
+            SWriter.WriteLine("ext2=" & propInfo.szExt2)
             SWriter.WriteLine("mobile=" & propInfo0.szMobile)
             SWriter.WriteLine("fax=" & propInfo0.szFaxNo)
             SWriter.WriteLine("company=" & propInfo0.szCompany)
