@@ -380,7 +380,7 @@ err_:
                 ReDim Preserve arID(ii)
                 ReDim Preserve arName(ii)
                 arID(ii) = TrimQuotes(arY(0))
-                arName(ii) = TrimQuotes(arY(1))
+                arName(ii) = TrimQuotes(Mid(szbuf, InStr(szbuf, ",") + 1))
             End If
         Loop
         stream.Close()

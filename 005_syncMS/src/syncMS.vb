@@ -685,7 +685,7 @@ L0:
                 ReDim Preserve arID(numb)
                 ReDim Preserve arName(numb)
                 arID(numb) = TrimQuotes(arrTmp(0))
-                arName(numb) = TrimQuotes(arrTmp(1))
+                arName(numb) = TrimQuotes(Mid(szLine, InStr(szLine, ",") + 1))
 
 
             End If
@@ -1072,7 +1072,7 @@ L0:
                 ReDim Preserve arrPopName(ct)
                 ReDim Preserve arrCode(ct)
                 arrCode(ct) = TrimQuotes(arrTmp(0))
-                arrPopName(ct) = TrimQuotes(arrTmp(1))
+                arrPopName(ct) = TrimQuotes(Mid(szLine, InStr(szLine, ",") + 1))
 
             End If
         End While
@@ -1197,8 +1197,8 @@ L0:
         strPOP = Trim(szPopName)
         szfilename = Application.StartupPath & "\name" & ExtensionName
         objStreamWriter = New System.IO.StreamWriter(szfilename, True)
-        ' The line is code,name with no quoting. Every reader splits on all commas and keeps only
-        ' fields 0 and 1, so a name containing a comma reads back cut at its first comma.
+        ' The line is code,name with no quoting. The readers here take all after the first comma
+        ' as the name, so a name containing a comma reads back whole.
         objStreamWriter.WriteLine(szCode & "," & strPOP)
         objStreamWriter.Close()
         Return True

@@ -495,7 +495,7 @@ ExitAddress:
                 ReDim Preserve arID(x)
                 ReDim Preserve arName(x)
                 arID(x) = TrimQuotes(arTmp(0))
-                arName(x) = TrimQuotes(arTmp(1))
+                arName(x) = TrimQuotes(Mid(sareadline, InStr(sareadline, ",") + 1))
             End If
         Loop
 
@@ -928,7 +928,7 @@ ErrorHandler:
                 ReDim Preserve ent(x)
                 ReDim Preserve id(x)
                 ent(x) = TrimQuotes(arTmp(0))
-                id(x) = TrimQuotes(arTmp(1))
+                id(x) = TrimQuotes(Mid(stBuffer, InStr(stBuffer, ",") + 1))
             End If
         Loop
 

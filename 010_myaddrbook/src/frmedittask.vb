@@ -288,7 +288,7 @@ err:
             sLine = reader.ReadLine()
             contentArr = Split(sLine, ",")
             ' Only the first two fields of each line are kept, so anything after a second comma is
-            ' dropped when the file is rewritten. The name and email indexes behave the same way.
+            ' dropped when the file is rewritten. The email index behaves the same way.
             If contentArr.GetUpperBound(0) > 0 Then
                 nCount = nCount + 1
                 ReDim Preserve ArCtry_id(nCount)
@@ -348,7 +348,7 @@ err:
                 ReDim Preserve ArCat_id(nCount)
                 ReDim Preserve ArCat_code(nCount)
                 ArCat_code(nCount) = TrimQuotes(contentArr(0))
-                ArCat_id(nCount) = TrimQuotes(contentArr(1))
+                ArCat_id(nCount) = TrimQuotes(Mid(sLine, InStr(sLine, ",") + 1))
             End If
         End While
         reader.Close()
@@ -359,9 +359,8 @@ err:
         Dim i As Integer
         For i = 1 To ArCat_code.GetUpperBound(0)
             If ArCat_code(i) = szCode Then
-                ' dpName is trimmed but not passed through FilterString. A comma in it becomes a
-                ' third field, and only the text before that comma survives the next read of this
-                ' file.
+                ' dpName is trimmed but not passed through FilterString, so it may hold a comma;
+                ' the read above takes all after the first comma as the name.
                 file_write.WriteLine(szCode & "," & dpName)
             Else
                 file_write.WriteLine(ArCat_code(i) & "," & ArCat_id(i))
