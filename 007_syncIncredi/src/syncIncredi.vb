@@ -23,6 +23,8 @@ Public Class syncIncredi
 	Dim arCountry1() As String
 	Dim arCat() As String
 	Dim arID2() As String
+	Dim szRowCountry As String
+	Dim szRowCatID As String
 
     'Declare a ListViewItemComparer.
     Private lvwColumnSorter As New ListViewColumnSorter
@@ -455,8 +457,8 @@ ExitAddress:
     'Function to save the info
     '**********************************************
     Private Function SaveInfo() As Boolean
-        ' Saves every ListView2 row through saveData. saveData reports its own errors, so the loop
-        ' goes on past a contact that fails. A raised error here returns False.
+        ' Saves every ListView2 row through saveData. saveData reports its own errors, and a
+        ' contact that fails ends the loop with False. A raised error here returns False.
         On Error GoTo ErrorHandler
         Dim SR As System.IO.StreamReader
         Dim szName, sareadline As String
@@ -554,7 +556,7 @@ ExitAddress:
             PropInfo.szFaxNo = ListView2.Items(I).SubItems(12).Text
             PropInfo.szAddr = ListView2.Items(I).SubItems(13).Text
 
-            Call saveData(PropInfo)
+            If saveData(PropInfo) = False Then Exit Function
             ProgressBar1.Value = I
         Next
 
@@ -575,11 +577,13 @@ ErrorHandler:
         Dim strFn As String
 
         saveData = False
+        szRowCountry = Trim(propInfo0.dwCountry)
+        szRowCatID = propInfo0.szCategory
 
-        ' A contact already indexed under the same name, category ID and the country now shown in
-        ' cbCountry keeps its ID, and its record and index lines are replaced. Any other contact
+        ' A contact already indexed under the same name, category ID and the row's own country
+        ' keeps its ID, and its record and index lines are replaced. Any other contact
         ' gets a new GUID.
-        found = NameFound(propInfo0.szName, temp, propInfo0.szCategory, Trim(Me.cbCountry.Text))
+        found = NameFound(propInfo0.szName, temp, propInfo0.szCategory, szRowCountry)
 
         If found = False Then
             szId = modGeneral.GUID()
@@ -774,8 +778,8 @@ ErrorHandler:
 
         updateCat = False
 
-        tmpCountry = Trim(Me.cbCountry.Text)
-        tmpCategory = findCatID(Me.cbCategory.Text)
+        tmpCountry = szRowCountry
+        tmpCategory = szRowCatID
         tmpFn = System.Windows.Forms.Application.StartupPath & "\cat" & modGeneral.extensionName
 
         x = 0
@@ -809,8 +813,8 @@ ErrorHandler:
         SW = New System.IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\temp\cat.temp", True)
 
         For I = 1 To category.GetUpperBound(0)
-            ' Every line carrying this contact ID takes the country and category now in the
-            ' combos. If no line carries it, the copy has no line for the contact.
+            ' Every line carrying this contact ID takes the country and category of the row being
+            ' saved. If no line carries it, the copy has no line for the contact.
             If category(I) = szCode Then
                 SW.WriteLine(tmpCountry & "," & tmpCategory & "," & szCode)
             Else
@@ -844,7 +848,7 @@ ErrorHandler:
         Dim szCountryFn As String
         Dim szCountryTemp As String
 
-        tmpCountry = Trim(Me.cbCountry.Text)
+        tmpCountry = szRowCountry
         szCountryFn = System.Windows.Forms.Application.StartupPath & "\cty" & modGeneral.extensionName
         szCountryTemp = System.Windows.Forms.Application.StartupPath & "\temp\cty.temp"
 
@@ -874,8 +878,7 @@ ErrorHandler:
         SW = New System.IO.StreamWriter(szCountryTemp, True)
 
         For I = 1 To id.GetUpperBound(0)
-            ' Cty index lines are country,contact ID. Matching lines take the country shown in
-            ' cbCountry.
+            ' Cty index lines are country,contact ID. Matching lines take the row's country.
             If id(I) = szCode Then
                 SW.WriteLine(tmpCountry & "," & szCode)
             Else
@@ -1031,10 +1034,9 @@ ErrorHandler:
         Dim szCountryCode As String
         Dim SW As System.IO.StreamWriter
 
-        szCountry = Trim(Me.cbCountry.Text)
-        ' The line format matches updateCat. findCatID gives Nothing for an unknown name, which
-        ' leaves the middle field empty.
-        szCatId = findCatID(Me.cbCategory.Text)
+        szCountry = szRowCountry
+        ' The line format matches updateCat.
+        szCatId = szRowCatID
         szCountryCode = System.Windows.Forms.Application.StartupPath & "\cat" & modGeneral.extensionName
         SW = New System.IO.StreamWriter(szCountryCode, True)
         SW.WriteLine(szCountry & "," & szCatId & "," & szCode)
@@ -1057,7 +1059,7 @@ ErrorHandler:
         Dim szCountryFn As String
         Dim SW As System.IO.StreamWriter
 
-        szCountry = Trim(Me.cbCountry.Text)
+        szCountry = szRowCountry
 
         szCountryFn = System.Windows.Forms.Application.StartupPath & "\cty" & modGeneral.extensionName
         SW = New System.IO.StreamWriter(szCountryFn, True)
