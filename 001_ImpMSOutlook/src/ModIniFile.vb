@@ -9,6 +9,7 @@ Module ModIniFile
     Public Function CheckINI() As Boolean
         Dim pszReturnBuffer As String
         Dim ll_N As Integer
+        Dim bFileOpen As Boolean
         On Error GoTo CheckINIErr
         CheckINI = False
 
@@ -29,6 +30,7 @@ Module ModIniFile
             ' Uses fixed file number 1, so no other FileOpen may hold that number at this point.
             ' The defaults written here must match those filled in by the Else branch.
             FileOpen(1, SettingPath, OpenMode.Output, OpenAccess.Write)
+            bFileOpen = True
             PrintLine(1, "[Setting]")
             PrintLine(1, "Language=0409")
             PrintLine(1, "Charset=0")
@@ -43,6 +45,7 @@ Module ModIniFile
             PrintLine(1, "[Skin]")
             PrintLine(1, "SkinFile=Skins\default.skf")
             FileClose(1)
+            bFileOpen = False
 
             ' Writing can fail without an error, so only a file that now exists counts as success.
             If ModGeneral.FileExists(SettingPath) = False Then
@@ -86,6 +89,7 @@ Module ModIniFile
         End If
         Return True
 CheckINIErr:
+        If bFileOpen Then FileClose(1)
         Exit Function
 
     End Function

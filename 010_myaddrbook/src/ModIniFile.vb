@@ -14,10 +14,12 @@ Module ModIniFile
         CheckINI = False
         Dim ft As StreamWriter
         Dim bWritten As Boolean = True
+        Dim bFileOpen As Boolean
         If Not FileExists(Application.StartupPath & "\setting.ini") Then
             ' File number 1 must not already be open elsewhere, or FileOpen raises an error and
             ' the function returns False.
             FileOpen(1, Application.StartupPath & "\setting.ini", OpenMode.Output)
+            bFileOpen = True
             PrintLine(1, "[Setting]")
             PrintLine(1, "Language=0409")
             PrintLine(1, "Charset=0")
@@ -33,6 +35,7 @@ Module ModIniFile
             PrintLine(1, "[Skin]")
             PrintLine(1, "SkinFile=Skins\default.skf")
             FileClose(1)
+            bFileOpen = False
 
             ' Checks again after writing, so a write that left no file still returns False.
             If Not FileExists(Application.StartupPath & "\setting.ini") Then
@@ -214,6 +217,7 @@ Module ModIniFile
         CheckINI = bWritten
 
 errHandle:
+        If bFileOpen Then FileClose(1)
 
 	End Function
 
