@@ -74,8 +74,10 @@ Module ModGeneral
         Dim oFileExecute As System.Diagnostics.Process
 
         oFileExecute = System.Diagnostics.Process.Start(FilePath)
-        oFileExecute.WaitForExit()
-        oFileExecute.Close()
+        If oFileExecute IsNot Nothing Then
+            oFileExecute.WaitForExit()
+            oFileExecute.Close()
+        End If
     End Sub
 
     ''' <summary>
