@@ -6,7 +6,7 @@ Public Class frmprint
     Inherits System.Windows.Forms.Form
 
     Private strBody As String
-    Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Long, ByVal lpBuffer As String) As Long
+    Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
 
     ''' <summary>
     ''' Printing runs entirely inside Load and the form closes straight after, so the user only ever
