@@ -37,7 +37,8 @@ Public Class SyncTests
         File.WriteAllText(Dir & "email.ste", "7,old@example.com" & vbCrLf)
         File.WriteAllText(Dir & "cat.ste", "Malaysia,200,7" & vbCrLf)
         File.WriteAllText(Dir & "cty.ste", "Malaysia,7" & vbCrLf)
-        File.WriteAllText(Dir & "data\7.b64", "[Setting]" & vbCrLf & "infoid=7" & vbCrLf & "infoname=Ann Lee" & vbCrLf & "mail=old@example.com" & vbCrLf)
+        Dim kept() As String = {"fax=555", "addr=1 Main St", "ext1=12", "company=Acme", "notes=met at fair", "mobile=0123"}
+        File.WriteAllText(Dir & "data\7.b64", "[Setting]" & vbCrLf & "infoid=7" & vbCrLf & "infoname=Ann Lee" & vbCrLf & "mail=old@example.com" & vbCrLf & String.Join(vbCrLf, kept) & vbCrLf)
         File.WriteAllText(Dir & "wab.txt", "Name,E-mail Address" & vbCrLf & "Ann Lee,ann@example.com" & vbCrLf)
         Environment.SetEnvironmentVariable("WAB_FILE", Dir & "wab.txt")
         OnGui(Sub()
@@ -54,5 +55,8 @@ Public Class SyncTests
         Assert.Equal({"7,ann@example.com"}, Lines("email.ste"))
         Assert.Equal({"Malaysia,200,7"}, Lines("cat.ste"))
         Assert.Contains("mail=ann@example.com", Lines("data\7.b64"))
+        For Each kv In kept                                              ' the row has none of these
+            Assert.Contains(kv, Lines("data\7.b64"))
+        Next
     End Sub
 End Class
