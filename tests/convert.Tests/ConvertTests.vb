@@ -27,6 +27,7 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub ConvertsTheOldBookAndASecondRunAddsNothing()
+        File.AppendAllLines(OldBook & "cat.dat", {"""2"",""000002"",""9"""})      ' no addr9.b64: skipped
         Dim msgs = UiRun.Run(Sub()
                                  Global.convert.Form1.Main()
                                  Global.convert.Form1.Main()
@@ -38,6 +39,7 @@ Public Class ConvertTests
         Assert.Equal({"Malaysia,000002,7", "Singapore,000005,8"}, File.ReadAllLines(NewBook & "cat.ste"))
         Assert.Equal({"Malaysia,7", "Singapore,8"}, File.ReadAllLines(NewBook & "cty.ste"))
         Assert.Equal({"My Family,000002", "My Supplier(s),000005"}, File.ReadAllLines(NewBook & "category.ste"))
+        Assert.False(File.Exists(NewBook & "data/9.b64"))
         Dim rec = File.ReadAllLines(NewBook & "data/7.b64")
         Assert.Equal(1, rec.Count(Function(l) l = "[Setting]"))
         For Each kv In {"infoname=Ann Lee", "country=Malaysia", "category=000002", "tel1=111", "company=Acme", "mail=ann@example.org"}
