@@ -13,6 +13,9 @@ Public Class CategoryTests
                       f.txtCat.Text = name
                       f.btnSave.PerformClick()
                   Next
+                  Dim kept As frmUpdateCat = OpenForm(Of frmUpdateCat)()    ' the used name stays open to be changed
+                  Assert.Equal("My Family", kept?.txtCat.Text)
+                  kept.Close()
                   Assert.Equal("Golf Club", Tree().Last())
                   catId = findCatID("Golf Club")
                   SelectCategory(7)

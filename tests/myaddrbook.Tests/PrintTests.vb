@@ -34,4 +34,21 @@ Public Class PrintTests
               End Sub)
         Assert.Empty(Messages)
     End Sub
+
+    <Fact>
+    Public Sub AContactWithoutItsFileIsLeftOutAndWideLettersPrintAsReferences()
+        Prepare("21,Ann Lee,Malaysia,000002", "22,Ewa Łoś,Malaysia,000002,Huta Łoś", "23,Cy Ong,Malaysia,000002")
+        OnGui(Sub()
+                  OpenMain(1)
+                  For Each i As ListViewItem In mainFrmMain.ListView1.Items
+                      i.Selected = True
+                  Next
+                  File.Delete(Dir & "data\23.b64")                          ' gone since the list was read
+                  Dim page As String = Printed(Sub() mainFrmMain.MenuItem1.PerformClick())
+                  Assert.Equal(2, Text.RegularExpressions.Regex.Matches(page, "@example\.org").Count)
+                  Assert.Contains("Ewa &#321;o&#347;", page)
+                  Assert.Contains(" : Huta &#321;o&#347;</td>", page)     ' no "?" after the last one
+              End Sub)
+        Assert.Empty(Messages)
+    End Sub
 End Class
