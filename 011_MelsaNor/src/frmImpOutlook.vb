@@ -97,22 +97,23 @@ Public Class frmImpOutlook
                 Else
                     MsgBox("Missing " & Application.StartupPath & "\MSOutlook\ImpMSOutlook.exe", MsgBoxStyle.Critical)
                     CancelCall = True
-                    Me.Close()
+                    ' Closed on the form's thread; a form the user already closed (Cancel) has no handle left.
+                    If Me.IsHandleCreated Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
                     Exit Sub
                 End If
 
                 If FileExists(Application.StartupPath & "\MSOutlook\ImpData" & g_DataFileExtension) Then
                     strTmpNum = 0
                     If Trim(LoadAString(748)) <> "" Then
-                        lbTitle.Text = LoadAString(748) & " ..."
+                        lbTitle.Invoke(New MethodInvoker(Sub() lbTitle.Text = LoadAString(748) & " ..."))
                     Else
-                        lbTitle.Text = "Please wait. Importing mail messages from Microsoft Outlook ..."
+                        lbTitle.Invoke(New MethodInvoker(Sub() lbTitle.Text = "Please wait. Importing mail messages from Microsoft Outlook ..."))
                     End If
                     System.Windows.Forms.Application.DoEvents()
 
                     StartImport = True
                     Dim r As Integer = 0
-                    ProgressBar1.Visible = True
+                    ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Visible = True))
                     Dim sr As New StreamReader(Application.StartupPath & "\MSOutlook\ImpData" & g_DataFileExtension)
                     While (sr.Peek <> -1)
                         System.Windows.Forms.Application.DoEvents()
@@ -251,10 +252,10 @@ Public Class frmImpOutlook
                     End While
                     sr.Close()
                     sr = Nothing
-                    ProgressBar1.Visible = False
+                    ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Visible = False))
                 Else
                     CancelCall = True
-                    Me.Close()
+                    If Me.IsHandleCreated Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
                     Exit Sub
                 End If
                 StartImport = False
