@@ -17,9 +17,10 @@ Public Class frmImportEML
         Timer1.Enabled = False
 
         ' Attach the handler before the thread starts so Completed always reaches EvntCompleted.
-        ' The timer runs this once, after Load has finished.
+        ' The timer runs this once, after Load has finished. The import is started from its own
+        ' thread and runs on the form's thread.
         AddHandler Completed, AddressOf EvntCompleted
-        Dim thread As New System.Threading.Thread(AddressOf ImportEML)
+        Dim thread As New System.Threading.Thread(AddressOf ImportEMLOnUI)
 
         thread.Start()
     End Sub
@@ -70,6 +71,10 @@ Public Class frmImportEML
 
         Me.Close()
     End Sub
+    Private Sub ImportEMLOnUI()
+        Me.Invoke(New MethodInvoker(AddressOf ImportEML))
+    End Sub
+
     Private Sub ImportEML()
         Dim allfile() As String
         Dim file As String
