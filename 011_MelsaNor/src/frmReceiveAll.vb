@@ -382,6 +382,8 @@ Public Class frmReceiveAll
 
       For i = 0 To (iCount - 1)
         If m_bcancel Then
+          RemoveHandler oClient.OnIdle, AddressOf OnIdle
+          oClient.Quit()
           oClient.Close()
           oClient = Nothing
           oServer = Nothing
@@ -555,6 +557,7 @@ Public Class frmReceiveAll
         End If
       Next
 
+      RemoveHandler oClient.OnIdle, AddressOf OnIdle
       oClient.Quit()
 
       ' The last row is this account's, added by AddLV at the start.
