@@ -583,6 +583,11 @@ Public Class frmReceiveAll
     End Try
 
     If strMailError <> "" Then
+      Try
+        RemoveHandler oClient.OnIdle, AddressOf OnIdle
+        oClient.Quit()
+      Catch
+      End Try
       RunOnUI(Sub()
       If Trim(LoadAString(602)) <> "" Then
         ListView1.Items.Item(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
