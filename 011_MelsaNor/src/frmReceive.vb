@@ -38,10 +38,10 @@ Public Class frmReceive
     Public Sub OnConnected(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(708)) <> "" Then
-            lbConn2.Text = LoadAString(708) & " ..."
+            SetCtlText(lbConn2, LoadAString(708) & " ...")
             ShowRecvStatus(LoadAString(708) & " ...")
         Else
-                lbConn2.Text = "Connected ..."
+                SetCtlText(lbConn2, "Connected ...")
                 ShowRecvStatus("Connected ...")
         End If
         cancel = m_bcancel
@@ -51,10 +51,10 @@ Public Class frmReceive
     Public Sub OnQuit(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(520)) <> "" Then
-            lbConn2.Text = LoadAString(520) & " ..."
+            SetCtlText(lbConn2, LoadAString(520) & " ...")
             ShowRecvStatus(LoadAString(520) & " ...")
         Else
-            lbConn2.Text = "Disconnecting ..."
+            SetCtlText(lbConn2, "Disconnecting ...")
             ShowRecvStatus("Disconnecting ...")
         End If
         cancel = m_bcancel
@@ -63,10 +63,7 @@ Public Class frmReceive
 
     Public Sub OnReceivingDataStream(ByVal sender As Object, ByVal info As EAGetMail.MailInfo, ByVal received As Integer, ByVal total As Integer, ByRef cancel As Boolean)
         On Error Resume Next
-        ProgressBar1.Minimum = 0
-        ' Range is reset for every message because total is that message's size.
-        ProgressBar1.Maximum = total
-        ProgressBar1.Value = received
+        SetProgress(received, total)
         cancel = m_bcancel
         Application.DoEvents()
     End Sub
@@ -83,10 +80,10 @@ Public Class frmReceive
     Public Sub OnAuthorized(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(707)) <> "" Then
-            lbConn2.Text = LoadAString(707) & " ..."
+            SetCtlText(lbConn2, LoadAString(707) & " ...")
             ShowRecvStatus(LoadAString(707) & " ...")
         Else
-                lbConn2.Text = "Authorized User ..."
+                SetCtlText(lbConn2, "Authorized User ...")
                 ShowRecvStatus("Authorized User ...")
         End If
         cancel = m_bcancel
@@ -95,10 +92,10 @@ Public Class frmReceive
     Public Sub OnSecuring(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(709)) <> "" Then
-            lbConn2.Text = LoadAString(709) & " ..."
+            SetCtlText(lbConn2, LoadAString(709) & " ...")
             ShowRecvStatus(LoadAString(709) & " ...")
         Else
-                lbConn2.Text = "Securing connection ..."
+                SetCtlText(lbConn2, "Securing connection ...")
                 ShowRecvStatus("Securing connection ...")
         End If
         cancel = m_bcancel
@@ -180,6 +177,33 @@ Public Class frmReceive
         Me.ListView1.Items.Add(LvItem)
     End Sub
 
+    Private Sub RunOnUI(ByVal act As MethodInvoker)
+        If Me.InvokeRequired Then
+            Me.Invoke(act)
+        Else
+            act()
+        End If
+    End Sub
+
+    Private Sub SetCtlText(ByVal ctl As Control, ByVal txt As String)
+        If ctl.InvokeRequired Then
+            ctl.Invoke(New Action(Of Control, String)(AddressOf SetCtlText), ctl, txt)
+        Else
+            ctl.Text = txt
+        End If
+    End Sub
+
+    Private Sub SetProgress(ByVal received As Integer, ByVal total As Integer)
+        If ProgressBar1.InvokeRequired Then
+            ProgressBar1.Invoke(New Action(Of Integer, Integer)(AddressOf SetProgress), received, total)
+        Else
+            ProgressBar1.Minimum = 0
+            ' Range is reset for every message because total is that message's size.
+            ProgressBar1.Maximum = total
+            ProgressBar1.Value = received
+        End If
+    End Sub
+
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         On Error Resume Next
@@ -251,6 +275,7 @@ Public Class frmReceive
 
                 RecvRunning = False
 
+                RunOnUI(Sub()
                 If NewMailRecv > 0 Then
                     If Trim(LoadAString(792)) <> "" Then
                         frmMain1.StatusBar1.Panels(1).Text = NewMailRecv & " " & LoadAString(792)
@@ -271,9 +296,10 @@ Public Class frmReceive
                 Else
                     Me.Close()
                 End If
+                End Sub)
             Else
                 RecvRunning = False
-                Me.Close()
+                RunOnUI(AddressOf Me.Close)
             End If
         Catch threadex As ThreadAbortException
         Catch ex As Exception
@@ -285,6 +311,10 @@ Public Class frmReceive
     ''' Writes to the first panel of the main window's status bar.
     ''' </summary>
     Private Function ShowRecvStatus(ByVal StatusStr As String)
+        If frmMain1.InvokeRequired Then
+            frmMain1.Invoke(New Action(Of String)(AddressOf ShowRecvStatus), StatusStr)
+            Exit Function
+        End If
         frmMain1.StatusBar1.Panels(1).Text = StatusStr
     End Function
 
@@ -346,6 +376,7 @@ Public Class frmReceive
         AddHandler oClient.OnReceivingDataStream, New EAGetMail.MailClient.OnReceivingDataStreamEventHandler(AddressOf OnReceivingDataStream)
 
 
+        RunOnUI(Sub()
         AddLV(Str1 & " : " & MailServer, str2 & "...")
         ' Starts at 1 so the counter shows before the first message arrives.
         Me.lbConn1.Text = str3 & " 1 " & str4Of & " " & RecvMailNum
@@ -359,6 +390,7 @@ Public Class frmReceive
         End If
 
         ProgressBar1.Value = 0
+        End Sub)
 
         Try
             '- create connection
@@ -434,14 +466,14 @@ Public Class frmReceive
                         ' text is blanked rather than showing "of 0".
                         If RecvMailNum > 0 Then
                             'account view
-                            lbConn1.Text = str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum
+                            SetCtlText(lbConn1, str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                             ShowRecvStatus(str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                         Else
-                            lbConn1.Text = ""
+                            SetCtlText(lbConn1, "")
                             ShowRecvStatus("")
                         End If
 
-                        lbConn2.Text = str2 & " : " & PrevDownload(PrevPos).Subject
+                        SetCtlText(lbConn2, str2 & " : " & PrevDownload(PrevPos).Subject)
 
                         Dim oMail As EAGetMail.Mail = New EAGetMail.Mail("EAGETMAIL-LICENSE-KEY")
                         ' The Mail built on the line above is replaced by the one the server
@@ -547,9 +579,11 @@ Public Class frmReceive
                             ' The UIDL is recorded and the server copy deleted only after the
                             ' index accepts the message, so a failed index update leaves the mail
                             ' on the server.
-                            If frmMain1.UpdateMailContent(MsgFilterPath, AccntPos_In, FromStr, strSubject, _
+                            Dim bRecorded As Boolean = False
+                            RunOnUI(Sub() bRecorded = frmMain1.UpdateMailContent(MsgFilterPath, AccntPos_In, FromStr, strSubject, _
                                        DateSend, mailsize, StrMsgNum, TotalTo, "1", hasAttached, _
-                                       True, IsMailCompressed, 1) = True Then
+                                       True, IsMailCompressed, 1))
+                            If bRecorded = True Then
                                 InsertUidl(CurrUidl, AccntPos_In)
                                 LogReceive("After InsertUIDL: " & CurrUidl)
 
@@ -575,20 +609,20 @@ Public Class frmReceive
                         ' the counter only in delete mode.
                         If Me.ArchiveDelete = True Then
                             RecvMailPos = RecvMailPos + 1
-                            lbConn1.Text = str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum
+                            SetCtlText(lbConn1, str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                             ShowRecvStatus(str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                         End If
                         If Trim(LoadAString(787)) <> "" Then
-                            lbConn2.Text = LoadAString(787) & " : " & PrevDownload(PrevPos).Subject
+                            SetCtlText(lbConn2, LoadAString(787) & " : " & PrevDownload(PrevPos).Subject)
                         Else
-                            lbConn2.Text = "Deleting : " & PrevDownload(PrevPos).Subject
+                            SetCtlText(lbConn2, "Deleting : " & PrevDownload(PrevPos).Subject)
                         End If
 
                         oClient.Delete(info)
                         LogReceive("After mere delete mail UIDL :" & CurrUidl)
                     End If
 
-                    lbConn2.Text = ""
+                    SetCtlText(lbConn2, "")
 
                 End If
 
@@ -599,6 +633,7 @@ Public Class frmReceive
             oClient.Quit()
 
             ' The item added by AddLV for this account is the last one, so its status is set here.
+            RunOnUI(Sub()
             If ListView1.Items.Count > 0 Then
                 If Trim(LoadAString(601)) <> "" Then
                     ListView1.Items(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(601)
@@ -607,6 +642,7 @@ Public Class frmReceive
                 End If
                 ListView1.Items(ListView1.Items.Count - 1).ImageIndex = 0
             End If
+            End Sub)
 
         Catch ex As EAGetMail.MailServerException
             '-Error message from server
@@ -628,6 +664,7 @@ Public Class frmReceive
                 oClient.Quit()
             Catch
             End Try
+            RunOnUI(Sub()
             If Trim(LoadAString(602)) <> "" Then
                 ListView1.Items(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
             Else
@@ -640,6 +677,7 @@ Public Class frmReceive
             Else
                 TextBox1.Text = TextBox1.Text & vbCrLf & vbCrLf & "==> " & ErrMsgStr
             End If
+            End Sub)
             LogReceive("Error Str : " & ErrMsgStr)
         End If
 
