@@ -19,6 +19,7 @@ Public Class ExportTests
         Directory.CreateDirectory(Path.Combine(m_Mail, "Sent Items"))
         File.WriteAllText(Path.Combine(m_Mail, "Inbox", "100.eml"), String.Join(vbCrLf,
             "From: alice@example.com", "To: bob@example.com", "Cc: carol@example.com", "Bcc: secret@example.com",
+            "X-Mailer: Test", "Message-ID: <one@example.com>",
             "Subject: Export one", "Date: Tue, 01 Dec 2026 10:00:00 +0000", "MIME-Version: 1.0",
             "Content-Type: multipart/mixed; boundary=""b1""", "", "--b1", "Content-Type: text/html; charset=utf-8", "",
             "<p>html one</p>", "--b1", "Content-Type: application/octet-stream; name=""data.bin""",
@@ -102,5 +103,13 @@ Public Class ExportTests
         Assert.Equal("Export one", Items("Inbox").Single().Subject)
         Assert.Empty(Items("Sent Items"))
         Assert.Empty(Items("Drafts"))
+    End Sub
+
+    <Fact>
+    Public Sub BlankKeyLineLeavesNoTempFolder()
+        File.WriteAllText(Application.StartupPath & "\Da736134.ste", vbCrLf)
+        RunExport()
+
+        Assert.False(Directory.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "MelsaNorMailTemp2")))
     End Sub
 End Class

@@ -70,6 +70,8 @@ Public Class ImportTests
         Dim m2 = MimeMessage.Load(ModGeneral.MelsaNorTempFolder & "\2.eml")
         Assert.Equal("Second", m2.Subject)
         Assert.Equal("secret@example.com", m2.Bcc.Mailboxes.Single().Address)
+        Assert.Null(m2.HtmlBody)                          ' a text-only item stays text
+        Assert.Contains("text two", m2.TextBody)
         Dim m1 = MimeMessage.Load(ModGeneral.MelsaNorTempFolder & "\1.eml")
         Assert.Equal("alice@example.com", m1.From.Mailboxes.Single().Address)
         Assert.Contains("html one", m1.HtmlBody)
