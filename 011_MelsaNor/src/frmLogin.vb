@@ -43,7 +43,7 @@ Public Class frmLogin
             If Trim(LoadAString(575)) <> "" Then
                 lbpass0.Text = LoadAString(575)
             End If
-            If Trim(LoadAString(504)) <> "" Then
+            If Trim(LoadAString(576)) <> "" Then
                 lbpass1.Text = LoadAString(576)
             End If
             If Trim(LoadAString(143)) <> "" Then
@@ -70,7 +70,7 @@ Public Class frmLogin
             If Trim(LoadAString(575)) <> "" Then
                 lbPass3.Text = LoadAString(575)
             End If
-            If Trim(LoadAString(504)) <> "" Then
+            If Trim(LoadAString(576)) <> "" Then
                 lbPass4.Text = LoadAString(576)
             End If
 
