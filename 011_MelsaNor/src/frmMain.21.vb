@@ -266,6 +266,9 @@ jumpnext:
         If Me.WindowState = FormWindowState.Maximized Then
             sw.WriteLine("MeHeigh=1")
             sw.WriteLine("MeWidth=1")
+        ElseIf Me.WindowState = FormWindowState.Minimized Then
+            sw.WriteLine("MeHeigh=" & CStr(Me.RestoreBounds.Height))
+            sw.WriteLine("MeWidth=" & CStr(Me.RestoreBounds.Width))
         Else
             sw.WriteLine("MeHeigh=" & CStr(Me.Height))
             sw.WriteLine("MeWidth=" & CStr(Me.Width))
