@@ -14,6 +14,9 @@ Public Class frmPrint
         Me.Height = 0
         Me.Width = 0
         WebBrowserPrint.Navigate("about:blank")
+        Do While WebBrowserPrint.Busy Or WebBrowserPrint.ReadyState <> SHDocVw.tagREADYSTATE.READYSTATE_COMPLETE
+            Application.DoEvents()
+        Loop
         m_htmlDoc = WebBrowserPrint.Document
         m_htmlDoc.designMode = "on"
         Timer1.Enabled = True
