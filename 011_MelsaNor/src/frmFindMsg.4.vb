@@ -315,18 +315,22 @@ Partial Public Class frmFindMsg
 		lstV = New System.Windows.Forms.ListViewItem
 		Dim PosNum As Integer, StrDate As String, strdate1 As String, timeNow As Date
 		Dim retFont As System.Drawing.Font, strAddString As String
+		Dim ZoneMinutes As Integer
 
 		' A "+" or "-" after the second character is taken as the zone offset. Text from it onward
 		' is replaced by " GMT", so "10:00:00 +0200" parses as "10:00:00 GMT". The offset is
-		' dropped, not applied.
+		' then taken off.
 		PosNum = InStr(Date_In, "+")
 		If PosNum < 2 Then PosNum = InStr(Date_In, "-")
 		If PosNum > 2 Then
 			StrDate = Microsoft.VisualBasic.Left(Date_In, PosNum - 1) & " GMT"
+			ZoneMinutes = Val(Mid(Date_In, PosNum + 1, 2)) * 60 + Val(Mid(Date_In, PosNum + 3, 2))
+			If Mid(Date_In, PosNum, 1) = "-" Then ZoneMinutes = -ZoneMinutes
 		Else
 			StrDate = Date_In
 		End If
 		timeNow = CType(StrDate, Date)
+		timeNow = timeNow.AddMinutes(-ZoneMinutes)
 		lstV.SubItems.Add(From_In)
 		lstV.SubItems.Add(Subject_In)
 		lstV.SubItems.Add(timeNow.ToUniversalTime.ToString)
