@@ -183,7 +183,7 @@ Partial Public Class frmMain
                 End Try
 
                 If BoolErrGetAttach Then
-                    If MessageBox.Show(NotZeroFootPrintStr, "Attachment", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Exit Sub
+                    If MessageBox.Show(NotZeroFootPrintStr, "Attachment", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then Continue For
                     saveHTMLPath = GetInternetTempFolder()
                     NotZeroFootPrint = True
                     If FolderExists(saveHTMLPath) Then
