@@ -55,6 +55,7 @@ Partial Public Class frmFindMsg
                             Else 'Failed to extract
                                 MsgBox("Failed to uncompress the email message." & vbCrLf & _
                                     "Error code :" & CStr(tmpExtract), MsgBoxStyle.Critical)
+                                Exit Sub
                             End If
                         End If
                     End If
@@ -315,6 +316,7 @@ Partial Public Class frmFindMsg
                     Else 'Failed to extract
                         MsgBox("Failed to uncompress the email message." & vbCrLf & _
                                     "Error code :" & CStr(tmpExtract), MsgBoxStyle.Critical)
+                        Exit Function
                     End If
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.Critical, "frmFindMsg-ReplyMail")
@@ -322,8 +324,8 @@ Partial Public Class frmFindMsg
                 End Try
             End If
         End If
-        ' Any missing file, including a failed extraction, removes the selected row and lowers the
-        ' unread count if the row was bold. It then returns without opening the compose window.
+        ' Any missing file removes the selected row and lowers the unread count if the row was
+        ' bold. It then returns without opening the compose window.
         If Not FileExists(tmpFileName) Then
             MsgBox(tmpFileName & " missing...", MsgBoxStyle.Exclamation)
             If Me.lvMessages.SelectedItems.Count = 1 Then
