@@ -104,7 +104,7 @@ Partial Public Class frmMain
                     Data_NewFileStreamWriter = New System.IO.StreamWriter(Data_NewDatFileName, False)
                     For i = 1 To cnt
                         ' A failure on one entry is reported and the loop goes on with the next
-                        ' line. That line is not written to the new file.
+                        ' line. A file that fails to delete keeps its line in the new file.
                         Try
                             Application.DoEvents()
                             'strTemp(i)=Trim(MailFileName)<~|!>Trim(Unread)<~|!>Trim(Date)<~|!>Trim(Subject)<~|!>Trim(From)<~|!>Trim(Attach)<~|!>Trim(MsgID)<~|!>Trim(ForwardFrom)
@@ -125,7 +125,12 @@ Partial Public Class frmMain
                                     FileExt = ".zip"
                                 End If
                                 If DeleteSuccess And FileExt <> "" Then
-                                    System.IO.File.Delete(Data_FolderPath & Trim(SingleLine(0)) & FileExt)
+                                    Try
+                                        System.IO.File.Delete(Data_FolderPath & Trim(SingleLine(0)) & FileExt)
+                                    Catch ex As Exception
+                                        If Not FileIsInUse Then Data_NewFileStreamWriter.WriteLine(strTemp(i))
+                                        Throw
+                                    End Try
 
                                     For Each lvListItem In Me.lvMessages.SelectedItems
                                         If Trim(SingleLine(0)) = lvListItem.SubItems(5).Text Then
