@@ -154,6 +154,7 @@ Partial Public Class frmMain
                             CombineQueueDatFile(OutboxFilePath, QueueOutboxQueueDatFile)
                             Call TestSendMailProblem("22")
                         Catch ex As Exception
+                            MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmmain-MoveOutboxToSent")
                         End Try
                         Call TestSendMailProblem("23")
                         FreeFileInUse(OutboxFilePath)

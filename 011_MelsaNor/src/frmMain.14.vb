@@ -322,6 +322,7 @@ Step0:
                         Try
                             CombineQueueDatFile(BeforeMovefile, MoveQueueFile)
                         Catch ex2 As Exception
+                            MsgBox(ex2.Message.ToString, MsgBoxStyle.Critical, "frmmain-MoveMail")
                         End Try
                         FreeFileInUse(BeforeMovefile)
                         SourceFileLockFlag = False
