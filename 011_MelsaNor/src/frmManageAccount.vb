@@ -207,9 +207,12 @@ Public Class frmManageAccount
 						' back into account.stp further down.
 						fsAccount = New IO.StreamWriter(System.Windows.Forms.Application.StartupPath & "\" & UserFolder & "\account.ini", False)
 						fsAccount.WriteLine("[NoOfAccnt]")
-						' NoOfAccnt is written as the old count minus one before the scan. It
-						' matches the sections written only when exactly one entry carries the
-						' selected name and no entry has a blank name.
+						' NoOfAccnt counts the entries that the scan below keeps.
+						New_No_Of_Account = 0
+						For I = 1 To No_Of_Account
+							Dim KeptName As String = Trim(LCase(ReadINI("Accnt" & CStr(I), "Name", "", AccntFileOutput)))
+							If KeptName <> "" AndAlso KeptName <> Trim(LCase(AccntSel)) Then New_No_Of_Account = New_No_Of_Account + 1
+						Next I
 						fsAccount.WriteLine("NoOfAccnt=" & CStr(New_No_Of_Account))
 						fsAccount.WriteLine("")
 						Dim new_I As Integer = 0, AccName As String, svPort As String
