@@ -142,7 +142,7 @@ Public Class frmOptions
             Me.ChkBoxDeleteMail.Enabled = True
 
             Me.ChkBoxAutoRecv.Enabled = True
-            Me.ComboBoxMin.Enabled = True
+            Me.ComboBoxMin.Enabled = Me.ChkBoxAutoRecv.Checked
         End If
 
         Me.cmdApply.Enabled = True
