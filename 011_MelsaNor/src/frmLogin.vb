@@ -128,7 +128,10 @@ Public Class frmLogin
                         System.IO.File.Delete(MailServerFi)
                     End If
                     MyEncDecS.EncryptFile128Bit(MailServerDeStp, MailServerFi, NewPass_In)
-                    System.IO.File.Delete(MailServerDeStp)
+                    ' Only a whole .stp (always longer than its plain text) lets the plain file go.
+                    Dim bEncrypted As Boolean = False
+                    bEncrypted = FileExists(MailServerFi) AndAlso FileLen(MailServerFi) > FileLen(MailServerDeStp)
+                    If bEncrypted Then System.IO.File.Delete(MailServerDeStp)
                 End If
             End If
 
@@ -176,7 +179,9 @@ Public Class frmLogin
                             System.IO.File.Delete(MailServerFi)
                         End If
                         MyEncDecS.EncryptFile128Bit(MailServerDeStp, MailServerFi, NewPass_In)
-                        System.IO.File.Delete(MailServerDeStp)
+                        Dim bEncrypted As Boolean = False
+                        bEncrypted = FileExists(MailServerFi) AndAlso FileLen(MailServerFi) > FileLen(MailServerDeStp)
+                        If bEncrypted Then System.IO.File.Delete(MailServerDeStp)
                     End If
                 End If
 

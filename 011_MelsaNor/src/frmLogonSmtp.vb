@@ -158,15 +158,15 @@ Public Class frmLogonSmtp
             WriteINI("LogonSMTP", "AccountName", txtAccntName.Text, NewFilenameTP2)
             WriteINI("LogonSMTP", "Password", txtPassword.Text, NewFilenameTP2)
 
-            ' The old encrypted file is removed and the plain INI is encrypted in its place, then
-            ' deleted. The plain copy exists only between these steps.
+            ' The old encrypted file is removed and the plain INI is encrypted in its place. The
+            ' plain INI is deleted only once the whole .stp (always longer than it) is written.
             If FileExists(NewFilenameTP1) = True Then
                 System.IO.File.Delete(NewFilenameTP1)
             End If
             oEncDec = New clsEncDecString
             oEncDec.EncryptFile128Bit(NewFilenameTP2, NewFilenameTP1, g_Password)
             oEncDec = Nothing
-            If FileExists(NewFilenameTP2) = True Then
+            If FileExists(NewFilenameTP1) AndAlso FileLen(NewFilenameTP1) > FileLen(NewFilenameTP2) Then
                 System.IO.File.Delete(NewFilenameTP2)
             End If
             ' The dialog closes only after a full save; on any error it stays open with the

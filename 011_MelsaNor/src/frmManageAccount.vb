@@ -352,10 +352,10 @@ Public Class frmManageAccount
 							System.IO.File.Delete(AccntFileOutput)
 						End If
 						If (FileExists(AccntFileInput) = True) Then
-							' The plaintext file is removed right after encryption, so only
-							' account.stp remains on disk.
+							' The plaintext file is removed only once the whole account.stp
+							' (always longer than its plain text) is written.
 							objTempToDecrypt.EncryptFile128Bit(AccntFileInput, AccntFileOutput, g_Password)
-							System.IO.File.Delete(AccntFileInput)
+							If FileExists(AccntFileOutput) AndAlso FileLen(AccntFileOutput) > FileLen(AccntFileInput) Then System.IO.File.Delete(AccntFileInput)
 						Else
 							MsgBox(LoadAString(630), 16, LoadAString(229))
 						End If

@@ -865,10 +865,10 @@ Partial Public Class frmSetting
 			End If
 			
 			If FileExists(strAccountFile) Then
-				' After encryption the plain account.ini is wiped, leaving only account.stp on
-				' disk.
+				' The plain account.ini is wiped only once the whole account.stp (always longer
+				' than its plain text) is written.
 				objEncDecFile.EncryptFile128Bit(strAccountFile, strOutputFilename, g_Password)
-				STWipe(strAccountFile)
+				If FileExists(strOutputFilename) AndAlso FileLen(strOutputFilename) > FileLen(strAccountFile) Then STWipe(strAccountFile)
 			Else
 				MsgBox(LoadAString(630), MsgBoxStyle.Critical, LoadAString(229))
 			End If
