@@ -467,20 +467,22 @@ NextLine:
                 End If
 
                 SetFileIsReading(sFolder & Folder & g_DataFileExtension, True)
-                tr = New StreamReader(sFolder & Folder & g_DataFileExtension)
-                Do While tr.Peek <> -1
-                    Application.DoEvents()
-                    tmpStr = Trim(tr.ReadLine)
-                    If Trim(tmpStr) <> "" Then
-                        tmpCount += 1
-                        ReDim Preserve sOutList(tmpCount)
-                        sOutList(tmpCount) = tmpStr
-                    End If
-                Loop
-                tr.Close()
-                tr = Nothing
-
-                SetFileIsReading(sFolder & Folder & g_DataFileExtension, False)
+                Try
+                    tr = New StreamReader(sFolder & Folder & g_DataFileExtension)
+                    Do While tr.Peek <> -1
+                        Application.DoEvents()
+                        tmpStr = Trim(tr.ReadLine)
+                        If Trim(tmpStr) <> "" Then
+                            tmpCount += 1
+                            ReDim Preserve sOutList(tmpCount)
+                            sOutList(tmpCount) = tmpStr
+                        End If
+                    Loop
+                Finally
+                    If tr IsNot Nothing Then tr.Close()
+                    tr = Nothing
+                    SetFileIsReading(sFolder & Folder & g_DataFileExtension, False)
+                End Try
                 If tmpCount > 0 Then
                     Dim Display As Integer
                     Dim compDisplay As Integer

@@ -146,17 +146,19 @@ Partial Public Class frmMain
                 ' The whole index is read into ArrLine, from index 1, before any file moves. The
                 ' reader is closed so the index can be rewritten afterwards.
                 SetFileIsReading(BeforeMovefile, True)
-                SourceFileLine = New System.IO.StreamReader(BeforeMovefile)
-                Do While SourceFileLine.Peek <> -1
-                    ArrCount = ArrCount + 1
-                    ReDim Preserve ArrLine(ArrCount)
-                    ArrLine(ArrCount) = Trim(SourceFileLine.ReadLine)
+                Try
+                    SourceFileLine = New System.IO.StreamReader(BeforeMovefile)
+                    Do While SourceFileLine.Peek <> -1
+                        ArrCount = ArrCount + 1
+                        ReDim Preserve ArrLine(ArrCount)
+                        ArrLine(ArrCount) = Trim(SourceFileLine.ReadLine)
 
-                Loop
-                SourceFileLine.Close()
-                SourceFileLine = Nothing
-
-                SetFileIsReading(BeforeMovefile, False)
+                    Loop
+                Finally
+                    If SourceFileLine IsNot Nothing Then SourceFileLine.Close()
+                    SourceFileLine = Nothing
+                    SetFileIsReading(BeforeMovefile, False)
+                End Try
 
 
                 If ArrCount > 0 Then

@@ -110,15 +110,18 @@ Partial Public Class frmMain
                 SetFileIsReading(DestFileBase, True)
 
                 ' The whole index is read into memory before any queue file is written.
-                m_reader = New StreamReader(DestFileBase)
-                Do While m_reader.Peek <> -1
-                    MailCounterReader = MailCounterReader + 1
-                    ReDim Preserve AllFileID(MailCounterReader)
-                    AllFileID(MailCounterReader) = Trim(m_reader.ReadLine())
-                Loop
-                m_reader.Close()
-                m_reader = Nothing
-                SetFileIsReading(DestFileBase, False)
+                Try
+                    m_reader = New StreamReader(DestFileBase)
+                    Do While m_reader.Peek <> -1
+                        MailCounterReader = MailCounterReader + 1
+                        ReDim Preserve AllFileID(MailCounterReader)
+                        AllFileID(MailCounterReader) = Trim(m_reader.ReadLine())
+                    Loop
+                Finally
+                    If m_reader IsNot Nothing Then m_reader.Close()
+                    m_reader = Nothing
+                    SetFileIsReading(DestFileBase, False)
+                End Try
 
                 If MailCounterReader > 0 Then
 
@@ -457,17 +460,19 @@ Partial Public Class frmMain
                 End If
                 SetFileIsReading(strFileNameDat, True)
 
-                m_reader2 = New StreamReader(strFileNameDat)
+                Try
+                    m_reader2 = New StreamReader(strFileNameDat)
 
-                Do While m_reader2.Peek <> -1
-                    MailCounterReader = MailCounterReader + 1
-                    ReDim Preserve AllFileID(MailCounterReader)
-                    AllFileID(MailCounterReader) = Trim(m_reader2.ReadLine())
-                Loop
-                m_reader2.Close()
-                m_reader2 = Nothing
-
-                SetFileIsReading(strFileNameDat, False)
+                    Do While m_reader2.Peek <> -1
+                        MailCounterReader = MailCounterReader + 1
+                        ReDim Preserve AllFileID(MailCounterReader)
+                        AllFileID(MailCounterReader) = Trim(m_reader2.ReadLine())
+                    Loop
+                Finally
+                    If m_reader2 IsNot Nothing Then m_reader2.Close()
+                    m_reader2 = Nothing
+                    SetFileIsReading(strFileNameDat, False)
+                End Try
 
                 If MailCounterReader > 0 Then
 

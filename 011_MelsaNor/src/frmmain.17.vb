@@ -312,20 +312,23 @@ Partial Public Class frmMain
                 If CheckSetFileInUse(Data_DatFileName) Then Exit Function
                 FileInUse = True
                 SetFileIsReading(Data_DatFileName, True)
-                DatFileStreamReader = New System.IO.StreamReader(Data_DatFileName)
-                Do While (DatFileStreamReader.Peek <> -1)
-                    strData = Trim(DatFileStreamReader.ReadLine)
-                    SingleLine = Split(strData, "<~|!>")
-                    If SingleLine.GetUpperBound(0) > 6 Then
-                        Count = Count + 1
-                        ReDim Preserve SingleData(Count)
-                        SingleData(Count) = Trim(SingleLine(0))     'MailFileName
-                    End If
-                    LineCount = LineCount + 1
-                Loop
-                DatFileStreamReader.Close()
-                DatFileStreamReader = Nothing
-                SetFileIsReading(Data_DatFileName, False)
+                Try
+                    DatFileStreamReader = New System.IO.StreamReader(Data_DatFileName)
+                    Do While (DatFileStreamReader.Peek <> -1)
+                        strData = Trim(DatFileStreamReader.ReadLine)
+                        SingleLine = Split(strData, "<~|!>")
+                        If SingleLine.GetUpperBound(0) > 6 Then
+                            Count = Count + 1
+                            ReDim Preserve SingleData(Count)
+                            SingleData(Count) = Trim(SingleLine(0))     'MailFileName
+                        End If
+                        LineCount = LineCount + 1
+                    Loop
+                Finally
+                    If DatFileStreamReader IsNot Nothing Then DatFileStreamReader.Close()
+                    DatFileStreamReader = Nothing
+                    SetFileIsReading(Data_DatFileName, False)
+                End Try
 
                 ' LineCount counts every line, blank ones included. If the index has no lines, no
                 ' file is deleted from disk.
