@@ -463,6 +463,7 @@ Module ModGeneral
     Public Function PrintDocument()
         Dim frmPrintDlg As New frmprint()
         frmPrintDlg.ShowDialog()
+        frmPrintDlg.Dispose()
         Dim szFName As String = Application.StartupPath & "\STAddtTemp.html"
         If FileExists(szFName) Then
             Dim fi As New System.IO.FileInfo(szFName)

@@ -162,8 +162,10 @@ Partial Public Class frmMain
             For i = 0 To UBound(AllID) - 1
                 loadinfo2(AllID(i), GUID(), BFrm.strCatIDNew, BFrm.strCtyNameNew)
             Next
+            BFrm.Dispose()
             bMsg.Close()
         Else
+            BFrm.Dispose()
             Exit Sub
         End If
         ReDim Preserve ArCat_ID(0)
@@ -532,6 +534,7 @@ NextOne:
             propInfo.dwCountry = cbCountry.Text
             Dim BFrm As New frmaddtask
             BFrm.ShowDialog()
+            BFrm.Dispose()
             clearCache()
             refreshNode()
         Catch ex As Exception

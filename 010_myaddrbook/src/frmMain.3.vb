@@ -124,6 +124,7 @@ Partial Public Class frmMain
 		Dim uc As Integer
 		frm.catID.Text = findCatID(catName)
 		frm.ShowDialog()
+		frm.Dispose()
 
 	End Sub
 

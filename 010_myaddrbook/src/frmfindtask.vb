@@ -577,6 +577,7 @@ Public Class frmfindtask
                 loadInfo3(szId)
 
                 fInfo.ShowDialog()
+                fInfo.Dispose()
                 RefreshListView()
                 mainFrmMain.refreshNode()
             Else
@@ -878,6 +879,7 @@ Public Class frmfindtask
                         End If
                     Case 2
                 End Select
+                fMsg1.Dispose()
             Next
 
         End If
@@ -982,6 +984,7 @@ Public Class frmfindtask
                 Dim f As frmDuplicate
                 f = New frmDuplicate
                 f.ShowDialog()
+                f.Dispose()
                 If Find_strCatID <> "" And Find_strCatName <> "" And Find_strCountry <> "" Then
                     fDuplicate(Find_strCatID, Find_strCatName, Find_strCountry)
                 End If

@@ -480,6 +480,7 @@ Partial Public Class frmFindMsg
 			g_MoveFolderSelect = ""
 			Dim itfrm As New frmChoseMoveFolder
 			itfrm.ShowDialog()
+			itfrm.Dispose()
 			If g_MoveFolderSelect <> "" Then
 				ProgressBarShowMail.Maximum = Me.lvMessages.SelectedItems.Count
 				ProgressBarShowMail.Value = 1

@@ -130,6 +130,7 @@ Partial Public Class frmMain
         g_MoveFolderSelect = ""
         Dim itfrm As New frmChoseMoveFolder
         itfrm.ShowDialog()
+        itfrm.Dispose()
         If g_MoveFolderSelect <> "" Then MoveMail(g_MoveFolderSelect)
     End Sub
 
@@ -236,6 +237,7 @@ Partial Public Class frmMain
     Private Sub MenuItemMsgFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemMsgFilter.Click
         Dim frm As New frmMsgFilterMain
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub mnuFindMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFindMsg.Click

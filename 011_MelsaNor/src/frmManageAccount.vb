@@ -444,6 +444,7 @@ Public Class frmManageAccount
 	Private Sub cmdOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOption.Click
 		Dim frmOptions1 As New frmOptions
 		frmOptions1.ShowDialog()
+		frmOptions1.Dispose()
 	End Sub
 	Private Sub LoadCaption()
 		On Error Resume Next

@@ -39,6 +39,7 @@ Partial Public Class frmSetting
             myFrmLogonSmtp.AccntName_logon = txtAccntName.Text
         End If
         myFrmLogonSmtp.ShowDialog()
+        myFrmLogonSmtp.Dispose()
 
     End Sub
     ''' <summary>
