@@ -18,11 +18,11 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>Writes the message file and adds it, unread, to the Inbox as received mail.</summary>
-    Private Sub Deliver(ByVal id As String, ByVal subject As String)
+    Private Sub Deliver(ByVal id As String, ByVal subject As String, Optional ByVal zone As String = "+0000")
         Directory.CreateDirectory(Dir & "Default\Test\Inbox")
         File.WriteAllText(Dir & "Default\Test\Inbox\" & id & ".eml", "From: sender@localhost" & vbCrLf & "To: testuser@localhost" & vbCrLf &
-            "Subject: " & subject & vbCrLf & "Date: Tue, 15 Dec 2026 10:00:00 +0000" & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & subject & vbCrLf & "Second line" & vbCrLf)
-        frmMain1.UpdateMailContent("Inbox", 1, "sender@localhost", subject, "Tue, 15 Dec 2026 10:00:00 +0000", "300", id, "testuser@localhost", "0", "0", True, False, 1)
+            "Subject: " & subject & vbCrLf & "Date: Tue, 15 Dec 2026 10:00:00 " & zone & vbCrLf & "Content-Type: text/plain" & vbCrLf & vbCrLf & "Body of " & subject & vbCrLf & "Second line" & vbCrLf)
+        frmMain1.UpdateMailContent("Inbox", 1, "sender@localhost", subject, "Tue, 15 Dec 2026 10:00:00 " & zone, "300", id, "testuser@localhost", "0", "0", True, False, 1)
     End Sub
 
     Private Function Ids(ByVal folder As String) As String()
@@ -63,11 +63,12 @@ Public Class MainWindowTests
         Dim viewer As frmViewMsg = Nothing, reply As frmMail = Nothing
         Dim page As String = PrintedText(Sub() RunLoggedIn(False, PASS, 60,
             Function()
-                Deliver("m1", "Hello one")
+                Deliver("m1", "Hello one", "+0800")
                 Return frmMain1.lvMessages.Items.Count = 1 AndAlso SelectRow(0)
             End Function,
             Function() frmMain1.txtSub.Text = "Hello one",
             Function()
+                Assert.Equal(New Date(2026, 12, 15, 2, 0, 0).ToString, frmMain1.lvMessages.Items(0).SubItems(3).Text)     ' 10:00 +0800 is 02:00 UTC
                 Assert.Contains(LINES, Shown(frmMain1.HtmlMail))
                 frmMain1.CMenuItemOpen.PerformClick()
                 viewer = OpenForm(Of frmViewMsg)()

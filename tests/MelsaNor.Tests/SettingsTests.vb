@@ -196,6 +196,10 @@ Public Class SettingsTests
                 s.txtAccntName.Text = "Second" : s.txtFromName.Text = "Second User" : s.txtFromAddress.Text = "testuser@localhost"
                 s.txtUserName.Text = "testuser" : s.txtPassword.Text = "testpass"
                 s.txtPop3Server.Text = "127.0.0.1" : s.txtPOP3Port.Text = "1110" : s.txtSMTPServer.Text = "127.0.0.1" : s.txtSMTPPort.Text = "2525"
+                ' The stored list counts a second account that has no name.
+                File.WriteAllText(Dir & "Default\account.ini", Decrypt(Dir & "Default\account.stp", g_Password).Replace("NoOfAccnt=1", "NoOfAccnt=2"))
+                Call New clsEncDecString().EncryptFile128Bit(Dir & "Default\account.ini", Dir & "Default\account.stp", g_Password)
+                File.Delete(Dir & "Default\account.ini")
                 Click(s.cmdOK)
                 Return True
             End Function,
@@ -218,6 +222,7 @@ Public Class SettingsTests
         Assert.Equal("110", popDefault)
         Assert.Contains("Server=127.0.0.1", stored)
         Assert.Contains("Name=Second", stored)
+        Assert.Contains("NoOfAccnt=2", stored)
         Assert.Equal("Test,Second", names)
         Assert.Equal("Sig of Test", sig)
         Assert.Contains("Second", tree)
