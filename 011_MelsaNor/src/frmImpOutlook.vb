@@ -236,7 +236,9 @@ Public Class frmImpOutlook
                                             ' when the mail list update reports success. The date
                                             ' uses the "r" (RFC 1123) format and the size is the
                                             ' source file's length.
-                                            If frmMain1.UpdateMailContent(CntFolder, ActiveAccntPos, m_Mail.From.ToString, m_Mail.Subject.ToString, m_Mail.ReceivedDate.GetDateTimeFormats("r"c)(0).ToString, FileLen(FilePath), str_Msgnum, MailContent, "1", szAttach, True, MailExt, 0) Then
+                                            Dim bRecorded As Boolean = False
+                                            frmMain1.Invoke(New MethodInvoker(Sub() bRecorded = frmMain1.UpdateMailContent(CntFolder, ActiveAccntPos, m_Mail.From.ToString, m_Mail.Subject.ToString, m_Mail.ReceivedDate.GetDateTimeFormats("r"c)(0).ToString, FileLen(FilePath), str_Msgnum, MailContent, "1", szAttach, True, MailExt, 0)))
+                                            If bRecorded Then
                                                 InsertMSMsg(UID)
                                                 NumMailImport = NumMailImport + 1
                                             End If
