@@ -514,4 +514,16 @@ L1:
             ConvertBytes = "0 Bytes"
         End If
     End Function
+
+    ''' <summary>
+    ''' Runs job on the thread of owner's window: at once when already there, else through Invoke,
+    ''' which waits for it. A mail window's worker thread changes controls this way.
+    ''' </summary>
+    Public Sub RunUI(ByVal owner As Control, ByVal job As MethodInvoker)
+        If owner.InvokeRequired Then
+            owner.Invoke(job)
+        Else
+            job()
+        End If
+    End Sub
 End Module

@@ -38,10 +38,10 @@ Public Class frmReceive
     Public Sub OnConnected(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(708)) <> "" Then
-            SetCtlText(lbConn2, LoadAString(708) & " ...")
+            RunUI(Me, Sub() lbConn2.Text = LoadAString(708) & " ...")
             ShowRecvStatus(LoadAString(708) & " ...")
         Else
-                SetCtlText(lbConn2, "Connected ...")
+                RunUI(Me, Sub() lbConn2.Text = "Connected ...")
                 ShowRecvStatus("Connected ...")
         End If
         cancel = m_bcancel
@@ -51,10 +51,10 @@ Public Class frmReceive
     Public Sub OnQuit(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(520)) <> "" Then
-            SetCtlText(lbConn2, LoadAString(520) & " ...")
+            RunUI(Me, Sub() lbConn2.Text = LoadAString(520) & " ...")
             ShowRecvStatus(LoadAString(520) & " ...")
         Else
-            SetCtlText(lbConn2, "Disconnecting ...")
+            RunUI(Me, Sub() lbConn2.Text = "Disconnecting ...")
             ShowRecvStatus("Disconnecting ...")
         End If
         cancel = m_bcancel
@@ -63,7 +63,12 @@ Public Class frmReceive
 
     Public Sub OnReceivingDataStream(ByVal sender As Object, ByVal info As EAGetMail.MailInfo, ByVal received As Integer, ByVal total As Integer, ByRef cancel As Boolean)
         On Error Resume Next
-        SetProgress(received, total)
+        RunUI(Me, Sub()
+        ProgressBar1.Minimum = 0
+        ' Range is reset for every message because total is that message's size.
+        ProgressBar1.Maximum = total
+        ProgressBar1.Value = received
+        End Sub)
         cancel = m_bcancel
         Application.DoEvents()
     End Sub
@@ -80,10 +85,10 @@ Public Class frmReceive
     Public Sub OnAuthorized(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(707)) <> "" Then
-            SetCtlText(lbConn2, LoadAString(707) & " ...")
+            RunUI(Me, Sub() lbConn2.Text = LoadAString(707) & " ...")
             ShowRecvStatus(LoadAString(707) & " ...")
         Else
-                SetCtlText(lbConn2, "Authorized User ...")
+                RunUI(Me, Sub() lbConn2.Text = "Authorized User ...")
                 ShowRecvStatus("Authorized User ...")
         End If
         cancel = m_bcancel
@@ -92,10 +97,10 @@ Public Class frmReceive
     Public Sub OnSecuring(ByVal sender As Object, ByRef cancel As Boolean)
         On Error Resume Next
         If Trim(LoadAString(709)) <> "" Then
-            SetCtlText(lbConn2, LoadAString(709) & " ...")
+            RunUI(Me, Sub() lbConn2.Text = LoadAString(709) & " ...")
             ShowRecvStatus(LoadAString(709) & " ...")
         Else
-                SetCtlText(lbConn2, "Securing connection ...")
+                RunUI(Me, Sub() lbConn2.Text = "Securing connection ...")
                 ShowRecvStatus("Securing connection ...")
         End If
         cancel = m_bcancel
@@ -177,32 +182,6 @@ Public Class frmReceive
         Me.ListView1.Items.Add(LvItem)
     End Sub
 
-    Private Sub RunOnUI(ByVal act As MethodInvoker)
-        If Me.InvokeRequired Then
-            Me.Invoke(act)
-        Else
-            act()
-        End If
-    End Sub
-
-    Private Sub SetCtlText(ByVal ctl As Control, ByVal txt As String)
-        If ctl.InvokeRequired Then
-            ctl.Invoke(New Action(Of Control, String)(AddressOf SetCtlText), ctl, txt)
-        Else
-            ctl.Text = txt
-        End If
-    End Sub
-
-    Private Sub SetProgress(ByVal received As Integer, ByVal total As Integer)
-        If ProgressBar1.InvokeRequired Then
-            ProgressBar1.Invoke(New Action(Of Integer, Integer)(AddressOf SetProgress), received, total)
-        Else
-            ProgressBar1.Minimum = 0
-            ' Range is reset for every message because total is that message's size.
-            ProgressBar1.Maximum = total
-            ProgressBar1.Value = received
-        End If
-    End Sub
 
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -275,7 +254,7 @@ Public Class frmReceive
 
                 RecvRunning = False
 
-                RunOnUI(Sub()
+                RunUI(Me, Sub()
                 If NewMailRecv > 0 Then
                     If Trim(LoadAString(792)) <> "" Then
                         frmMain1.StatusBar1.Panels(1).Text = NewMailRecv & " " & LoadAString(792)
@@ -299,7 +278,7 @@ Public Class frmReceive
                 End Sub)
             Else
                 RecvRunning = False
-                RunOnUI(AddressOf Me.Close)
+                RunUI(Me, AddressOf Me.Close)
             End If
         Catch threadex As ThreadAbortException
         Catch ex As Exception
@@ -311,11 +290,7 @@ Public Class frmReceive
     ''' Writes to the first panel of the main window's status bar.
     ''' </summary>
     Private Function ShowRecvStatus(ByVal StatusStr As String)
-        If frmMain1.InvokeRequired Then
-            frmMain1.Invoke(New Action(Of String)(AddressOf ShowRecvStatus), StatusStr)
-            Exit Function
-        End If
-        frmMain1.StatusBar1.Panels(1).Text = StatusStr
+        RunUI(frmMain1, Sub() frmMain1.StatusBar1.Panels(1).Text = StatusStr)
     End Function
 
     Private Sub RecvRunActual(ByVal AccntPos_In As Integer)
@@ -376,7 +351,7 @@ Public Class frmReceive
         AddHandler oClient.OnReceivingDataStream, New EAGetMail.MailClient.OnReceivingDataStreamEventHandler(AddressOf OnReceivingDataStream)
 
 
-        RunOnUI(Sub()
+        RunUI(Me, Sub()
         AddLV(Str1 & " : " & MailServer, str2 & "...")
         ' Starts at 1 so the counter shows before the first message arrives.
         Me.lbConn1.Text = str3 & " 1 " & str4Of & " " & RecvMailNum
@@ -466,14 +441,14 @@ Public Class frmReceive
                         ' text is blanked rather than showing "of 0".
                         If RecvMailNum > 0 Then
                             'account view
-                            SetCtlText(lbConn1, str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
+                            RunUI(Me, Sub() lbConn1.Text = str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                             ShowRecvStatus(str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                         Else
-                            SetCtlText(lbConn1, "")
+                            RunUI(Me, Sub() lbConn1.Text = "")
                             ShowRecvStatus("")
                         End If
 
-                        SetCtlText(lbConn2, str2 & " : " & PrevDownload(PrevPos).Subject)
+                        RunUI(Me, Sub() lbConn2.Text = str2 & " : " & PrevDownload(PrevPos).Subject)
 
                         Dim oMail As EAGetMail.Mail = New EAGetMail.Mail("EAGETMAIL-LICENSE-KEY")
                         ' The Mail built on the line above is replaced by the one the server
@@ -580,7 +555,7 @@ Public Class frmReceive
                             ' index accepts the message, so a failed index update leaves the mail
                             ' on the server.
                             Dim bRecorded As Boolean = False
-                            RunOnUI(Sub() bRecorded = frmMain1.UpdateMailContent(MsgFilterPath, AccntPos_In, FromStr, strSubject, _
+                            RunUI(Me, Sub() bRecorded = frmMain1.UpdateMailContent(MsgFilterPath, AccntPos_In, FromStr, strSubject, _
                                        DateSend, mailsize, StrMsgNum, TotalTo, "1", hasAttached, _
                                        True, IsMailCompressed, 1))
                             If bRecorded = True Then
@@ -609,20 +584,20 @@ Public Class frmReceive
                         ' the counter only in delete mode.
                         If Me.ArchiveDelete = True Then
                             RecvMailPos = RecvMailPos + 1
-                            SetCtlText(lbConn1, str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
+                            RunUI(Me, Sub() lbConn1.Text = str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                             ShowRecvStatus(str3 & " " & RecvMailPos & " " & str4Of & " " & RecvMailNum)
                         End If
                         If Trim(LoadAString(787)) <> "" Then
-                            SetCtlText(lbConn2, LoadAString(787) & " : " & PrevDownload(PrevPos).Subject)
+                            RunUI(Me, Sub() lbConn2.Text = LoadAString(787) & " : " & PrevDownload(PrevPos).Subject)
                         Else
-                            SetCtlText(lbConn2, "Deleting : " & PrevDownload(PrevPos).Subject)
+                            RunUI(Me, Sub() lbConn2.Text = "Deleting : " & PrevDownload(PrevPos).Subject)
                         End If
 
                         oClient.Delete(info)
                         LogReceive("After mere delete mail UIDL :" & CurrUidl)
                     End If
 
-                    SetCtlText(lbConn2, "")
+                    RunUI(Me, Sub() lbConn2.Text = "")
 
                 End If
 
@@ -633,7 +608,7 @@ Public Class frmReceive
             oClient.Quit()
 
             ' The item added by AddLV for this account is the last one, so its status is set here.
-            RunOnUI(Sub()
+            RunUI(Me, Sub()
             If ListView1.Items.Count > 0 Then
                 If Trim(LoadAString(601)) <> "" Then
                     ListView1.Items(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(601)
@@ -664,7 +639,7 @@ Public Class frmReceive
                 oClient.Quit()
             Catch
             End Try
-            RunOnUI(Sub()
+            RunUI(Me, Sub()
             If Trim(LoadAString(602)) <> "" Then
                 ListView1.Items(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
             Else

@@ -35,10 +35,10 @@ Public Class frmReceiveAll
     ' A blank localized string falls back to the built-in English text. The same pattern is used
     ' throughout.
     If Trim(LoadAString(708)) <> "" Then
-      SetCtlText(lbConn1, LoadAString(708) & " ...")
+      RunUI(Me, Sub() lbConn1.Text = LoadAString(708) & " ...")
       ShowRecvStatus(LoadAString(708) & " ...")
     Else
-      SetCtlText(lbConn1, "Connected ...")
+      RunUI(Me, Sub() lbConn1.Text = "Connected ...")
       ShowRecvStatus("Connected ...")
     End If
     ' Returning m_bcancel through the ByRef flag asks the mail client to abort. This is how
@@ -50,10 +50,10 @@ Public Class frmReceiveAll
   Public Sub OnQuit(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(520)) <> "" Then
-      SetCtlText(lbConn1, LoadAString(520) & " ...")
+      RunUI(Me, Sub() lbConn1.Text = LoadAString(520) & " ...")
       ShowRecvStatus(LoadAString(520) & " ...")
     Else
-      SetCtlText(lbConn1, "Disconnecting ...")
+      RunUI(Me, Sub() lbConn1.Text = "Disconnecting ...")
       ShowRecvStatus("Disconnecting ...")
     End If
 
@@ -63,7 +63,12 @@ Public Class frmReceiveAll
 
   Public Sub OnReceivingDataStream(ByVal sender As Object, ByVal info As EAGetMail.MailInfo, ByVal received As Integer, ByVal total As Integer, ByRef cancel As Boolean)
     On Error Resume Next
-    SetProgress(received, total)
+    RunUI(Me, Sub()
+    ProgressBar1.Minimum = 0
+    ' Maximum is set before Value, so received stays within range as long as received <= total.
+    ProgressBar1.Maximum = total
+    ProgressBar1.Value = received
+    End Sub)
     cancel = m_bcancel
     System.Windows.Forms.Application.DoEvents()
   End Sub
@@ -76,10 +81,10 @@ Public Class frmReceiveAll
   Public Sub OnAuthorized(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(707)) <> "" Then
-      SetCtlText(lbConn1, LoadAString(707) & " ...")
+      RunUI(Me, Sub() lbConn1.Text = LoadAString(707) & " ...")
       ShowRecvStatus(LoadAString(707) & " ...")
     Else
-      SetCtlText(lbConn1, "Authorized User ...")
+      RunUI(Me, Sub() lbConn1.Text = "Authorized User ...")
       ShowRecvStatus("Authorized User ...")
     End If
     cancel = m_bcancel
@@ -89,10 +94,10 @@ Public Class frmReceiveAll
   Public Sub OnSecuring(ByVal sender As Object, ByRef cancel As Boolean)
     On Error Resume Next
     If Trim(LoadAString(709)) <> "" Then
-      SetCtlText(lbConn1, LoadAString(709) & " ...")
+      RunUI(Me, Sub() lbConn1.Text = LoadAString(709) & " ...")
       ShowRecvStatus(LoadAString(709) & " ...")
     Else
-      SetCtlText(lbConn1, "Securing connection ...")
+      RunUI(Me, Sub() lbConn1.Text = "Securing connection ...")
       ShowRecvStatus("Securing connection ...")
     End If
     cancel = m_bcancel
@@ -140,32 +145,6 @@ Public Class frmReceiveAll
     ListView1.Items.Add(Item)
   End Sub
 
-  Private Sub RunOnUI(ByVal act As MethodInvoker)
-    If Me.InvokeRequired Then
-      Me.Invoke(act)
-    Else
-      act()
-    End If
-  End Sub
-
-  Private Sub SetCtlText(ByVal ctl As Control, ByVal txt As String)
-    If ctl.InvokeRequired Then
-      ctl.Invoke(New Action(Of Control, String)(AddressOf SetCtlText), ctl, txt)
-    Else
-      ctl.Text = txt
-    End If
-  End Sub
-
-  Private Sub SetProgress(ByVal received As Integer, ByVal total As Integer)
-    If ProgressBar1.InvokeRequired Then
-      ProgressBar1.Invoke(New Action(Of Integer, Integer)(AddressOf SetProgress), received, total)
-    Else
-      ProgressBar1.Minimum = 0
-      ' Maximum is set before Value, so received stays within range as long as received <= total.
-      ProgressBar1.Maximum = total
-      ProgressBar1.Value = received
-    End If
-  End Sub
 
 
   Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
@@ -208,7 +187,7 @@ Public Class frmReceiveAll
       If Not MainProgramIsRunning Then
         Return
       End If
-      RunOnUI(Sub()
+      RunUI(Me, Sub()
       If NewMailRecv > 0 Then
         If Trim(LoadAString(792)) <> "" Then
           frmMain1.StatusBar1.Panels(0).Text = CStr(NewMailRecv) & " " & LoadAString(792)
@@ -239,11 +218,7 @@ Public Class frmReceiveAll
   End Sub
 
   Private Function ShowRecvStatus(ByVal StatusStr As String)
-    If frmMain1.InvokeRequired Then
-      frmMain1.Invoke(New Action(Of String)(AddressOf ShowRecvStatus), StatusStr)
-      Exit Function
-    End If
-    frmMain1.StatusBar1.Panels(1).Text = StatusStr
+    RunUI(frmMain1, Sub() frmMain1.StatusBar1.Panels(1).Text = StatusStr)
   End Function
 
   Private Sub RecvRunActual(ByVal AccntPos_In As Integer)
@@ -309,7 +284,7 @@ Public Class frmReceiveAll
       str_connecting = "Connecting"
     End If
     ' The row is added before the Try, so the Failed status below always has a row to mark.
-    RunOnUI(Sub()
+    RunUI(Me, Sub()
     AddLV(Str1 & " : " & strServer, str2 & "...")
     lbConn1.Text = str_connecting & " " & strServer
     lbConn2.Text = ""
@@ -374,7 +349,7 @@ Public Class frmReceiveAll
         oServer = Nothing
         Return
       End If
-      SetCtlText(lbConn1, Str1 & " : " & strServer)
+      RunUI(Me, Sub() lbConn1.Text = Str1 & " : " & strServer)
       ShowRecvStatus(Str1 & " : " & strServer)
 
       Dim CurRunDLMailNumRecv As Boolean
@@ -404,7 +379,7 @@ Public Class frmReceiveAll
         If CurRunDLMailNumRecv = True Then
           RecvMailPos = RecvMailPos + 1
           MsgCountCurRunRecv = MsgCountCurRunRecv + 1
-          SetCtlText(lbConn2, str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv)
+          RunUI(Me, Sub() lbConn2.Text = str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv)
           ShowRecvStatus(str3 & " " & MsgCountCurRunRecv & " " & str4Of & " " & NewMailNumCurRunRecv)
 
           LogReceiveAll("Start download mail UIDL :" & strUIDL)
@@ -516,7 +491,7 @@ Public Class frmReceiveAll
 
 
             Dim bRecorded As Boolean = False
-            RunOnUI(Sub() bRecorded = frmMain1.UpdateMailContent(strFilter,
+            RunUI(Me, Sub() bRecorded = frmMain1.UpdateMailContent(strFilter,
                                           AccntPos_In,
                                           strFrom,
                                           strSubject,
@@ -561,7 +536,7 @@ Public Class frmReceiveAll
       oClient.Quit()
 
       ' The last row is this account's, added by AddLV at the start.
-      RunOnUI(Sub()
+      RunUI(Me, Sub()
       If ListView1.Items.Count > 0 Then
         If Trim(LoadAString(601)) <> "" Then
           ListView1.Items.Item(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(601)
@@ -588,7 +563,7 @@ Public Class frmReceiveAll
         oClient.Quit()
       Catch
       End Try
-      RunOnUI(Sub()
+      RunUI(Me, Sub()
       If Trim(LoadAString(602)) <> "" Then
         ListView1.Items.Item(ListView1.Items.Count - 1).SubItems(1).Text = LoadAString(602)
       Else

@@ -27,19 +27,9 @@ Public Class frmRecvHeader
         cmdOK.Enabled = False
     End Sub
 
-    ''' <summary>
-    ''' The server is read on a worker thread; controls are changed on the window's own thread.
-    ''' </summary>
-    Private Sub RunUI(ByVal job As MethodInvoker)
-        If Me.InvokeRequired Then
-            Me.Invoke(job)
-        Else
-            job()
-        End If
-    End Sub
 
     Private Sub ShowStatus(ByVal StatusStr As String)
-        RunUI(Sub()
+        RunUI(Me, Sub()
                   lbStatus.Text = StatusStr
                   frmMain1.StatusBar1.Panels(1).Text = StatusStr
               End Sub)
@@ -66,7 +56,7 @@ Public Class frmRecvHeader
                 ListAccount(CurRunAccntPosRecv)
             End If
             ShowStatus("")
-            RunUI(Sub()
+            RunUI(Me, Sub()
                       If ErrText <> "" Then
                           lbStatus.ForeColor = System.Drawing.Color.Firebrick
                           lbStatus.Text = ErrText
@@ -122,7 +112,7 @@ Public Class frmRecvHeader
                     ' Delete starts ticked when the account does not leave mail on the server.
                     Dim Row() As Object = {Not ArchiveMode, ArchiveMode Or act_LeaveMail(AccntPos_In) <> 1, oMail.Subject, oMail.From.ToString, _
                                            Format(info.Size / 1024, "0.0"), act_AccntName(AccntPos_In), info.UIDL, AccntPos_In}
-                    RunUI(Sub() DataGridView1.Rows.Add(Row))
+                    RunUI(Me, Sub() DataGridView1.Rows.Add(Row))
                 End If
             Next
             oClient.Quit()

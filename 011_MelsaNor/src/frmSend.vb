@@ -27,19 +27,9 @@ Public Class frmSend
         Me.Height = 154
     End Sub
 
-    ''' <summary>
-    ''' The send runs on a worker thread; controls are changed on the window's own thread.
-    ''' </summary>
-    Private Sub RunUI(ByVal job As MethodInvoker)
-        If Me.InvokeRequired Then
-            Me.Invoke(job)
-        Else
-            job()
-        End If
-    End Sub
 
     Private Sub AddLV(ByVal TaskStr As String, ByVal StatusStr As String)
-        RunUI(Sub()
+        RunUI(Me, Sub()
                   Dim LvItem As New ListViewItem(TaskStr)
                   LvItem.SubItems.Add(StatusStr)
                   ListView1.Items.Add(LvItem)
@@ -47,7 +37,7 @@ Public Class frmSend
     End Sub
 
     Private Sub ShowSendStatus(ByVal Conn1 As String, ByVal Conn2 As String)
-        RunUI(Sub()
+        RunUI(Me, Sub()
                   lbConn1.Text = Conn1
                   lbConn2.Text = Conn2
                   frmMain1.StatusBar1.Panels(1).Text = Conn1
@@ -82,7 +72,7 @@ Public Class frmSend
             ElseIf CurRunAccntPos > 0 And CurRunAccntPos <= act_AccntName.GetUpperBound(0) Then
                 SendRunActual(CurRunAccntPos)
             End If
-            RunUI(AddressOf SendDone)
+            RunUI(Me, AddressOf SendDone)
         Catch threadex As ThreadAbortException
         Catch ex As Exception
             MsgBox(ex.Message.ToString, MsgBoxStyle.Critical, "frmSend-SendMailClick")
@@ -177,7 +167,7 @@ Public Class frmSend
         End If
 
         AddLV("Sending email from " & act_AccntName(AccntPos_In) & " : " & SmtpServer, "Sending...")
-        RunUI(Sub()
+        RunUI(Me, Sub()
                   ProgressBar1.Maximum = IdList.Length
                   ProgressBar1.Value = 0
               End Sub)
@@ -206,7 +196,7 @@ Public Class frmSend
                     End If
                     NumMailSent = NumMailSent + 1
                 End If
-                RunUI(Sub() ProgressBar1.Value = Math.Min(i + 1, ProgressBar1.Maximum))
+                RunUI(Me, Sub() ProgressBar1.Value = Math.Min(i + 1, ProgressBar1.Maximum))
             Next i
         Catch ep As EASendMail.SmtpTerminatedException
             ErrMsgStr = ep.Message
@@ -221,7 +211,7 @@ Public Class frmSend
         ShowSendStatus("", "")
 
         ' The row added above for this account is the last one.
-        RunUI(Sub()
+        RunUI(Me, Sub()
                   Dim LvItem As ListViewItem = ListView1.Items(ListView1.Items.Count - 1)
                   If ErrMsgStr = "" Then
                       LvItem.SubItems(1).Text = IIf(Trim(LoadAString(601)) <> "", LoadAString(601), "Completed")
