@@ -69,25 +69,20 @@ Public Class frmAccntTest
 
     ''' <summary>
     ''' The test starts from the timer rather than from Load, so the form is shown before it runs.
-    ''' The timer is disabled first so the worker thread starts only once.
+    ''' The timer is disabled first so the test runs only once.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Timer1.Enabled = False
-        Dim t As New System.Threading.Thread(AddressOf AccntTestRun)
-        t.Start()
+        AccntTestRun()
     End Sub
 
     ''' <summary>
-    ''' Started on the worker thread and passed to the UI thread, where the controls are used.
+    ''' Runs on the UI thread, where the controls are used.
     ''' Sending is tried only if receiving left txtError blank, and
     ''' Completed is raised only when an error text was set.
     ''' </summary>
     Private Sub AccntTestRun()
         On Error Resume Next
-        If Me.InvokeRequired Then
-            Me.Invoke(New MethodInvoker(AddressOf AccntTestRun))
-            Exit Sub
-        End If
         TestRecv()
         If Trim(txtError.Text) = "" Then
             TestSend()

@@ -131,10 +131,9 @@ Public Class frmExpOutlookEML
 
         ' cmdOK stays disabled from here on, so the handler is attached only once per dialog.
         AddHandler Completed, AddressOf EvntCompleted
-        ' The export is started from its own thread and runs on the form's thread. The dialog
-        ' reports and closes only when Completed is raised.
-        Dim thread1 As New System.Threading.Thread(AddressOf ExportEMLOnUI)
-        thread1.Start()
+        ' The export runs on the form's thread once this click has returned. The dialog reports
+        ' and closes only when Completed is raised.
+        Me.BeginInvoke(New MethodInvoker(AddressOf ExportEML))
 
     End Sub
 
@@ -149,10 +148,6 @@ Public Class frmExpOutlookEML
             MsgBox(CStr(NumMailExport) & " Email message(s) have been successfully exported into EML files.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
         End If
         Me.Close()
-    End Sub
-
-    Private Sub ExportEMLOnUI()
-        Me.Invoke(New MethodInvoker(AddressOf ExportEML))
     End Sub
 
     Private Sub ExportEML()

@@ -24,21 +24,16 @@ Partial Public Class frmFindMsg
 		cmdClose.Enabled = False
 		m_bcancel = False
 		cmdStop.Enabled = True
-		' The search is started from its own thread and runs on the form's thread, pumping messages
-		' so the Stop button stays clickable. Stop only sets m_bcancel, which is polled per folder
-		' and per match.
-		Dim m_Thread As New System.Threading.Thread(AddressOf FindNow)
-		m_Thread.Start()
+		' The search runs on the form's thread once this click has returned, pumping messages so
+		' the Stop button stays clickable. Stop only sets m_bcancel, which is polled per folder and
+		' per match.
+		Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf FindNow))
 	End Sub
 
 	Private Sub FindNow()
 		' Any failing statement is skipped and execution goes on with the next one, so one bad
 		' record does not end the search.
 		On Error Resume Next
-		If Me.InvokeRequired Then
-			Me.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf FindNow))
-			Exit Sub
-		End If
 		Dim NumSelAccnt As Integer
 		Dim CurrAccntFind As String
 		Dim CurrFolderFind As String

@@ -16,13 +16,10 @@ Public Class frmImportEML
         On Error Resume Next
         Timer1.Enabled = False
 
-        ' Attach the handler before the thread starts so Completed always reaches EvntCompleted.
-        ' The timer runs this once, after Load has finished. The import is started from its own
-        ' thread and runs on the form's thread.
+        ' Attach the handler before the import starts so Completed always reaches EvntCompleted.
+        ' The timer runs this once, after Load has finished. The import runs on the form's thread.
         AddHandler Completed, AddressOf EvntCompleted
-        Dim thread As New System.Threading.Thread(AddressOf ImportEMLOnUI)
-
-        thread.Start()
+        ImportEML()
     End Sub
     Private Sub frmImportEML_Load(ByVal sender As Object, _
                    ByVal e As System.EventArgs) Handles MyBase.Load
@@ -70,9 +67,6 @@ Public Class frmImportEML
         MsgBox(NumMailImport & " " & tstr, MsgBoxStyle.Information)
 
         Me.Close()
-    End Sub
-    Private Sub ImportEMLOnUI()
-        Me.Invoke(New MethodInvoker(AddressOf ImportEML))
     End Sub
 
     Private Sub ImportEML()
