@@ -175,9 +175,11 @@ CH1:
 
                 acidex = 0
 
-                Me.ProgressBar1.Maximum = intFile
+                ModGeneral.RunUI(Me, Sub()
+                                         Me.ProgressBar1.Maximum = intFile
 
-                Me.ProgressBar1.Value = 0
+                                         Me.ProgressBar1.Value = 0
+                                     End Sub)
 
 
                 For i = 1 To intFile
@@ -194,7 +196,7 @@ CH1:
 
                         If UBound(arr1) > 6 Then
 
-                            Me.txtPath.Text = strPath(i) & arr1(0)
+                            ModGeneral.RunUI(Me, Sub() Me.txtPath.Text = strPath(i) & arr1(0))
 
                             ModZip.CompressRun(strPath(i) & arr1(0), CShort(OptSelect))
 
@@ -205,7 +207,7 @@ CH1:
                         ' so the bar ends at Maximum = intFile.
                         acidex = acidex + 1
 
-                        If acidex <= ProgressBar1.Maximum Then ProgressBar1.Value = acidex
+                        ModGeneral.RunUI(Me, Sub() If acidex <= ProgressBar1.Maximum Then ProgressBar1.Value = acidex)
 
 
                     Catch ex As Exception

@@ -386,17 +386,22 @@ Public Class MainWindowTests
                    End Sub
         Dim files = Function() Directory.GetFiles(Dir & "Default\Test\Inbox").Select(Function(x) Path.GetFileName(x)).Where(Function(x) x.StartsWith("c")).OrderBy(Function(x) x).ToArray()
         Dim zipped() As String = Nothing, unzipped() As String = Nothing
-        RunLoggedIn(False, PASS, 60,
-            Function()
-                Deliver("c1", "First") : Deliver("c2", "Second")
-                choice = 1 : stage = 0
-                frmMain1.mnuAccountSetting.PerformClick()
-                zipped = files()
-                choice = 3 : stage = 0
-                frmMain1.mnuAccountSetting.PerformClick()
-                unzipped = files()
-                Return True
-            End Function)
+        Control.CheckForIllegalCrossThreadCalls = True                 ' a worker thread that touches frmZip's controls throws
+        Try
+            RunLoggedIn(False, PASS, 60,
+                Function()
+                    Deliver("c1", "First") : Deliver("c2", "Second")
+                    choice = 1 : stage = 0
+                    frmMain1.mnuAccountSetting.PerformClick()
+                    zipped = files()
+                    choice = 3 : stage = 0
+                    frmMain1.mnuAccountSetting.PerformClick()
+                    unzipped = files()
+                    Return True
+                End Function)
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
         Assert.Equal({"c1.zip", "c2.zip"}, zipped)
         Assert.Equal({"c1.eml", "c2.eml"}, unzipped)
         Assert.Contains("Body of Second", File.ReadAllText(Dir & "Default\Test\Inbox\c2.eml"))
