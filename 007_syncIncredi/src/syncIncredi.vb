@@ -137,6 +137,7 @@ Public Class syncIncredi
                 ' Quotes get no special treatment, so a comma inside a quoted field moves every
                 ' later value up one index.
                 arInfo = Split(strtext, ",")
+                szAddress1 = "" : szCity2 = "" : szState = ""
 
                 For x = 1 To UBound(arInfo)
 

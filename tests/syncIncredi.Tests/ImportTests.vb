@@ -42,6 +42,7 @@ Public Class ImportTests
     Public Sub ImportsEachLineAfterTheFirstFromItsColumnsUnderTheChosenCategory()
         File.WriteAllLines(Csv, {Line(3, "Name", 9, "E-mail Address"),
                                  Line(3, "Ann Lee", 4, "444", 6, "Boss", 8, "111", 9, "ann@example.org", 10, "Says ""hi""", 11, "1 Main St", 12, "Springfield", 14, "Acme", 15, "333", 17, "222"),
+                                 ",,,Cy Ong,,,,,,cy@example.org",
                                  Line(9, "bob@example.org")})
         Dim f As Global.syncIncredi.syncIncredi = Nothing, rows As String() = Nothing
         Dim msgs = UiRun.Run(Sub()
@@ -61,10 +62,11 @@ Public Class ImportTests
 
         ' name, e-mail, tel1, notes, company, designation, tel2, mobile, fax, address
         Assert.Equal({"Ann Lee|ann@example.org|111|Says """"hi"""".|Acme|Boss|222|333|444|Springfield,1 Main St.",
-                      "bob@example.org|bob@example.org||||||||"}, rows)
+                      "bob@example.org|bob@example.org||||||||",
+                      "Cy Ong|cy@example.org||||||||"}, rows)
         Assert.Contains("Address Book has been updated to MelsaNor.", msgs)
         Dim names = File.ReadAllLines(Dir & "name.ste").Select(Function(l) l.Split(","c)).ToDictionary(Function(a) a(1), Function(a) a(0))
-        Assert.Equal({"Ann Lee", "bob@example.org"}, names.Keys.OrderBy(Function(s) s).ToArray())
+        Assert.Equal({"Ann Lee", "bob@example.org", "Cy Ong"}, names.Keys.OrderBy(Function(s) s).ToArray())
         Dim ann As String = names("Ann Lee")
         Assert.Contains("Malaysia,000002," & ann, File.ReadAllLines(Dir & "cat.ste"))
         Assert.Contains("Malaysia,000002," & names("bob@example.org"), File.ReadAllLines(Dir & "cat.ste"))
