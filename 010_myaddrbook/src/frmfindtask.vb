@@ -777,7 +777,7 @@ Public Class frmfindtask
                 ReDim Preserve ArName_ID(j)
                 ReDim Preserve ArName_Name(j)
                 ArName_ID(j) = TrimQuotes(arName_1(0))
-                ArName_Name(j) = TrimQuotes(arName_1(1))
+                ArName_Name(j) = TrimQuotes(Mid(sLine, InStr(sLine, ",") + 1))
             End If
         End While
         sr.Close()

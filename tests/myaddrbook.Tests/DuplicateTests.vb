@@ -4,13 +4,16 @@ Public Class DuplicateTests
     <Fact>
     Public Sub CategoryAndContactsAreDuplicatedIntoTheChosenCategoryAndCountry()
         Prepare("21,Ann Lee,Malaysia,000002", "22,Bob Tan,Malaysia,000002", "23,Cy Ong,Singapore,000002")
+        For Each f In {"name.ste", "data\21.b64"}                   ' a name may hold a comma
+            File.WriteAllText(Dir & f, File.ReadAllText(Dir & f).Replace("Ann Lee", "Lee, Ann"))
+        Next
         Dim copyId As String = Nothing
         OnGui(Sub()
                   OpenMain(0)
                   mainFrmMain.mnuItemDupCategory.PerformClick()          ' My Friend(s) has no contact
                   SelectCategory(1)
                   mainFrmMain.mnuItemDupCategory.PerformClick()
-                  Assert.Equal({"Ann Lee|21@example.org", "Bob Tan|22@example.org"}, Listed())
+                  Assert.Equal({"Bob Tan|22@example.org", "Lee, Ann|21@example.org"}, Listed())
                   copyId = findCatID("Family Copy")
               End Sub,
               Answer(Of frmDuplicateCat)(Sub(f)
@@ -29,7 +32,7 @@ Public Class DuplicateTests
                   For i = 1 To 2
                       SelectCategory(1)
                       mainFrmMain.ListView1.SelectedItems.Clear()
-                      Row("Ann Lee").Selected = True
+                      Row("Lee, Ann").Selected = True
                       mainFrmMain.mnuItemDupContact.PerformClick()
                   Next
               End Sub,
@@ -48,7 +51,7 @@ Public Class DuplicateTests
         Dim family = cat.Where(Function(s) s.StartsWith("Singapore," & copyId & ",")).Select(Function(s) s.Split(","c)(2)).ToArray()
         Assert.Equal(2, family.Length)                                  ' Ann replaced, not added
         Assert.Equal(1, family.Intersect(copies).Count())
-        Assert.Equal(2, family.Select(Function(id) File.ReadAllText(Dir & "data\" & id & ".b64").Contains("infoname=Ann Lee")).Distinct().Count())
+        Assert.Equal(2, family.Select(Function(id) File.ReadAllText(Dir & "data\" & id & ".b64").Contains("infoname=Lee, Ann")).Distinct().Count())
         Assert.Equal(6, cat.Length)
     End Sub
 End Class
