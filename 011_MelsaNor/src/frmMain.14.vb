@@ -314,6 +314,7 @@ Step0:
                                 SourceFileLockFlag = True
                                 QueueDatFileProcess(BeforeMovefile)
                             Catch ex2 As Exception
+                                MsgBox(ex2.Message.ToString, MsgBoxStyle.Critical, "frmmain-MoveMail")
                             End Try
                             FreeFileInUse(BeforeMovefile)
                             SourceFileLockFlag = False
@@ -340,6 +341,7 @@ Step0:
                                 FileLockFlag = True
                                 QueueDatFileProcess(SourceBeforeMovefile)
                             Catch ex2 As Exception
+                                MsgBox(ex2.Message.ToString, MsgBoxStyle.Critical, "frmmain-MoveMail")
                             End Try
                             FreeFileInUse(SourceBeforeMovefile)
                             FileLockFlag = False
@@ -348,6 +350,7 @@ Step0:
                         Try
                             QueueDatFileProcess(SourceBeforeMovefile)
                         Catch ex2 As Exception
+                            MsgBox(ex2.Message.ToString, MsgBoxStyle.Critical, "frmmain-MoveMail")
                         End Try
                         FreeFileInUse(SourceBeforeMovefile)
                         FileLockFlag = False
