@@ -698,7 +698,7 @@ Public Class frmReceiveAll
     On Error Resume Next
     ' Stops the worker if the window closes while a receive is still running.
     If Not newThread Is Nothing Then
-      If newThread.IsAlive Then
+      If newThread.IsAlive AndAlso RecvRunning Then
         newThread.Abort()
       End If
     End If
