@@ -71,7 +71,7 @@ Module ModFileIO
         Return strUDT
 
     End Function
-    Public Function WriteBinFile(ByVal strData As String, ByVal FullPath As String, ByVal Append As Boolean)
+    Public Function WriteBinFile(ByVal strData As String, ByVal FullPath As String, ByVal Append As Boolean) As Boolean
 
         On Error Resume Next
         Dim fsSelFile As IO.FileStream
@@ -85,6 +85,8 @@ Module ModFileIO
         ' Writes a length prefix followed by UTF-8 bytes: "abc" becomes 03 61 62 63.
         brWriteData.Write(strData)
         brWriteData.Close()
+        ' Under Resume Next, Err keeps the last error, so any failed step gives False.
+        Return Err.Number = 0
 
     End Function
 
