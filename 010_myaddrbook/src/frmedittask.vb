@@ -123,7 +123,7 @@ Public Class frmedittask
         On Error GoTo Err
 
         Dim bRet As Boolean = False
-        Dim szCode As String = propInfo.szId
+        Dim szCode As String = propOriginal.szId
         Dim temp_file As StreamWriter
         Dim updir, tempfpath, pPath, file As String
         ' The bar's Maximum is 7. Values 2 to 7 mark the contact file and each index write before
@@ -514,6 +514,7 @@ err:
         txtEmail.Text = propInfo.szMail
 
         'Store the original
+        propOriginal.szId = propInfo.szId
         propOriginal.szName = propInfo.szName
         propOriginal.dwCountry = propInfo.dwCountry
         propOriginal.szCategory = propInfo.szCategory

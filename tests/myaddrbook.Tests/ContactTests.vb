@@ -29,13 +29,19 @@ Public Class ContactTests
         Assert.Contains("category=000002", Lines("data\" & newId & ".b64"))
         Assert.Empty(Directory.GetFiles(Dir & "temp"))
 
-        ' List > Edit of Bob: his e-mail and category change; refocusing the form keeps the edit.
+        ' List > Edit of Bob: his e-mail and category change; refocusing the form keeps the edit, and so
+        ' does an editor opened on Ann meanwhile.
         OnGui(Sub()
                   mainFrmMain.ListView1.SelectedItems.Clear()
                   Row("Bob Tan").Selected = True
                   mainFrmMain.mnuItemLRcEditContact.PerformClick()
                   Pump()
                   Dim f As frmedittask = OpenForm(Of frmedittask)()
+                  mainFrmMain.ListView1.SelectedItems.Clear()
+                  Row("Ann Lee").Selected = True
+                  mainFrmMain.mnuItemLRcEditContact.PerformClick()
+                  Pump()
+                  Dim ann As frmedittask = Application.OpenForms.OfType(Of frmedittask)().First(Function(x) x IsNot f)
                   f.txtEmail.Text = "bob@example.org"
                   f.cbCategory.SelectedItem = "My Business"
                   mainFrmMain.Activate() : Pump() : f.Activate() : Pump()
@@ -44,6 +50,7 @@ Public Class ContactTests
                   Assert.False(f.Visible)
                   Assert.Equal({"Bob Tan|bob@example.org"}, Listed())          ' the category it was saved into
                   Assert.Equal({"My Family (2)", "My Business (1)"}, Tree().Skip(1).Take(2).ToArray())
+                  ann.btnClose.PerformClick()
               End Sub)
         Assert.Equal({newId & ",eve@example.org", "22,bob@example.org"}, Lines("email.ste"))
         Assert.Contains("Malaysia,000003,22", Lines("cat.ste"))
