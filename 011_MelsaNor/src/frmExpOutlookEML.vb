@@ -138,8 +138,6 @@ Public Class frmExpOutlookEML
     End Sub
 
     Private Sub EvntCompleted()
-        ' Raised on the import/export thread: the form is hidden, told and closed on its own thread.
-        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf EvntCompleted)) : Exit Sub
         On Error Resume Next
         Me.Hide()
         If Trim(LoadAString(723)) <> "" Then
@@ -176,9 +174,7 @@ Public Class frmExpOutlookEML
             If i > ProgressBar1.Maximum Then
                 i = 1
             End If
-            ' Set on the form's own thread: under Mono a control changed from this worker thread
-            ' can crash the program.
-            ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Value = i))
+            ProgressBar1.Value = i
 
             ' StateImageIndex 0 is the only ticked state. LVAdd starts rows at 1 and the
             ' select-all box clears them to -1, so neither of those rows is exported.

@@ -54,8 +54,6 @@ Public Class frmImportEML
     End Sub
 
     Private Sub EvntCompleted()
-        ' Raised on the import/export thread: the form is hidden, told and closed on its own thread.
-        If Me.InvokeRequired Then Me.BeginInvoke(New MethodInvoker(AddressOf EvntCompleted)) : Exit Sub
         On Error Resume Next
         Me.Hide()
         Dim tstr As String
@@ -94,9 +92,7 @@ Public Class frmImportEML
             If index > ProgressBar1.Maximum Then
                 index = 1
             End If
-            ' Set on the form's own thread: under Mono a control changed from this worker thread
-            ' can crash the program.
-            ProgressBar1.Invoke(New MethodInvoker(Sub() ProgressBar1.Value = index))
+            ProgressBar1.Value = index
             If FileExists(file) Then
                 Dim tMsgnum As String
                 ' One new number names both the inbox copy and its mailbox record.
