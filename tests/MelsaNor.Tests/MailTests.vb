@@ -313,7 +313,8 @@ Public Class MailTests
                 Return True
             End Function,
             Function()
-                If frmSend1 Is Nothing OrElse frmSend1.TextBox1.Text = "" Then Return False
+                ' Hide while sending only hides: the run's end shows the errors again (frmSend.SendDone).
+                If frmSend1 Is Nothing OrElse frmSend1.boolSendingMail OrElse frmSend1.TextBox1.Text = "" Then Return False
                 errText = frmSend1.TextBox1.Text
                 frmSend1.cmdHide.PerformClick()
                 Return True
